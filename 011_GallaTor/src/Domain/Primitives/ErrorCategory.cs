@@ -1,0 +1,10 @@
+namespace GallaTor.Domain.Primitives
+{
+    public enum ErrorCategory
+    {
+        Undefinied = 0,
+        NullValue,
+        AppError,
+        ValidationError
+    }
+}

@@ -1,0 +1,9 @@
+namespace GallaTor.Hosting
+{
+    public enum DIRegisterMode
+    {
+        Singleton = 1,
+        Scoped = 2,
+        Transient = 3
+    }
+}

@@ -1,0 +1,8 @@
+namespace GallaTor.Serilog
+{
+    public enum SerilogSinks
+    {
+        Console,
+        Debug
+    }
+}

@@ -1,0 +1,10 @@
+namespace GallaTor.UI.Core
+{
+    public enum FieldSortMode
+    {
+
+        NotSortable = 0,
+        Automatic = 1,
+        Programmatic = 2
+    }
+}

@@ -1,0 +1,13 @@
+namespace GallaTor.UI.Core
+{
+    public enum FieldVisualType
+    {
+        TextBox,
+        CheckBox,
+        ComboBox,
+        DateTextBox,
+        Image,
+        Icon,
+        DecimalTextBox
+    }
+}
