@@ -119,7 +119,7 @@ namespace GallaTor.Common
                     throw new System.NotImplementedException(CB_Common.BaseLogWriter_InitNewLogFile_IMachineInfoMissing.ToFormatInvariant(this.GetType().Name));
                 }
 
-                this.CurrentLogDirectory = _pInfo.Location;
+                this.CurrentLogDirectory = this.RequestDirectoryInfo(_pInfo.Location.FullName);
                 // Only wrapped here; Archiver creates the folder on the first move.
                 this.ArchiveLogDirectory = this.RequestDirectoryInfo(Path.Combine(this.CurrentLogDirectory.FullName, ARCHIVE_DIR_NAME));
             }

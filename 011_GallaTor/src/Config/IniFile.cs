@@ -75,15 +75,15 @@ namespace GallaTor.Config
             // cache data in memory
             if (_data != null && !forceReload) return;
 
-            // When the file does not exist, the cache is reset to null and the file is read again
-            // on the next call.
+            // When the file does not exist, the data starts empty: reads give their defaults and
+            // the first write creates the file.
             if (File.Exists(_iniFileName))
             {
                 var parser = new IniParser.FileIniDataParser();
                 _data = parser.ReadFile(_iniFileName);
             }
             else
-                _data = null;
+                _data = new IniParser.Model.IniData();
         }
 
         /// <summary>

@@ -1,4 +1,4 @@
-using CB_Data = GallaTor.Data.Resources;
+using CB_Data = GallaTor.Data.CB_Data;
 using GallaTor.Extensions;
 using System;
 using System.Diagnostics.CodeAnalysis;

@@ -15,7 +15,7 @@ namespace GallaTor.Extensions
 		public static DateTime ToDateTime(this DateOnly dDate)
 		{
 			// The result is midnight with Unspecified kind, so no time-zone conversion is implied.
-			return new DateTime(dDate, new TimeOnly(0, 0, 0), DateTimeKind.Unspecified);
+			return dDate.ToDateTime(new TimeOnly(0, 0, 0), DateTimeKind.Unspecified);
 		}
 
 		/// <summary>

@@ -29,7 +29,7 @@ namespace GallaTor.Extensions
                     byte[] hash = md5.ComputeHash(fs);
                     // The text form depends on ToHexString, so case and separators follow that
                     // helper.
-                    return hash.ToHexString();
+                    return hash.ToUpperHexString();
                 }
             }
         }

@@ -3,6 +3,7 @@ using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Diagnostics.CodeAnalysis;
 using System.Globalization;
+using GallaTor.Extensions;
 
 namespace GallaTor.TimeDateHelpers {
     /// <summary>

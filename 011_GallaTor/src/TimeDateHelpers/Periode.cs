@@ -2,6 +2,7 @@ using System;
 using System.Collections.Concurrent;
 using System.Diagnostics.CodeAnalysis;
 using System.Globalization;
+using GallaTor.Extensions;
 
 namespace GallaTor.TimeDateHelpers {
     /// <summary>

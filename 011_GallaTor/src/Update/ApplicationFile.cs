@@ -38,7 +38,7 @@ public sealed class ApplicationFile : IApplicationFile
 
     // Path relative to the application root, e.g. root C:\App and file C:\App\bin\x.dll give
     // "bin".
-    CheminRelatif = string.IsNullOrEmpty(fichier.DirectoryName) ? string.Empty : fileSystem.Path.GetRelativePath(rootDirectory.FullName, fichier.DirectoryName);
+    CheminRelatif = string.IsNullOrEmpty(fichier.DirectoryName) ? string.Empty : Path.GetRelativePath(rootDirectory.FullName, fichier.DirectoryName);
 
     // The name is stored without its extension, e.g. "x.dll" becomes "x" and ".dll".
     if (string.IsNullOrEmpty(Extension))

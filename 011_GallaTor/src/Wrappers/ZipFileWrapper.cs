@@ -17,7 +17,7 @@ public class ZipFileWrapper
   /// <summary>
   /// Wrapper around the given zip file.
   /// </summary>
-  public ZipFileWrapper(IFileInfo zipFile)
+  public ZipFileWrapper(System.IO.Abstractions.IFileInfo zipFile)
     {
     _fileSystem = zipFile.FileSystem;
     _zipFile = zipFile;
@@ -30,7 +30,7 @@ public class ZipFileWrapper
   /// Always rebuilds the archive from scratch, holding a single entry named after the file, with no
   /// folder part.
   /// </summary>
-  public void CreateArchiveFromFile(IFileInfo file)
+  public void CreateArchiveFromFile(System.IO.Abstractions.IFileInfo file)
     {
     // Refresh first so Exists reflects the disk now, not the state cached when the IFileInfo was
     // built.
@@ -59,7 +59,7 @@ public class ZipFileWrapper
   /// Entries are written flat by entry.Name, so folder structure inside the archive is dropped and
   /// same-named entries overwrite each other.
   /// </summary>
-  public void ExtractToDirectory(IDirectoryInfo destDir)
+  public void ExtractToDirectory(System.IO.Abstractions.IDirectoryInfo destDir)
     {
     IPath path = _fileSystem.Path;
 
@@ -88,7 +88,7 @@ public class ZipFileWrapper
   #region Variable membres
 
   private readonly IFileSystem _fileSystem;
-  private readonly IFileInfo _zipFile;
+  private readonly System.IO.Abstractions.IFileInfo _zipFile;
 
   #endregion Variable membres
   }

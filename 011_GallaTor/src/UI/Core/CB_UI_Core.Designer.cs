@@ -247,5 +247,221 @@ namespace GallaTor.UI.Core {
                 return ResourceManager.GetString("UserMessageEventArgs_CtorException", resourceCulture);
             }
         }
+    
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_AdditionalData {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_AdditionalData", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_ErrorLocation {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_ErrorLocation", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_InternalError {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_InternalError", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_InternalStackTrace {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_InternalStackTrace", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_Message_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_Message_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_StackTrace {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_StackTrace", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_MessageException_UnknownErrorOccured {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_MessageException_UnknownErrorOccured", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Error_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Error_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Exception_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Exception_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Info_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Info_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Message_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Message_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Question_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Question_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Response_Result {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Response_Result", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Stack_Message {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Stack_Message", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string BaseUserMessage_OnMessage_Warning_Titel {
+            get {
+                return ResourceManager.GetString("BaseUserMessage_OnMessage_Warning_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_AbortRetryIgnore {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_AbortRetryIgnore", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_ArgumentException {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_ArgumentException", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_Ok {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_Ok", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_OkCancel {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_OkCancel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_RetryCancel {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_RetryCancel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_YesNo {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_YesNo", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Question_YesNoCancel {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Question_YesNoCancel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_Titel {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_Titel", resourceCulture);
+            }
+        }
+        
+        /// <summary>
+        ///   Recherche une chaîne localisée semblable à .
+        /// </summary>
+        internal static string ConsoleMessage_OnMessage_TypeMessage_ArgumentException {
+            get {
+                return ResourceManager.GetString("ConsoleMessage_OnMessage_TypeMessage_ArgumentException", resourceCulture);
+            }
+        }
     }
 }
