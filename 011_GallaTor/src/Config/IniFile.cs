@@ -1154,7 +1154,9 @@ namespace GallaTor.Config
                 }
             }
 
+            // The key collections are indexed by the old name: reload to index the new one.
             SaveData();
+            LoadData(true);
         }
 
         /// <summary>
@@ -1179,8 +1181,10 @@ namespace GallaTor.Config
                     sections.SectionName = newSectionName;
             }
 
-            // The file is written even when the section was not found.
+            // The file is written even when the section was not found, then reloaded to index
+            // the new name.
             SaveData();
+            LoadData(true);
         }
         #endregion
     }
