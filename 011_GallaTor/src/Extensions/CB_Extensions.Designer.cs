@@ -69,7 +69,7 @@ namespace GallaTor.Extensions {
         }
         
         /// <summary>
-        ///   Recherche une chaîne localisée semblable à Erreur en instanciant un objet du type {0} depuis l&apos;assembly {1}.
+        ///   Recherche une chaîne localisée semblable à Erreur en instanciant un objet du type {0}.
         /// </summary>
         internal static string CreateInstance_TypeLoadException {
             get {

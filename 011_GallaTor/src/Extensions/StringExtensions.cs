@@ -30,7 +30,7 @@ namespace GallaTor.Extensions
       }
       else
       {
-        throw new InvalidCastException(CB_Extensions.ToInt_InvalidCastException.ToFormatInvariant(sText));
+        throw new InvalidCastException(CB_Extensions.ToInt_InvalidCastException.ToFormatInvariant(nameof(sText), sText));
       }
     }
 
@@ -52,7 +52,7 @@ namespace GallaTor.Extensions
       }
       else
       {
-        throw new InvalidCastException(CB_Extensions.ToDateTime_InvalidCastException.ToFormatInvariant(sText));
+        throw new InvalidCastException(CB_Extensions.ToDateTime_InvalidCastException.ToFormatInvariant(nameof(sText), sText));
       }
     }
 
