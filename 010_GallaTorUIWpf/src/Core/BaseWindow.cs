@@ -1,6 +1,7 @@
 using System.Windows;
 using System.Windows.Threading;
 using GallaTor.DesignPatterns.Mvvm.ViewModel;
+using GallaTor.DesignPatterns.Mvvm.Commands;
 
 namespace GallaTor.UI.Wpf.Core
 {

@@ -279,6 +279,8 @@ namespace GallaTor.UI.Wpf.ViewModel
             }
 
             RaisePropertyChanged("Status");
+            // The window refreshes now when the message asks for it (BaseWindow acts on RequestDoEvents).
+            if (e.DoEvents) OnRequestDoEvents(EventArgs.Empty);
         }
 
         /// <summary>

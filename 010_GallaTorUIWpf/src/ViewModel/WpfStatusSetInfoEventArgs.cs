@@ -64,8 +64,8 @@ namespace GallaTor.UI.Wpf.ViewModel
         public ImageSource Image { get; }
         public string Message { get; }
         /// <summary>
-        /// Carries the request to let the interface refresh after the message is shown; it is not
-        /// read in WindowViewModel.
+        /// Carries the request to let the interface refresh after the message is shown; WindowViewModel
+        /// passes it on to its window as a DoEvents request.
         /// </summary>
         public bool DoEvents { get; }
     }

@@ -19,7 +19,7 @@ namespace GallaTor.Model
     /// <typeparam name="T">Type de POCO correspondant</typeparam>
     /// <threadsafety instance="false" static="false"/>
     [Obsolete("Cette classe est obsolète et elle va être retirée dans une prochaine version")]
-    public abstract class ModelBase<T> : NotifyPropertyChangingObject
+    public abstract class ModelBase<T> : GallaTor.DesignPatterns.Mvvm.Model.ModelBase
         , IEditableObject
         , IDataErrorInfo
         where T : PocoBase
