@@ -15,7 +15,7 @@ namespace GallaTor.Extensions
 #pragma warning disable CA1416
             // Only horizontal and vertical alignment are copied. Trimming, flags and tab stops
             // from the GDI+ format are dropped.
-            XStringFormat xsf = new XStringFormat() { Alignment = strFormat.Alignment, LineAlignment = strFormat.LineAlignment };
+            XStringFormat xsf = new XStringFormat() { Alignment = (XStringAlignment)strFormat.Alignment, LineAlignment = (XLineAlignment)strFormat.LineAlignment };
 #pragma warning restore CA1416
             return xsf;
         }

@@ -51,7 +51,7 @@ namespace GallaTor.Extensions
 
             // Unicode encoding is forced so that characters outside single-byte encodings still
             // render. Size is taken in points, whatever unit the source font was created with.
-            return new PdfSharp.Drawing.XFont(ft.Name, ft.SizeInPoints, ft.Style, new PdfSharp.Drawing.XPdfFontOptions(PdfSharp.Pdf.PdfFontEncoding.Unicode));
+            return new PdfSharp.Drawing.XFont(ft.Name, ft.SizeInPoints, (PdfSharp.Drawing.XFontStyle)ft.Style, new PdfSharp.Drawing.XPdfFontOptions(PdfSharp.Pdf.PdfFontEncoding.Unicode));
         }
     }
     #endregion

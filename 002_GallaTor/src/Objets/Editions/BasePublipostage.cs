@@ -8,6 +8,7 @@ using GallaTor.Extensions;
 using GallaTor.UI.Core;
 using GallaTor.Config;
 using GallaTor.Objets.Core;
+using IxviTra_Editions = GallaTor.Objets.Editions.CB_Objets_Editions;
 
 namespace GallaTor.Objets.Editions
 {

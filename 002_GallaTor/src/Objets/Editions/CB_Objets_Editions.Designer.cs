@@ -273,7 +273,7 @@ namespace GallaTor.Objets.Editions {
         }
 
         /// <summary>
-        ///   Recherche une chaîne localisée semblable à Aucun modèle de document n&apos;est disponible pour {1} à la date du {0:D}.
+        ///   Recherche une chaîne localisée semblable à Aucun modèle de document n&apos;est disponible pour {0}.
         /// </summary>
         internal static string BaseEditionsCatalogue_GetEdition_ModelNotFound_Message {
             get {
@@ -336,7 +336,7 @@ namespace GallaTor.Objets.Editions {
         }
 
         /// <summary>
-        ///   Recherche une chaîne localisée semblable à Edition V{0} publifaite le {1:D} à {1:t}.
+        ///   Recherche une chaîne localisée semblable à {0}/{1}.
         /// </summary>
         internal static string BaseEtat_PrintBasDePage_Text {
             get {
