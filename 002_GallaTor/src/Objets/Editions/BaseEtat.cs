@@ -123,7 +123,7 @@ namespace GallaTor.Objets.Editions {
             doc.DefaultPageSettings.Landscape = bInitialeOrientationPaysage;
             // The printer in use is kept before it is overwritten below with the selected one.
             this.ImprimanteInitiale = doc.DefaultPageSettings.PrinterSettings.PrinterName;
-            doc.DefaultPageSettings.PrinterSettings.PrinterName = this.ImprimanteSelectionnee;
+            doc.DefaultPageSettings.PrinterSettings.PrinterName = this.ImprimanteSelectionnee ?? this.ImprimanteInitiale;
             doc.DefaultPageSettings.Margins = oMarges;
             // All drawing coordinates start at the top-left corner of the margins, not of the
             // sheet.
@@ -209,7 +209,7 @@ namespace GallaTor.Objets.Editions {
         /// </summary>
         internal void SelectionneImprimante(string imprimante) {
             this.ImprimanteSelectionnee = imprimante;
-            this.Document.DefaultPageSettings.PrinterSettings.PrinterName = this.ImprimanteSelectionnee;
+            this.Document.DefaultPageSettings.PrinterSettings.PrinterName = imprimante ?? this.ImprimanteInitiale;
         }
 
         protected void PromptInfoNoElement() {
@@ -268,9 +268,12 @@ namespace GallaTor.Objets.Editions {
             }
 
             // A PreviewPrintController renders the pages in memory instead of sending them to a
-            // printer, so the drawing only reaches the PDF graphics.
+            // printer, so the drawing only reaches the PDF graphics; the document's own controller
+            // is put back for later prints.
+            PrintController controller = this.Document.PrintController;
             this.Document.PrintController = new PreviewPrintController();
             this.Document.Print();
+            this.Document.PrintController = controller;
 
             if (this._printCancelled) {
                 return;
@@ -379,9 +382,9 @@ namespace GallaTor.Objets.Editions {
 
                         if (e.PageSettings.Landscape) {
                             pdfPage.Orientation = PdfSharp.PageOrientation.Landscape;
-                            // Landscape swaps width and height, so a page with bounds 850 x 1100
-                            // gets a media box 1100 wide and 850 high.
-                            pdfPage.MediaBox = new PdfRectangle(new Rectangle(e.PageBounds.X, e.PageBounds.Y, e.PageBounds.Height, e.PageBounds.Width).ToXRect(this._pHelper.DpiResolution));
+                            // The media box takes the paper's portrait size (page bounds are not turned
+                            // on every platform); PDFsharp turns it for a landscape page when it saves.
+                            pdfPage.MediaBox = new PdfRectangle(new Rectangle(e.PageBounds.X, e.PageBounds.Y, e.PageSettings.PaperSize.Width, e.PageSettings.PaperSize.Height).ToXRect(this._pHelper.DpiResolution));
                         }
                         else {
                             pdfPage.Orientation = PdfSharp.PageOrientation.Portrait;
