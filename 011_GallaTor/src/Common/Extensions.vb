@@ -1251,7 +1251,7 @@ Namespace GallaTor.Common
 
             If stream Is Nothing Then
 
-                Throw New System.IO.FileNotFoundException(My.Resources.GallaTor_Common.GiveRessourceFile_FileNotFoundException, ToFormatInvariant(ressourceName, ass.FullName))
+                Throw New System.IO.FileNotFoundException(ToFormatInvariant(My.Resources.GallaTor_Common.GiveRessourceFile_FileNotFoundException, ressourceName, ass.FullName), ressourceName)
 
             End If
 
@@ -1528,7 +1528,7 @@ Namespace GallaTor.Common
                     Return "Région PACA"
                 Case Objets.References.Departement.RegionRhoneAlpes
                     Return "Région Rhône-Alpes"
-                Case Objets.References.Departement.ToutRegion
+                Case Objets.References.Departement.TouteRegion
                     Return "Toutes régions"
                 Case Else
                     Throw New InvalidOperationException(ToFormatInvariant(My.Resources.GallaTor_Common.ToDepartementString_InvalidOperationException, dept))

@@ -66,7 +66,7 @@ Namespace GallaTor.Common
                 Call Microsoft.Win32.Registry.SetValue(_KeyName, sCodeOption, sValeurOption, eTypeValeur)
                 Return True
 
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
                 ' The listed failures give False instead of an exception; other exception types
                 ' still reach the caller.
                 Return False
@@ -135,7 +135,7 @@ Namespace GallaTor.Common
                 Return Nothing
             Catch ex As ArgumentException
                 Return Nothing
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
                 Return Nothing
             End Try
 
@@ -176,12 +176,12 @@ Namespace GallaTor.Common
             Try
                 ' Read errors are folded into Nothing, so the code below treats them like a
                 ' missing value and tries to write the default.
-                oValeurEcrite = Microsoft.Win32.Registry.GetValue(_KeyName, sCodeOption, "")
+                oValeurEcrite = Microsoft.Win32.Registry.GetValue(_KeyName, sCodeOption, Nothing)
             Catch ex As System.IO.IOException
                 oValeurEcrite = Nothing
             Catch ex As ArgumentException
                 oValeurEcrite = Nothing
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
                 oValeurEcrite = Nothing
             End Try
 
@@ -195,7 +195,7 @@ Namespace GallaTor.Common
                     Call Microsoft.Win32.Registry.SetValue(_KeyName, sCodeOption, sValeurIfMissing, eTypeValeurIfMissing)
                     Return RegCheckReponse.Added
 
-                Catch ex As Security.SecurityException
+                Catch ex As System.Security.SecurityException
                     Return RegCheckReponse.Erreur
                 Catch ex As ArgumentNullException
                     Return RegCheckReponse.Erreur
@@ -250,7 +250,7 @@ Namespace GallaTor.Common
                     rParentKey.DeleteSubKeyTree(sSection)
                 End If
 
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
                 ' The user does not have Read permission on key 
                 ' (deprecated; no longer thrown). 
                 bReponse = False
@@ -293,9 +293,9 @@ Namespace GallaTor.Common
         ''' </remarks>
         Public Shared Function CheckExistsSubKey(ByVal regHive As Microsoft.Win32.RegistryHive, ByVal regKeyName As String, ByVal subKeyName As String) As Boolean
 
-            ' OpenRemoteBaseKey with an empty machine name opens the hive of the local machine.
+            ' OpenBaseKey opens the hive of the local machine.
             ' Using disposes both keys even on the early returns.
-            Using registryKeyHive As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(regHive, "")
+            Using registryKeyHive As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(regHive, Microsoft.Win32.RegistryView.Default)
 
                 If registryKeyHive Is Nothing Then
                     Return False
@@ -315,11 +315,11 @@ Namespace GallaTor.Common
                     ' alternatively check for a specific value using
                     '    registryKey.GetValueKind(valueName) (which will cause an exception if the value does not exist)
 
-                    ' Check for an exact registry SUBKEY match
+                    ' Check for a registry SUBKEY match (registry names ignore case)
                     For Each n As String In registryKey.GetSubKeyNames()
                         ' Only the direct children of regKeyName are searched, and GetSubKeyNames
                         ' returns bare names, so subKeyName must be a single name without a path.
-                        If n = subKeyName Then
+                        If String.Equals(n, subKeyName, StringComparison.OrdinalIgnoreCase) Then
                             Return True
                         End If
                     Next
@@ -339,7 +339,7 @@ Namespace GallaTor.Common
         ''' <returns>Returns the value of the value or nothing if value doesn't exist</returns>
         Public Shared Function RegistryGetValue(ByVal regHive As Microsoft.Win32.RegistryHive, ByVal regKeyName As String, ByVal valueName As String) As Object
 
-            Using registryKeyHive As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(regHive, "")
+            Using registryKeyHive As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(regHive, Microsoft.Win32.RegistryView.Default)
 
                 If registryKeyHive Is Nothing Then
                     Return Nothing
