@@ -19,11 +19,12 @@ namespace GallaTor.Config
             {
                 // Passing a zero window handle gives a Graphics object for the whole desktop, so
                 // the values describe the primary display surface.
-                Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
+                using Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
                 System.IntPtr desktop = g.GetHdc();
 
                 int LogicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
                 int PhysicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
+                g.ReleaseHdc(desktop);
 
                 // This is the ratio of desktop pixels to logical pixels. For example, 1800
                 // physical over 1440 logical gives 1.25, which is 125% scaling. A logical height
@@ -42,13 +43,14 @@ namespace GallaTor.Config
         {
             get
             {
-                Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
+                using Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
                 System.IntPtr desktop = g.GetHdc();
 
                 // DESKTOPHORZRES and DESKTOPVERTRES report the real pixel size, which is not
                 // reduced by display scaling.
                 int PhysicalScreenWidth = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPHORZRES);
                 int PhysicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
+                g.ReleaseHdc(desktop);
 
                 return new Size(PhysicalScreenWidth, PhysicalScreenHeight);
             }
@@ -62,13 +64,14 @@ namespace GallaTor.Config
         {
             get
             {
-                Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
+                using Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
                 System.IntPtr desktop = g.GetHdc();
 
                 // HORZRES and VERTRES report the size as seen by a process that is not DPI aware.
                 // It equals the physical size only at 100% scaling.
                 int LogicalScreenWidth = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.HORZRES);
                 int LogicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
+                g.ReleaseHdc(desktop);
 
                 return new Size(LogicalScreenWidth, LogicalScreenHeight);
             }

@@ -78,7 +78,7 @@ namespace GallaTor.UI.Core
                     case BitmapSetSize.Icon48:
                         return CB_UI_Core.no_icon_48;
                     case BitmapSetSize.Icon96:
-                        return CB_UI_Core.no_icon_48;
+                        return CB_UI_Core.no_icon_96;
                     case BitmapSetSize.AnySize:
                         return CB_UI_Core.no_icon_48;
                     default:
