@@ -83,7 +83,7 @@ Public NotInheritable Class WindowsFont
             UI.Core.UserMessage.MessageCritical(My.Resources.GallaTor_Common.WindowsFont_InstallFont_FileNotFound_Titel, My.Resources.GallaTor_Common.WindowsFont_InstallFont_FileNotFound_Message, fontFileName)
             Return
         End If
-        UI.Core.UserMessage.MessageInformation(My.Resources.GallaTor_Common.WindowsFont_InstallFont_Titel, My.Resources.GallaTor_Common.WindowsFont_InstallFont_Message)
+        If UI.Core.UserMessage.MessageQuestion(UI.Core.MessageQuestionType.YesNo, My.Resources.GallaTor_Common.WindowsFont_InstallFont_Titel, My.Resources.GallaTor_Common.WindowsFont_InstallFont_Message, fontFamilyName) = UI.Core.UserMessageResponse.No Then Return
         ' Font.bat is relative to the current directory. The writer below opens it in append mode,
         ' so a leftover file is deleted first; otherwise its old commands would run again.
         Dim batFile As New FileInfo("Font.bat")
@@ -168,7 +168,7 @@ Public NotInheritable Class WindowsFont
             Return
         End If
         Dim fontFile As New FileInfo(fontFileName)
-        UI.Core.UserMessage.MessageInformation(My.Resources.GallaTor_Common.WindowsFont_RemoveFont_Titel, My.Resources.GallaTor_Common.WindowsFont_RemoveFont_Message)
+        If UI.Core.UserMessage.MessageQuestion(UI.Core.MessageQuestionType.YesNo, My.Resources.GallaTor_Common.WindowsFont_RemoveFont_Titel, My.Resources.GallaTor_Common.WindowsFont_RemoveFont_Message, fontFamilyName) = UI.Core.UserMessageResponse.No Then Return
         Dim batFile As New FileInfo("Font.bat")
         If batFile.Exists Then
             File.Delete(batFile.FullName)

@@ -65,6 +65,13 @@ Public Class ExtensionsTests
     End Sub
 
     <Fact>
+    Public Sub UnTypeSansConstructeurVideEstSignale()
+        Assert.IsType(Of System.Text.StringBuilder)(GetType(System.Text.StringBuilder).CreateInstance())
+        Dim ex = Assert.Throws(Of TypeLoadException)(Function() GetType(Uri).CreateInstance())
+        Assert.Equal("Erreur en instanciant un objet du type System.Uri", ex.Message)
+    End Sub
+
+    <Fact>
     Public Sub UneRessourceAbsenteNommeLeFichierEtLAssembly()
         Dim ass = GetType(RegistreWindows).Assembly
         Dim ex = Assert.Throws(Of FileNotFoundException)(Function() ass.GiveRessourceFile("Absente.xml"))

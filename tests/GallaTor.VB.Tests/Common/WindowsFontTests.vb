@@ -19,6 +19,7 @@ Public Class WindowsFontTests
 
         Protected Overrides Sub OnMessage(eMessageArgs As UserMessageEventArgs)
             Recus.Add(eMessageArgs)
+            eMessageArgs.Reponse = UserMessageResponse.No
         End Sub
     End Class
 
@@ -45,6 +46,25 @@ Public Class WindowsFontTests
         Assert.Equal("Missing File", recu.Titre)
         Assert.Equal("File not found, you have to install font manually", recu.Message)
         Assert.Throws(Of ArgumentNullException)(Sub() WindowsFont.InstallFont(Nothing, "X", "x.ttf"))
+    End Sub
+
+    <Fact>
+    Public Sub UneReponseNonArreteLInstallationEtLaSuppression()
+        Dim messages As New MessagesRetenus()
+        UserMessage.Initialize(messages, messages, messages, messages, messages)
+        Dim fichier As String = IO.Path.GetTempFileName()
+        Dim installee As String = WindowsFont.InstalledFonts(0)
+
+        WindowsFont.InstallFont("Police absente", "Police absente (TrueType)", fichier)
+        WindowsFont.RemoveFont(installee, installee & " (TrueType)", "x.ttf")
+        IO.File.Delete(fichier)
+
+        Assert.Equal(2, messages.Recus.Count)
+        Assert.All(messages.Recus, Sub(q) Assert.Equal(MessageQuestionType.YesNo, q.QuestionType))
+        Assert.EndsWith("Do you want to install the font ""Police absente"" on this computer?", messages.Recus(0).Message)
+        Assert.Equal("Do you want to uninstall """ & installee & """?", messages.Recus(1).Message)
+        Assert.False(IO.File.Exists("Font.bat"))
+        Assert.True(WindowsFont.CheckFont(installee))
     End Sub
 
 End Class

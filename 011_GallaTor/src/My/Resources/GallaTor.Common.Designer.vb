@@ -70,7 +70,7 @@ Namespace My.Resources
         End Property
         
         '''<summary>
-        '''  Recherche une chaîne localisée semblable à Erreur en instanciant un objet du type {0} depuis l&apos;assembly {1}.
+        '''  Recherche une chaîne localisée semblable à Erreur en instanciant un objet du type {0}.
         '''</summary>
         Friend Shared ReadOnly Property CreateInstance_TypeLoadException() As String
             Get
