@@ -20,11 +20,11 @@ namespace GallaTor.TimeDateHelpers
 		/// <exception cref="ArgumentException">Si la culture n'est pas spécifiée</exception>
 		public static CultureInfo GetCulture(TypeCalendrier cal)
 		{
-			// Both supported values map to the fr-FR culture, so HebrewIsrael yields the French
+			// The supported values map to the fr-FR culture, so HebrewIsrael yields the French
 			// Gregorian calendar; any other value throws ArgumentException.
 			return cal switch
 			{
-				TypeCalendrier.FrenchFrance or TypeCalendrier.HebrewIsrael => new("fr-FR"),
+				TypeCalendrier.FrenchFrance or TypeCalendrier.HebrewIsrael or TypeCalendrier.FranceAlsaceMoselle or TypeCalendrier.FranceHorsAlsaceMoselle => new("fr-FR"),
 				_ => throw new ArgumentException(Calendrier_GetCulture_ArgumentException.ToFormatInvariant(cal)),
 			};
 		}

@@ -15,6 +15,9 @@ namespace GallaTor.TimeDateHelpers
         /// <summary>
         /// Le reste de la France
         /// </summary>
-        FranceHorsAlsaceMoselle = 2
+        FranceHorsAlsaceMoselle = 2,
+        None = NonDefini,
+        FrenchFrance = 3,
+        HebrewIsrael = 4
     }
 }

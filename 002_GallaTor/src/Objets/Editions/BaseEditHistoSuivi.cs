@@ -188,12 +188,12 @@ namespace GallaTor.Objets.Editions
 		
 			// récupérer les champs de cette classe
 			_cdEditHisto = reader.ReadOptimizedInt32();
-            _rang = reader.ReadByte();
+            _rang = (Byte)reader.ReadOptimizedInt16();
             _dtHeEdition = reader.ReadOptimizedDateTime();
             _suiviReponse = reader.ReadBoolean();
             _cdReponse = reader.ReadOptimizedString();
             _dtReponse = reader.ReadOptimizedDateTime();
-            _rangMaximum = reader.ReadByte();
+            _rangMaximum = (Byte)reader.ReadOptimizedInt16();
             _loadedRangMaximum = reader.ReadBoolean();
 		}
 

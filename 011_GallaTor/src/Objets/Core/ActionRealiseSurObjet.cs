@@ -9,6 +9,8 @@ namespace GallaTor.Objets.Core
         Ajout = 1,
         Modification = 2,
         Suppression = 3,
-        Annulation = 4
+        Annulation = 4,
+        Aucune = 5,
+        MiseAJourProcedure = 6
     }
 }

@@ -66,8 +66,6 @@ namespace GallaTor.Objets.Core
             writer.Write(_inTransaction);
             writer.Write(_isNew);
             writer.Write(_selected);
-            // The id is written with WriteOptimized but read back with ReadString. The two calls
-            // must stay compatible for the id to round-trip.
             writer.WriteOptimized(_objectId);
 
             // The tag goes last, after the flags, and is read back last in the same position.
@@ -91,7 +89,7 @@ namespace GallaTor.Objets.Core
             _inTransaction = reader.ReadBoolean();
             _isNew = reader.ReadBoolean();
             _selected = reader.ReadBoolean();
-            _objectId = reader.ReadString();
+            _objectId = reader.ReadOptimizedString();
 
             this.Tag = reader.ReadObject();
         }

@@ -103,7 +103,7 @@ namespace GallaTor.Objets.References
         ///   Retourne une déscription de l'entité
         /// </summary>
         /// <value>A formatted <see cref="string" /> which contains a human-readable representation of the <see cref="IdentiteEntiteMetier" /> object.</value>
-        public override string IdentiteEntiteMetier => ToFormatInvariant("{0} - {1}", CodeRef, ValRef);
+        public override string IdentiteEntiteMetier => "{0} - {1}".ToFormatInvariant(CodeRef, ValRef);
 
         #endregion
 

@@ -27,8 +27,10 @@ namespace GallaTor.Objets.References
                 case TypeCalendrier.Hijri:
                     throw new ArgumentException(CB_Objets_References.Calendrier_GetCulture_ArgumentException.ToFormatInvariant(cal));
 
-                // Republicain and Gregorien both resolve to fr-FR, so both return the same
-                // calendar.
+                // Republicain, Gregorien and the two France calendars resolve to fr-FR, so all
+                // return the same calendar.
+                case TypeCalendrier.FranceAlsaceMoselle:
+                case TypeCalendrier.FranceHorsAlsaceMoselle:
                 case TypeCalendrier.Republicain:
                 case TypeCalendrier.Gregorien:
                     return new CultureInfo("fr-FR");

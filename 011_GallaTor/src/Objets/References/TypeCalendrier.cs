@@ -10,6 +10,11 @@ namespace GallaTor.Objets.References
         /// </summary>
         NonDefini = 0,
         FranceAlsaceMoselle,
-        FranceHorsAlsaceMoselle
+        FranceHorsAlsaceMoselle,
+        None = NonDefini,
+        NONE = NonDefini,
+        Gregorien = 3,
+        Republicain,
+        Hijri
     }
 }
