@@ -1,4 +1,4 @@
-using GallaTor.Common;
+using RegistreWindows = GallaTor.Common.RegistreWindows;
 using GallaTor.Extensions;
 using Microsoft.Win32;
 using System;
