@@ -183,7 +183,7 @@ namespace GallaTor.Objets.Editions
 #endif
 								}
 
-								Dictionary.Add(currentEdition.CodeModele, currentEdition);
+								else Dictionary.Add(currentEdition.CodeModele, currentEdition);
 							}
 						}
 

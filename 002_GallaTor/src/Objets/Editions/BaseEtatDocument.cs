@@ -171,9 +171,8 @@ namespace GallaTor.Objets.Editions
             // Validation des états atteints
             SetState(DocumentState.Closed);
 
-            // Closing also ends by raising the opened notification of the base class, as opening
-            // does.
-            base.OnDocumentOpened(EventArgs.Empty);
+            // Closing ends by raising the closed notification of the base class.
+            base.OnDocumentClosed(EventArgs.Empty);
         }
 
         /// <summary>

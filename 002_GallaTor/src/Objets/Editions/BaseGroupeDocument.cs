@@ -352,9 +352,9 @@ namespace GallaTor.Objets.Editions
 
             foreach (var document in Documents.Values)
             {
-                // Every document is saved to the same file, and each save overwrites the file, so
-                // it ends up holding only the last document saved.
-                document.SaveAsPdfFile(file);
+                // With several documents, each one is saved to its own file, named after its
+                // description.
+                document.SaveAsPdfFile(Documents.Count > 1 ? new FileInfo(Path.ChangeExtension(file.FullName, null) + " - " + document.Description + ".pdf") : file);
                 if (document.State != DocumentState.Printed & document.State != DocumentState.PrintBypassed)
                 {
                     return -1;

@@ -943,12 +943,11 @@ namespace GallaTor.Objets.Editions
 
                 // The file name is not sanitized. Characters that are invalid in paths make the
                 // FileInfo constructor throw.
-                FileInfo file = new FileInfo("{0}\\{1}".ToFormatInvariant(folder.FullName, entityFileName));
+                FileInfo file = new FileInfo(Path.Combine(folder.FullName, entityFileName));
                 foreach (BaseGroupeDocument<TEntity> group in this.Groups.Values)
                 {
-                    // Every group saves to the same FileInfo. The group decides whether a later
-                    // group adds to that file or replaces it.
-                    Int32 nombreDocuments = group.SaveAsPdfFile(file);
+                    // With several groups, each group saves to its own file, named after its title.
+                    Int32 nombreDocuments = group.SaveAsPdfFile(this.Groups.Count > 1 ? new FileInfo(Path.ChangeExtension(file.FullName, null) + " - " + group.Titre + ".pdf") : file);
                     if (nombreDocuments == -1) goto ErreurOnSave;
                     if (bHistoriser & ApplicationContext.HistorisationEnabled)
                         if (group.HistoriserEditionInitiale(entity, this.ItemSelectionMode, this.AvecSuiviReponse) == false) goto ErreurOnSave;
