@@ -122,7 +122,7 @@ namespace GallaTor.Data
 		protected void Enqueue(string sql)
 		{
 			// Throws if called before the queue is created by PrepareSqlCommandsQueue.
-			_sqlCommands.Enqueue(sql);
+			_sqlCommands.Enqueue(new UpdateSqlCommand(sql));
 		}
 
 		/// <summary>

@@ -15,5 +15,5 @@ public interface IDbSettings : IApplicationSettings
 	/// <summary>
 	/// Gets the DatabaseType
 	/// </summary>
-	DatabaseType DatabaseType { get; }
+	DatabaseTypeEnum DatabaseType { get; }
 	}

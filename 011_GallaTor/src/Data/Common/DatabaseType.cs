@@ -6,7 +6,7 @@ namespace GallaTor.Data.Common;
 /// <summary>
 /// Defines available database types
 /// </summary>
-public enum DatabaseType
+public enum DatabaseTypeEnum
 	{
 	/// <summary>
 	/// Indefinite type of database
@@ -26,7 +26,7 @@ public enum DatabaseType
 	/// <summary>
 	/// Microsoft ODBC Database
 	/// </summary>
-	Odbc,
+	ODBC,
 
 	/// <summary>
 	/// Microsoft SQL Server Compact (file based databases) - Also called SqlServerCE/mdf
