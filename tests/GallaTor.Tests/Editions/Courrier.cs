@@ -45,9 +45,11 @@ public sealed class LettreDocument : BaseEtatDocument<Client>
 {
     private readonly string _objet;
 
-    public LettreDocument(string objet) : base(1)
+    public LettreDocument(string objet, List<string> journal = null) : base(1)
     {
         _objet = objet;
+        this.DocumentOpened += (s, e) => journal?.Add("ouvert");
+        this.DocumentClosed += (s, e) => journal?.Add("fermé");
         this.InitializingEtat += (s, e) => e.Etat = new LettreEtat(objet);
         this.EtatBeginWriteData += (s, e) =>
         {
@@ -62,9 +64,9 @@ public sealed class LettreDocument : BaseEtatDocument<Client>
 
 public sealed class GroupeCourrier : BaseGroupeDocument<Client>
 {
-    public GroupeCourrier(params string[] objets) : base(SuiviBehaviour.SelonChoixUtilisateur)
+    public GroupeCourrier(List<string> journal, params string[] objets) : base(SuiviBehaviour.SelonChoixUtilisateur)
     {
-        foreach (var objet in objets) this.AddDocument(new LettreDocument(objet));
+        foreach (var objet in objets) this.AddDocument(new LettreDocument(objet, journal));
     }
 
     public override int CodeModele => 7;
@@ -172,7 +174,10 @@ public class PublipostageCourrier : BasePublipostage<Client>
     private readonly List<Client> _clients = new();
 
     public PublipostageCourrier(params string[] objets) =>
-        this.LoadingGroupeDocuments += (s, e) => e.Groupes.Add(new GroupeCourrier(objets));
+        this.LoadingGroupeDocuments += (s, e) => e.Groupes.Add(new GroupeCourrier(Journal, objets));
+
+    /// <summary>What the documents went through.</summary>
+    public List<string> Journal { get; } = new();
 
     public void Ajouter(Client client)
     {
@@ -181,6 +186,12 @@ public class PublipostageCourrier : BasePublipostage<Client>
     }
 
     public void AjouterRelance(IEditHisto edit) => this.InternalAjouterElementRelance(edit);
+
+    public void Rechercher(params Client[] clients)
+    {
+        _clients.AddRange(clients);
+        this.InternalRechercheMasseResult(clients);
+    }
 
     public override bool HasReedition => true;
     public override int CodeModele => 7;
@@ -193,6 +204,63 @@ public class PublipostageCourrier : BasePublipostage<Client>
     protected override bool AllowChooseDocuments => true;
     protected override Client LoadEntity(IEditHisto edit) => _clients.Find(c => c.Nom == edit.CodeExterne);
     protected override bool UpdateEditToDatabase(IEditHistoView edit) => true;
+}
+
+// The program's editions, as its catalogue finds them: two with one model code (a slip of the
+// program), a mono-group one and an archive.
+public sealed class CourrierFacture : PublipostageCourrier
+{
+    public CourrierFacture() : base("Facture") { }
+    public CourrierFacture(GallaTor.Objets.References.Annee an) : this() => An = an;
+    public GallaTor.Objets.References.Annee An { get; }
+    public override int CodeModele => 8;
+}
+
+public sealed class CourrierRappel : PublipostageCourrier
+{
+    public override int CodeModele => 7;
+}
+
+public sealed class PublipostageAvis : BaseMonoGroupPublipostage<Client>
+{
+    public PublipostageAvis() : base(new GroupeCourrier(null, "Avis")) { }
+    public void Ajouter(Client client) => this.InternalAjouterElement(client);
+    public override bool CanEditMasse => true;
+    public override bool CanEditPonctuelle => true;
+    public override bool CanEditRelance => false;
+    public override bool CanSuiviReponse => false;
+    protected override bool AllowChooseDocuments => false;
+    protected override Client LoadEntity(IEditHisto edit) => null;
+    protected override bool UpdateEditToDatabase(IEditHistoView edit) => true;
+}
+
+public sealed class ArchiveCourrier : BaseArchivePublipostage<Client>
+{
+    public ArchiveCourrier() => this.LoadingGroupeDocuments += (s, e) => e.Groupes.Add(new GroupeCourrier(null, "Archive"));
+    public void Ajouter(Client client) => this.InternalAjouterElement(client);
+    public override int CodeModele => 9;
+    public override string Titre => "Archive";
+    protected override Client LoadEntity(IEditHisto edit) => null;
+    protected override bool UpdateEditToDatabase(IEditHistoView edit) => true;
+}
+
+public sealed class CatalogueCourrier : BaseEditionsCatalogue<BaseModeleEdition>
+{
+    public CatalogueCourrier()
+        : base(typeof(CatalogueCourrier).Assembly, false, typeof(PublipostageCourrier), typeof(BaseMonoGroupPublipostage<Client>), typeof(BaseArchivePublipostage<Client>))
+    {
+    }
+
+    public void Charger() => this.InternalLoadEditions();
+    protected override BaseModeleEdition InstancierModele(object publipostage) => new BaseModeleEdition((ICapaciteEdition)publipostage);
+}
+
+/// <summary>The program's mail merge screen.</summary>
+public sealed class EcranCourrier : BasePublipostageUIWorker
+{
+    public void Charger(BaseModeleEdition modele, GallaTor.Objets.References.Annee an) => this.InternalLoadPublipostage(modele, an);
+    public IBasePublipostage Publipostage => this.InternalPublipostage;
+    public void Imprimer() => this.InternalPrint();
 }
 
 /// <summary>The program's window answering the mail merge: the printer, and the documents to print.</summary>

@@ -42,6 +42,7 @@ public class PublipostageTests
 
         Assert.Equal(new[] { "Client Dupuis.pdf", "Client Etienne.pdf" }, dossier.GetFiles().Select(f => f.Name).OrderBy(n => n));
         Assert.Equal("Avis Etienne", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Etienne.pdf")).Trim());
+        Assert.Equal(new[] { "ouvert", "fermé" }, publipostage.Journal);
     }
 
     [Fact]
