@@ -100,7 +100,7 @@ namespace GallaTor.Data.MySql
                 Enqueue("UPDATE `{0}` SET `{1}`={2};".ToFormatInvariant(tableName, columnName, nullFillValue));
                 // This runs last, once every row holds a value. The data type must be repeated
                 // because the column definition is restated here.
-                Enqueue("ALTER TABLE `{0}` ALTER COLUMN `{1}` {2} NOT NULL;".ToFormatInvariant(tableName, columnName, dataType));
+                Enqueue("ALTER TABLE `{0}` MODIFY COLUMN `{1}` {2} NOT NULL;".ToFormatInvariant(tableName, columnName, dataType));
             }
         }
 
@@ -126,14 +126,12 @@ namespace GallaTor.Data.MySql
         /// <param name="bCheckExistence"><c>True</c> si Sqlcommand vérifie l'existance de la table pour effectuer sa suppression</param>
         protected void EnqueueDropTable(string tableName, bool bCheckExistence)
         {
-            // The table name is only substituted after the optional prefix has been added, so {0}
-            // in both parts receives the same name.
             string sCommand = "DROP TABLE `{0}`;";
 
             // When bCheckExistence is false the plain DROP fails if the table does not exist.
             if (bCheckExistence)
             {
-                sCommand = "IF EXISTS (SELECT * INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME='{0}') " + sCommand;
+                sCommand = "DROP TABLE IF EXISTS `{0}`;";
             }
 
             Enqueue(sCommand.ToFormatInvariant(tableName));
@@ -186,8 +184,8 @@ namespace GallaTor.Data.MySql
         /// <param name="destTableName">Nom de la table de destination (nouvelle table)</param>        
         protected void EnqueueSelectInto(string srcTableName, string destTableName)
         {
-            // The source is {0} and the destination {1}, the reverse of the order in the SQL text.
-            Enqueue("SELECT * INTO `{1}` FROM `{0}`;".ToFormatInvariant(srcTableName, destTableName));
+            // The source is {0} and the destination {1}.
+            Enqueue("CREATE TABLE `{1}` AS SELECT * FROM `{0}`;".ToFormatInvariant(srcTableName, destTableName));
         }
 
         /// <summary>

@@ -50,10 +50,10 @@ namespace GallaTor.Data.MySql
                 // Only the text before the first '=' and up to the second '=' is kept. A value
                 // containing '=' is cut short, e.g. "password=a=b" yields "a".
                 string[] sCel = cols[i].Split("=".ToCharArray());
-                // Keys are matched exactly and case-sensitively with no trimming, so "Server=", "
-                // server=" or "uid=" are ignored and leave the property unset. An empty entry,
-                // such as after the final ';', also matches nothing.
-                switch (sCel[0])
+                // Keys are matched trimmed and in any case, as the connector reads them; other
+                // names such as "uid=" are ignored. An empty entry, such as after the final ';',
+                // matches nothing.
+                switch (sCel[0].Trim().ToLowerInvariant())
                 {
                     case "server":
                         Serveur = sCel[1];
@@ -150,8 +150,8 @@ namespace GallaTor.Data.MySql
                                               "SELECT Value FROM sys_DB_PROPERTIES WHERE (PropName=@propName)",
                                               new MySqlParameter("@propName", DatabaseUpdateDatePropertyName));
 
-            // The text is parsed with the current culture. CreateDatabase writes with the
-            // invariant culture, while the updater writes with the current culture.
+            // The text is parsed with the current culture, the one CreateDatabase and the updater
+            // write it with.
             return objUpdateDate == null ? new DateTime() : objUpdateDate.ToString().ToDateTime(CultureInfo.CurrentCulture);
         }
 
@@ -623,7 +623,7 @@ namespace GallaTor.Data.MySql
             ExecuteNonQuery(CommandType.Text,
                             "INSERT sys_DB_PROPERTIES (PropName, Value) VALUES (@propName, @propValue)",
                             new MySqlParameter("@propName", DatabaseUpdateDatePropertyName),
-                            new MySqlParameter("@propValue", DateTime.Now.ToString(CultureInfo.InvariantCulture)));
+                            new MySqlParameter("@propValue", DateTime.Now.ToString(CultureInfo.CurrentCulture)));
         }
 
         /// <summary>
@@ -689,7 +689,7 @@ namespace GallaTor.Data.MySql
             foreach (string tableName in tableNames)
             {
                 ExecuteNonQuery(CommandType.Text,
-                                "ANALYSE TABLE `{0}`;".ToFormatInvariant(tableName)
+                                "ANALYZE TABLE `{0}`;".ToFormatInvariant(tableName)
                                 );
             }
         }

@@ -63,9 +63,10 @@ namespace GallaTor.Data.PostgreSql
                         this.Serveur = subtoken[1];
                         break;
                     case "Database":
-                        // The database name goes through the base setter; the Database property of
-                        // this class is not assigned here.
+                        // The database name goes through the base setter and into the Database
+                        // property of this class, which CreateDatabase reads.
                         this.SetDatabaseName(subtoken[1]);
+                        this.Database = subtoken[1];
                         break;
                     case "Port":
                         this.Port = subtoken[1];
@@ -590,17 +591,17 @@ namespace GallaTor.Data.PostgreSql
                 dbCnx.Open();
                 using (var dbCommand = dbCnx.CreateCommand())
                 {
-                    // The database name is spliced in between backticks without escaping.
-                    dbCommand.CommandText = "CREATE DATABASE `{0}` CHARACTER SET 'latin1' COLLATE 'latin1_general_ci';".ToFormatInvariant(this.Database);
+                    // The database name is spliced in between double quotes without escaping.
+                    dbCommand.CommandText = "CREATE DATABASE \"{0}\";".ToFormatInvariant(this.Database);
                     dbCommand.ExecuteNonQuery();
                 }
 
+                // The property table and its rows go into the new database.
+                dbCnx.ChangeDatabase(this.Database);
+
                 using (var dbCommand2 = dbCnx.CreateCommand())
                 {
-                    // This table is created on the server-level connection opened above, not
-                    // inside the newly created database, since the connection is never switched to
-                    // it.
-                    dbCommand2.CommandText = "CREATE TABLE sys_DB_PROPERTIES (PropName nvarchar(50) NOT NULL, Value nvarchar(100) NOT NULL, PRIMARY KEY (PropName)) ENGINE=InnoDB COMMENT='Table des propriétés générales de la base';";
+                    dbCommand2.CommandText = "CREATE TABLE sys_DB_PROPERTIES (PropName varchar(50) NOT NULL, Value varchar(100) NOT NULL, PRIMARY KEY (PropName));";
                     dbCommand2.ExecuteNonQuery();
                 }
 
@@ -608,16 +609,19 @@ namespace GallaTor.Data.PostgreSql
                 {
                     // The version starts at "0" so the first upgrade step sees a stored version to
                     // update.
-                    dbCommand3.CommandText = "INSERT sys_DB_PROPERTIES (PropName, Value) VALUES ('{0}', '{1}')".ToFormatInvariant(this.DatabaseVersionPropertyName, "0");
+                    dbCommand3.CommandText = "INSERT INTO sys_DB_PROPERTIES (PropName, Value) VALUES (@propName, @propValue)";
+                    dbCommand3.Parameters.AddWithValue("propName", this.DatabaseVersionPropertyName);
+                    dbCommand3.Parameters.AddWithValue("propValue", "0");
                     dbCommand3.ExecuteNonQuery();
                 }
 
                 using (var dbCommand4 = dbCnx.CreateCommand())
                 {
-                    // DateTime.Now is formatted with invariant culture here, whereas the updater
-                    // stores short date plus long time in the current culture, so the two date
-                    // texts need not match in format.
-                    dbCommand4.CommandText = "INSERT sys_DB_PROPERTIES (PropName, Value) VALUES ('{0}', '{1}')".ToFormatInvariant(this.DatabaseUpdateDatePropertyName, DateTime.Now);
+                    // DateTime.Now is written in the current culture, like the updater, as the
+                    // worker reads it back.
+                    dbCommand4.CommandText = "INSERT INTO sys_DB_PROPERTIES (PropName, Value) VALUES (@propName, @propValue)";
+                    dbCommand4.Parameters.AddWithValue("propName", this.DatabaseUpdateDatePropertyName);
+                    dbCommand4.Parameters.AddWithValue("propValue", DateTime.Now.ToString(System.Globalization.CultureInfo.CurrentCulture));
                     dbCommand4.ExecuteNonQuery();
                 }
             }
@@ -777,7 +781,7 @@ namespace GallaTor.Data.PostgreSql
         /// </summary>
         /// <param name="valeur">Réel en entrée</param>
         /// <returns><see cref="System.DBNull"/> si 0,sinon la valeur</returns>
-        public static object FillParameterSqlServer(float valeur)
+        public static object FillParameterPostgreSql(float valeur)
         {
             // Same zero-to-null rule for float, with -0.0 also equal to 0 and mapped to DBNull.
             if (valeur == 0)
