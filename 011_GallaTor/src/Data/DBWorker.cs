@@ -590,7 +590,7 @@ namespace GallaTor.Data
         /// <summary>
         /// Exécute les commandes dans une transaction, arrêtée à la première erreur.
         /// </summary>
-        /// <param name="bLogger">Trace les commandes dans <see cref="DataAccessSpy"/>.</param>
+        /// <param name="bLogger">Écrit dans le journal les messages de début et de fin de chaque commande.</param>
         /// <param name="iTimeout">Temps d'attente de chaque commande (-1 pour celui du worker).</param>
         /// <param name="bCommit"><c>true</c> pour valider, <c>false</c> pour annuler à la fin (essai seulement).</param>
         /// <param name="codeBeforeCommit">Code à exécuter avant la fin ; <c>false</c> annule la transaction.</param>
@@ -599,17 +599,17 @@ namespace GallaTor.Data
         /// <returns><c>true</c> si toutes les commandes et <paramref name="codeBeforeCommit"/> ont réussi.</returns>
         public bool ExecuteCommandsInTransaction(bool bLogger, int iTimeout, bool bCommit, ExternalCodeValidationFunc codeBeforeCommit, UpdateSqlCommand[] commands, EventHandler<DataProcessingEventArgs> handler)
         {
-            Guid uid = BeginTransaction(IsolationLevel.ReadCommitted, bLogger);
+            Guid uid = BeginTransaction(IsolationLevel.ReadCommitted, false);
             bool bResult = true;
             foreach (UpdateSqlCommand command in commands)
             {
-                if (command.HasBeginLogMessage) MessageLogger.Logger(LogMode.NewLineWithHour, command.BeginLogMessage);
+                if (bLogger && command.HasBeginLogMessage) MessageLogger.Logger(LogMode.NewLineWithHour, command.BeginLogMessage);
                 if (!ExecuteNonQuery(handler, CommandType.Text, command.SqlCommand, iTimeout).Success)
                 {
                     bResult = false;
                     break;
                 }
-                if (command.HasEndLogMessage) MessageLogger.Logger(LogMode.ResultLine, command.EndLogMessage);
+                if (bLogger && command.HasEndLogMessage) MessageLogger.Logger(LogMode.ResultLine, command.EndLogMessage);
             }
             bResult = bResult && (codeBeforeCommit == null || codeBeforeCommit());
             if (bResult && bCommit)
