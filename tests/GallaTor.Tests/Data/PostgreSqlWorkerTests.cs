@@ -6,14 +6,17 @@ using Xunit;
 
 namespace GallaTor.Tests.Data;
 
-/// <summary>A program's PostgreSQL schema step from 0 to 1.</summary>
+/// <summary>A program's PostgreSQL schema step from 0 to 1 (with a faulty last statement when asked).</summary>
 public sealed class ShopPgUpdater : BasePostgreSqlUpdater
 {
-    public ShopPgUpdater(PostgreSqlWorker worker, IDatabaseChecker checker, int oldVersion) : base(worker, checker, oldVersion, oldVersion + 1) { }
+    private readonly bool _faulty;
+
+    public ShopPgUpdater(PostgreSqlWorker worker, IDatabaseChecker checker, int oldVersion, bool faulty) : base(worker, checker, oldVersion, oldVersion + 1) => _faulty = faulty;
 
     protected override void FillSqlCommands()
     {
         Enqueue("CREATE TABLE client (id int PRIMARY KEY, nom varchar(50));");
+        if (_faulty) Enqueue("ALTER TABLE nulle_part ADD x int;");
     }
 }
 
@@ -23,6 +26,8 @@ public sealed class ShopPgUpgrader : BaseDatabaseUpgrader<ShopPgWorker, ShopPgUp
 
     public ShopPgUpgrader(ShopPgWorker worker, IDatabaseChecker checker) : base("shop", worker, checker, -1, null) => _checker = checker;
 
+    public bool Faulty { get; set; }
+
     public override string Libelle => "shop";
 
     public override bool InternalSupportsModuleCheck() => false;
@@ -30,7 +35,7 @@ public sealed class ShopPgUpgrader : BaseDatabaseUpgrader<ShopPgWorker, ShopPgUp
     protected override void FillSqlCheckCommands() { }
 
     protected override ShopPgUpdater LoadUpdater(DBVersion databaseVersion)
-        => databaseVersion.Value == 0 ? new ShopPgUpdater(DatabaseWorker, _checker, 0) : null;
+        => databaseVersion.Value == 0 ? new ShopPgUpdater(DatabaseWorker, _checker, 0, Faulty) : null;
 }
 
 [Collection("Databases")]
@@ -74,5 +79,17 @@ public class PostgreSqlWorkerTests
         Assert.Equal(1, db.Worker.DatabaseVersion.Value);
         Assert.Contains("client", db.Worker.GetTableNames("public").Cast<string>());
         Assert.Contains("sys_db_properties", db.Worker.GetTableNames().Cast<string>());
+    }
+
+    [Fact]
+    public void FailedStepRollsTheWholeUpgradeBack()
+    {
+        using var db = new PgTestDb();
+        var upgrader = new ShopPgUpgrader(db.Worker, new ShopChecker(db.Worker, 1)) { Faulty = true };
+
+        Assert.False(upgrader.UpdateDatabase(false));
+        Assert.Equal(0, db.Worker.DatabaseVersion.Value);
+        Assert.DoesNotContain("client", db.Worker.GetTableNames("public").Cast<string>());
+        Assert.False(db.Worker.IsTransactionRunning);
     }
 }
