@@ -333,6 +333,7 @@ namespace GallaTor.Data
                 cmd?.Parameters.Clear();
                 cmd?.Dispose();
                 if (bOwnConnection) cnx.Dispose();
+                IsExecutingQuery = false;
             }
         }
 
