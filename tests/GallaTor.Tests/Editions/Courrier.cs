@@ -37,6 +37,7 @@ public sealed class LettreEtat : BaseEtat
     {
         using var font = new Font("Arial", 12);
         this.DrawString(Objet + " " + Texte, font, Brushes.Black, new PointF(0, 0));
+        this.DrawString(EditionsHost.Marque, font, Brushes.Black, new PointF(0, 40));
     }
     protected override void OnDocumentEndPrint(PrintEventArgs e) { }
 }

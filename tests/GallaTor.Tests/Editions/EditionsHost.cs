@@ -44,8 +44,13 @@ public static class EditionsHost
         return output;
     }
 
-    /// <summary>Text of a PDF file (pdftotext).</summary>
-    public static string PdfText(string path) => Run("pdftotext", "-layout \"" + path + "\" -");
+    /// <summary>Printed on every test page, so that a test finds its own jobs even when another run shares the queue.</summary>
+    public static readonly string Marque = "essai-" + Guid.NewGuid().ToString("N").Substring(0, 8);
+
+    private static string RawText(string path) => Run("pdftotext", "-layout \"" + path + "\" -");
+
+    /// <summary>Text of a PDF file (pdftotext), without the run's mark.</summary>
+    public static string PdfText(string path) => RawText(path).Replace(Marque, "").Trim();
 
     /// <summary>Number of pages and size (points) of the first page (pdfinfo).</summary>
     public static (int Pages, double Width, double Height) PdfInfo(string path)
@@ -61,20 +66,22 @@ public static class EditionsHost
     public static List<string> CompletedJobs() =>
         Run("lpstat", "-W completed -o").Split('\n').Where(l => l.Trim().Length > 0).Select(l => l.Split(' ')[0]).ToList();
 
-    /// <summary>Waits for the jobs sent after <paramref name="before"/> to be printed; returns the PDF files cups-pdf wrote.</summary>
+    /// <summary>Waits for this run's jobs sent after <paramref name="before"/> to be printed; returns the PDF files cups-pdf wrote.</summary>
     public static List<string> WaitForPrintedFiles(List<string> before, int count)
     {
         string outDir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF");
         var watch = Stopwatch.StartNew();
-        List<string> files;
+        var seen = new Dictionary<string, string>(); // job -> its file if this run printed it, else null
         do
         {
             Thread.Sleep(250);
-            files = CompletedJobs().Except(before)
-                .Select(job => Directory.Exists(outDir) ? Directory.GetFiles(outDir, "*-job_" + job.Substring(job.LastIndexOf('-') + 1) + ".pdf").FirstOrDefault() : null)
-                .Where(f => f != null).ToList();
-        } while (files.Count < count && watch.Elapsed < TimeSpan.FromSeconds(60));
-        return files;
+            foreach (var job in CompletedJobs().Except(before).Where(j => !seen.ContainsKey(j)))
+            {
+                string file = Directory.GetFiles(outDir, "*-job_" + job.Substring(job.LastIndexOf('-') + 1) + ".pdf").FirstOrDefault();
+                if (file != null) seen[job] = RawText(file).Contains(Marque) ? file : null;
+            }
+        } while (seen.Values.Count(f => f != null) < count && watch.Elapsed < TimeSpan.FromSeconds(60));
+        return seen.Values.Where(f => f != null).ToList();
     }
 }
 

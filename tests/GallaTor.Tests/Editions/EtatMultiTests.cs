@@ -34,6 +34,7 @@ public sealed class LettresClients : BaseEtatMulti
     {
         using var font = new Font("Arial", 12);
         this.DrawString("Cher client " + _client, font, Brushes.Black, new PointF(0, 0));
+        this.DrawString(EditionsHost.Marque, font, Brushes.Black, new PointF(0, 40));
     }
 
     protected override void OnDocumentEndPrint(PrintEventArgs e) { }
@@ -56,6 +57,6 @@ public class EtatMultiTests
 
         var printed = EditionsHost.WaitForPrintedFiles(before, 3);
         Assert.Equal(new[] { "Durand", "Martin", "Petit" },
-            printed.Select(EditionsHost.PdfText).Select(t => t.Trim().Replace("Cher client ", "")).OrderBy(n => n));
+            printed.Select(EditionsHost.PdfText).Select(t => t.Replace("Cher client ", "")).OrderBy(n => n));
     }
 }

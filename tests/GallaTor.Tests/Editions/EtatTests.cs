@@ -37,6 +37,7 @@ public sealed class RapportVentes : BaseEtat
         }
         this.DrawLine(Pens.Black, 0, y + 20, 400, y + 20);
         this.DrawRectangle(Pens.Black, 0, y + 40, 200, 60);
+        this.DrawString(EditionsHost.Marque, new Font("Arial", 6), Brushes.Black, new PointF(0, y + 120));
         this.PrintBasDePage(e);
         e.HasMorePages = this.CurrentPageNumber < this.TotalPages;
     }

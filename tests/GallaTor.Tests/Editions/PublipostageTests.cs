@@ -28,7 +28,7 @@ public class PublipostageTests
         Assert.Equal(new[] { "imprimante" }, fenetre.Demandes);
         Assert.Equal(3, publipostage.NombreElementPrinted);
         Assert.Equal(0, publipostage.NombreTotal);
-        var textes = EditionsHost.WaitForPrintedFiles(before, 3).Select(f => EditionsHost.PdfText(f).Trim()).OrderBy(t => t);
+        var textes = EditionsHost.WaitForPrintedFiles(before, 3).Select(f => EditionsHost.PdfText(f)).OrderBy(t => t);
         Assert.Equal(new[] { "Avis Arnaud", "Avis Bertin", "Avis Carre" }, textes);
     }
 
@@ -41,7 +41,7 @@ public class PublipostageTests
         publipostage.SaveAsPdfFile(dossier, false);
 
         Assert.Equal(new[] { "Client Dupuis.pdf", "Client Etienne.pdf" }, dossier.GetFiles().Select(f => f.Name).OrderBy(n => n));
-        Assert.Equal("Avis Etienne", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Etienne.pdf")).Trim());
+        Assert.Equal("Avis Etienne", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Etienne.pdf")));
         Assert.Equal(new[] { "ouvert", "fermé" }, publipostage.Journal);
     }
 
@@ -57,7 +57,7 @@ public class PublipostageTests
 
         Assert.Equal(new[] { "documents" }, fenetre.Demandes);
         Assert.Equal(new[] { "Client Fabre - Avis.pdf", "Client Fabre - Facture.pdf" }, dossier.GetFiles().Select(f => f.Name).OrderBy(n => n));
-        Assert.Equal("Facture Fabre", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Fabre - Facture.pdf")).Trim());
+        Assert.Equal("Facture Fabre", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Fabre - Facture.pdf")));
     }
 
     [Fact]
@@ -75,7 +75,7 @@ public class PublipostageTests
         publipostage.PrintRelance(false, false);
         publipostage.Reedition(new HistoVue(histo), false);
 
-        var textes = EditionsHost.WaitForPrintedFiles(before, 3).Select(f => EditionsHost.PdfText(f).Trim()).OrderBy(t => t);
+        var textes = EditionsHost.WaitForPrintedFiles(before, 3).Select(f => EditionsHost.PdfText(f)).OrderBy(t => t);
         Assert.Equal(new[] { "Avis Garnier", "Avis Garnier duplicata", "Avis Garnier relance" }, textes);
     }
 }

@@ -20,7 +20,7 @@ public class VariantesTests
         avis.SaveAsPdfFile(dossier, false);
 
         Assert.Equal((7, "Courrier"), (avis.CodeModele, avis.Titre));
-        Assert.Equal("Avis Imbert", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Imbert.pdf")).Trim());
+        Assert.Equal("Avis Imbert", EditionsHost.PdfText(Path.Combine(dossier.FullName, "Client Imbert.pdf")));
     }
 
     [Fact]
@@ -64,7 +64,7 @@ public class VariantesTests
 
         Assert.Equal(2026, facture.An.AnneeNumber);
         Assert.Equal(new[] { "imprimante" }, fenetre.Demandes);
-        var textes = EditionsHost.WaitForPrintedFiles(before, 2).Select(f => EditionsHost.PdfText(f).Trim()).OrderBy(t => t);
+        var textes = EditionsHost.WaitForPrintedFiles(before, 2).Select(f => EditionsHost.PdfText(f)).OrderBy(t => t);
         Assert.Equal(new[] { "Facture Klein", "Facture Lemoine" }, textes);
     }
 }
