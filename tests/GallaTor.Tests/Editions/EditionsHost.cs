@@ -77,7 +77,7 @@ public static class EditionsHost
             Thread.Sleep(250);
             foreach (var job in CompletedJobs().Except(before).Where(j => !seen.ContainsKey(j)))
             {
-                string file = Directory.GetFiles(outDir, "*-job_" + job.Substring(job.LastIndexOf('-') + 1) + ".pdf").FirstOrDefault();
+                string file = !Directory.Exists(outDir) ? null : Directory.GetFiles(outDir, "*-job_" + job.Substring(job.LastIndexOf('-') + 1) + ".pdf").FirstOrDefault();
                 if (file != null) seen[job] = RawText(file).Contains(Marque) ? file : null;
             }
         } while (seen.Values.Count(f => f != null) < count && watch.Elapsed < TimeSpan.FromSeconds(60));
