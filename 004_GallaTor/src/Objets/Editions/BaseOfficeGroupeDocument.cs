@@ -1,9 +1,6 @@
-using GallaTor.Tools;
 using GallaTor.Objets.Core;
-using GallaTor.Objets.MetierCommun;
 using GallaTor.Office.Interop;
 using GallaTor.Objets.Editions;
-using GallaTor.Office.Editions;
 
 namespace GallaTor.Objets.Editions
 {
@@ -16,7 +13,7 @@ namespace GallaTor.Objets.Editions
 
 		/// <summary>
 		/// Saves every Word document of the group, then stops at the first one whose state is
-		/// neither Initialise nor NonModifie and returns -1; documents after it are neither saved
+		/// neither Printed nor PrintBypassed and returns -1; documents after it are neither saved
 		/// nor counted.
 		/// </summary>
 		internal int SaveAsWordFile(System.IO.FileInfo file)
@@ -30,16 +27,16 @@ namespace GallaTor.Objets.Editions
 				}
 
 				// State is read after saving, so it reflects the state left by SaveAsWordFile.
-				if ((document.State != DocumentState.Initialise) && (document.State != DocumentState.NonModifie))
+				if ((document.State != DocumentState.Printed) && (document.State != DocumentState.PrintBypassed))
 				{
 					return -1;
 				}
-				if (document.State == DocumentState.Initialise)
+				if (document.State == DocumentState.Printed)
 				{
 					nbDocumentsModifies++;
 				}
 			}
-			// Counts only documents in state Initialise; an empty group returns 0.
+			// Counts only documents in state Printed; an empty group returns 0.
 			return nbDocumentsModifies;
 		}
 

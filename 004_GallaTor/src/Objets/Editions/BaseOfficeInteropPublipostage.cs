@@ -120,17 +120,9 @@ namespace GallaTor.Objets.Editions
                 {
                     switch (document.TypeDocument)
                     {
-                        case DocumentType.Word:
+                        case DocumentType.WordDocument:
                             // Il faut ouvrir WORD
                             ++nbWordDocs;
-                            break;
-                        case DocumentType.Excel:
-                            // Il faut ouvrir EXCEL
-                            ++nbExcelDocs;
-                            break;
-                        case DocumentType.PowerPoint:
-                            // Il faut ouvrir POWERPOINT
-                            ++nbExcelDocs;
                             break;
                         default:
                             // Il faut ouvrir EXCEL

@@ -94,7 +94,7 @@ namespace GallaTor.Objets.Editions
 
             try
             {
-                LoadGroups(ModeEditionDocument.Initiale);
+                LoadGroups(ModeEditionDocument.EditInitiale);
             }
             catch (ArgumentException ex)
             {

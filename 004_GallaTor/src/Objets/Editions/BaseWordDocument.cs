@@ -65,7 +65,7 @@ namespace GallaTor.Objets.Editions
 
         #region Constructors
         /// <summary>
-        /// Crée un nouvel objet de gestion de document WORD de type <see cref="DocumentState.Created"/>
+        /// Crée un nouvel objet de gestion de document WORD de type <see cref="DocumentState.Error"/>
         /// </summary>
         /// <param name="nombreExemplaires">Nombre d'exemplaires du document à imprimer</param>
         protected BaseWordDocument(int nombreExemplaires) : base(nombreExemplaires)
@@ -83,7 +83,7 @@ namespace GallaTor.Objets.Editions
         /// </summary>
         public override DocumentType TypeDocument
         {
-            get { return DocumentType.Word; }
+            get { return DocumentType.WordDocument; }
         }
         /// <summary>
         /// Nom du fichier de base pour à l'ouverture du document
@@ -257,7 +257,7 @@ namespace GallaTor.Objets.Editions
                 DocumentWriteDataEventArgs<TEntity, TDocument> e = new DocumentWriteDataEventArgs<TEntity, TDocument>(dataEntity, WordDocument);
                 // A document that was never opened or is already closed cannot be reset. The
                 // exception is caught below and puts the document into the error state.
-                if ((State == DocumentState.Created)
+                if ((State == DocumentState.Error)
                     |
                         (State == DocumentState.Closed))
                 {
@@ -272,8 +272,8 @@ namespace GallaTor.Objets.Editions
                 if (e.Handled)
                 {
                     // Mise à jour de l'état du document
-                    SetState(DocumentState.DataWait);
-                    SetDocumentEditMode(ModeEditionDocument.Aucun);
+                    SetState(DocumentState.WaitingData);
+                    SetDocumentEditMode(ModeEditionDocument.NonDefini);
                 }
             }
             catch (InvalidOperationException ex)
@@ -289,7 +289,7 @@ namespace GallaTor.Objets.Editions
             try
             {
                 DocumentEventArgs<TDocument> e = new DocumentEventArgs<TDocument>(WordDocument);
-                if ((State == DocumentState.Created)
+                if ((State == DocumentState.Error)
                     |
                         (State == DocumentState.Closed))
                 {
@@ -298,19 +298,19 @@ namespace GallaTor.Objets.Editions
 
                 // A document that is printed or waiting for printing must have its data written
                 // again before another print.
-                if ((State == DocumentState.WaitEndPrint)
+                if ((State == DocumentState.PrintBypassed)
                     |
                         (State == DocumentState.Printed))
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_Print_InvalidOperationException_DocPrinted);
                 }
 
-                if (State == DocumentState.DataWait)
+                if (State == DocumentState.WaitingData)
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_Print_InvalidOperationException_DocWaitingData);
                 }
 
-                if (State == DocumentState.DataReady)
+                if (State == DocumentState.PrintReady)
                 {
                     // Prints NombreExemplaires copies, counting from 1. When that number is zero
                     // or less, nothing is sent, yet the document is still marked printed.
@@ -365,9 +365,9 @@ namespace GallaTor.Objets.Editions
                 }
                 else
                 {
-                    // States other than DataReady, such as WriteDataCanceled, only mark the
+                    // States other than PrintReady, such as BypassPrint, only mark the
                     // document as waiting for the end of printing.
-                    SetState(DocumentState.WaitEndPrint);
+                    SetState(DocumentState.PrintBypassed);
                 }
             }
             catch (InvalidOperationException ex)
@@ -392,26 +392,26 @@ namespace GallaTor.Objets.Editions
             try
             {
                 DocumentEventArgs<TDocument> e = new DocumentEventArgs<TDocument>(WordDocument);
-                if ((State == DocumentState.Created)
+                if ((State == DocumentState.Error)
                     |
                         (State == DocumentState.Closed))
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_SaveAsPdfFile_InvalidOperationException_DocClosedError);
                 }
 
-                if ((State == DocumentState.WaitEndPrint)
+                if ((State == DocumentState.PrintBypassed)
                     |
                         (State == DocumentState.Printed))
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_SaveAsPdfFile_InvalidOperationException_DocPrinted);
                 }
 
-                if (State == DocumentState.DataWait)
+                if (State == DocumentState.WaitingData)
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_SaveAsPdfFile_InvalidOperationException_DocWaitingData);
                 }
 
-                if (State == DocumentState.DataReady)
+                if (State == DocumentState.PrintReady)
                 {
                     if (ApplicationContext.PrintingEnabled)
                     {
@@ -425,7 +425,7 @@ namespace GallaTor.Objets.Editions
                 }
                 else
                 {
-                    SetState(DocumentState.WaitEndPrint);
+                    SetState(DocumentState.PrintBypassed);
                 }
             }
             catch (InvalidOperationException ex)
@@ -451,26 +451,26 @@ namespace GallaTor.Objets.Editions
             try
             {
                 DocumentEventArgs<TDocument> e = new DocumentEventArgs<TDocument>(WordDocument);
-                if ((State == DocumentState.Created)
+                if ((State == DocumentState.Error)
                     |
                         (State == DocumentState.Closed))
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_SaveAsWordFile_InvalidOperationException_DocClosedError);
                 }
 
-                if ((State == DocumentState.WaitEndPrint)
+                if ((State == DocumentState.PrintBypassed)
                     |
                         (State == DocumentState.Printed))
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_SaveAsWordFile_InvalidOperationException_DocPrinted);
                 }
 
-                if (State == DocumentState.DataWait)
+                if (State == DocumentState.WaitingData)
                 {
                     throw new InvalidOperationException(Resources.Editions.BaseWordDocument_SaveAsWordFile_InvalidOperationException_DocWaitingData);
                 }
 
-                if (State == DocumentState.DataReady)
+                if (State == DocumentState.PrintReady)
                 {
                     if (ApplicationContext.PrintingEnabled)
                     {
@@ -484,7 +484,7 @@ namespace GallaTor.Objets.Editions
                 }
                 else
                 {
-                    SetState(DocumentState.WaitEndPrint);
+                    SetState(DocumentState.PrintBypassed);
                 }
             }
             catch (InvalidOperationException ex)
@@ -497,14 +497,14 @@ namespace GallaTor.Objets.Editions
 
         private void InternalWriteData(DocumentWriteDataEventArgs<TEntity, TDocument> e)
         {
-            if ((State == DocumentState.Created)
+            if ((State == DocumentState.Error)
                 |
                     (State == DocumentState.Closed))
             {
                 throw new InvalidOperationException(Resources.Editions.BaseWordInteropDocument_InternalWriteData_InvalidOperationException_DocClosedError);
             }
 
-            if ((State == DocumentState.WaitEndPrint)
+            if ((State == DocumentState.PrintBypassed)
                 |
                     (State == DocumentState.Printed))
             {
@@ -513,9 +513,9 @@ namespace GallaTor.Objets.Editions
 
             // Data already written or cancelled is reset first, so writing again never stacks onto
             // old field values.
-            if ((State == DocumentState.DataReady)
+            if ((State == DocumentState.PrintReady)
                 |
-                    (State == DocumentState.WriteDataCanceled))
+                    (State == DocumentState.BypassPrint))
             {
                 ProcessResetWrittenData(e.DataEntity);
             }
@@ -523,18 +523,18 @@ namespace GallaTor.Objets.Editions
             OnDocumentBeginWriteData(e);
 
             // State changes only when a handler marks the event handled. A cancelled write leaves
-            // the document in WriteDataCanceled, which is not printable.
+            // the document in BypassPrint, which is not printable.
             if (e.Handled)
             {
                 // Mise à jour de l'état du document
                 SetDocumentEditMode(e.ModeEdition);
                 if (e.Cancel)
                 {
-                    SetState(DocumentState.WriteDataCanceled);
+                    SetState(DocumentState.BypassPrint);
                 }
                 else
                 {
-                    SetState(DocumentState.DataReady);
+                    SetState(DocumentState.PrintReady);
                 }
             }
         }

@@ -44,7 +44,7 @@ namespace GallaTor.Objets.Editions
 
         #region Constructors
         /// <summary>
-        /// Crée un nouvel objet de gestion de document WORD Interop de type <see cref="DocumentState.Created"/>
+        /// Crée un nouvel objet de gestion de document WORD Interop de type <see cref="DocumentState.Error"/>
         /// </summary>
         /// <param name="nombreExemplaires">Nombre d'exemplaires du document à imprimer</param>
         protected BaseWordInteropDocument(int nombreExemplaires) : base(nombreExemplaires)
@@ -104,7 +104,7 @@ namespace GallaTor.Objets.Editions
                 }
                 else
                 {
-                    SetState(DocumentState.DataWait);
+                    SetState(DocumentState.WaitingData);
                     OnDocumentOpened(EventArgs.Empty);
                 }
             }

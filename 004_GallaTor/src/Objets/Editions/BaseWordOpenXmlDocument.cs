@@ -70,9 +70,9 @@ public abstract class BaseWordOpenXmlDocument<TEntity> : BaseWordDocument<TEntit
             throw new InvalidOperationException(msg);
         }
 
-        // Opened state is set before OnDocumentOpened, so handlers of that event already see the
+        // WaitingData state is set before OnDocumentOpened, so handlers of that event already see the
         // document as opened.
-        SetState(DocumentState.Opened);
+        SetState(DocumentState.WaitingData);
 
         OnDocumentOpened(EventArgs.Empty);
     }

@@ -16,12 +16,12 @@ public sealed class DocumentWriteDataEventArgs<TEntity, TDocument> : EventArgs w
     /// <exception cref="ArgumentNullException"><paramref name="dataEntity"/> ou <paramref name="document"/> est null</exception>
     public DocumentWriteDataEventArgs(TEntity dataEntity, TDocument document)
     {
-        // Single-argument form: always EditionInitiale, with both history references left null.
+        // Single-argument form: always EditInitiale, with both history references left null.
         if (document is null)
             throw new ArgumentNullException(nameof(document));
 
         //Mode d'édition : édition initiale
-        ModeEdition = ModeEditionDocument.EditionInitiale;
+        ModeEdition = ModeEditionDocument.EditInitiale;
 
         //Entité 
         DataEntity = dataEntity ?? throw new ArgumentNullException(nameof(dataEntity));
@@ -42,7 +42,7 @@ public sealed class DocumentWriteDataEventArgs<TEntity, TDocument> : EventArgs w
     /// <exception cref="ArgumentNullException"><paramref name="dataEntity"/> ou <paramref name="document"/> ou <paramref name="histoView"/> est null</exception>
     public DocumentWriteDataEventArgs(TEntity dataEntity, TDocument document, IEditHistoView histoView)
     {
-        // Reminder form: the view is required because the mode is derived from its Rang.
+        // Reprint form: the view is required because the mode is derived from its Rang.
         if (document is null)
             throw new ArgumentNullException(nameof(document));
 
@@ -51,7 +51,7 @@ public sealed class DocumentWriteDataEventArgs<TEntity, TDocument> : EventArgs w
             throw new ArgumentNullException(nameof(histoView));
 
         //Mode d'édition : cas de la relance
-        ModeEdition = histoView.Rang == 0 ? ModeEditionDocument.SimpleRelance : ModeEditionDocument.CycleRelance;
+        ModeEdition = histoView.Rang == 0 ? ModeEditionDocument.ReeditionEditInitiale : ModeEditionDocument.ReeditionRelance;
 
         //Entité 
         DataEntity = dataEntity ?? throw new ArgumentNullException(nameof(dataEntity));
@@ -72,12 +72,12 @@ public sealed class DocumentWriteDataEventArgs<TEntity, TDocument> : EventArgs w
     /// <exception cref="ArgumentNullException"><paramref name="dataEntity"/> ou <paramref name="document"/> ou <paramref name="editHisto"/> est null</exception>
     public DocumentWriteDataEventArgs(TEntity dataEntity, TDocument document, IEditHisto editHisto)
     {
-        // Duplicate form: always Duplicata, carrying the stored edition in EditHisto.
+        // Reminder form: always Relance, carrying the stored edition in EditHisto.
         if (document is null)
             throw new ArgumentNullException(nameof(document));
 
         //Mode d'édition : duplicata
-        ModeEdition = ModeEditionDocument.Duplicata;
+        ModeEdition = ModeEditionDocument.Relance;
 
         //Entité
         DataEntity = dataEntity ?? throw new ArgumentNullException(nameof(dataEntity));
@@ -94,10 +94,10 @@ public sealed class DocumentWriteDataEventArgs<TEntity, TDocument> : EventArgs w
 
     /// <summary>Mode d'édition du document</summary>
     /// <remarks>Indiquer le mode d'édition du document
-    ///		<see cref="ModeEditionDocument.EditionInitiale"/>, en écriture initiale des données
-    ///		<see cref="ModeEditionDocument.SimpleRelance"/>, dans une simple relance
-    ///		<see cref="ModeEditionDocument.CycleRelance"/>, dans une cycle de relance (IsFirstEdit = falses)
-    ///		<see cref="ModeEditionDocument.Duplicata"/> en impression de duplicata
+    ///		<see cref="ModeEditionDocument.EditInitiale"/>, en écriture initiale des données
+    ///		<see cref="ModeEditionDocument.ReeditionEditInitiale"/>, dans une simple relance
+    ///		<see cref="ModeEditionDocument.ReeditionRelance"/>, dans une cycle de relance (IsFirstEdit = falses)
+    ///		<see cref="ModeEditionDocument.Relance"/> en impression de duplicata
     ///	</remarks>
     public ModeEditionDocument ModeEdition { get; private set; }
 
@@ -124,13 +124,13 @@ public sealed class DocumentWriteDataEventArgs<TEntity, TDocument> : EventArgs w
     public bool Cancel { get; set; }
 
     /// <summary>Editon en cours dans un cycle de relance</summary>
-    public bool IsReedition => ModeEdition == ModeEditionDocument.SimpleRelance || ModeEdition == ModeEditionDocument.CycleRelance;
+    public bool IsReedition => ModeEdition == ModeEditionDocument.ReeditionEditInitiale || ModeEdition == ModeEditionDocument.ReeditionRelance;
 
     /// <summary>Edition en cours ax'impression de la lettre d'accompagnement</summary>
-    public bool IsEditionInitiale => ModeEdition == ModeEditionDocument.EditionInitiale || ModeEdition == ModeEditionDocument.SimpleRelance;
+    public bool IsEditionInitiale => ModeEdition == ModeEditionDocument.EditInitiale || ModeEdition == ModeEditionDocument.ReeditionEditInitiale;
 
     /// <summary>Edition d'une relance</summary>
-    public bool IsRelance => ModeEdition == ModeEditionDocument.Duplicata || ModeEdition == ModeEditionDocument.CycleRelance;
+    public bool IsRelance => ModeEdition == ModeEditionDocument.Relance || ModeEdition == ModeEditionDocument.ReeditionRelance;
 
     #endregion
 }

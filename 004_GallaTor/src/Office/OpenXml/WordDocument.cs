@@ -99,7 +99,7 @@ public sealed class WordDocument : IWordDocument
     /// <summary>Remplace le texte des portions par une seule portion (mise en forme de la première).</summary>
     private static void SetText((OpenXmlElement After, List<Run> Runs) target, string texte)
     {
-        Run run = new(new Text(texte ?? string.Empty) { Space = SpaceProcessingModeValues.Preserve });
+        Run run = new(new DocumentFormat.OpenXml.Wordprocessing.Text(texte ?? string.Empty) { Space = SpaceProcessingModeValues.Preserve });
         RunProperties format = target.Runs.Select(r => r.RunProperties).FirstOrDefault(p => p != null);
         if (format != null)
             run.PrependChild((RunProperties)format.CloneNode(true));
@@ -168,7 +168,7 @@ public sealed class WordDocument : IWordDocument
         // Un nom vide désigne l'imprimante par défaut
         if (printerName.Length > 0)
             pd.PrinterSettings.PrinterName = printerName;
-        using Font font = new("Arial", 11);
+        using System.Drawing.Font font = new("Arial", 11);
         pd.PrintPage += (s, e) =>
         {
             float y = e.MarginBounds.Top;
