@@ -184,7 +184,7 @@ namespace GallaTor.Objets.Editions
                                 break;
                             }
 
-                            FileInfo fileInfo = new FileInfo("{0}\\{1}".ToFormatInvariant(folder.FullName, fName));
+                            FileInfo fileInfo = new FileInfo(Path.Combine(folder.FullName, fName));
                             foreach (BaseOfficeGroupeDocument<TEntity> itemGroup in Groups.Values)
                             {
                                 // A return of -1 means failure. 0 means nothing was written, which

@@ -160,9 +160,8 @@ namespace GallaTor.Objets.Editions
         [Obsolete("Ne pas utiliser : développement non terminé")]
         protected void SetOpenXmlWordDocument(FileInfo templateFile, bool useData)
         {
-            // The wrapper is disposed when the using block ends, so the stored document refers to
-            // an object that has already been disposed.
-            using (Office.OpenXml.WordDocument od = new Office.OpenXml.WordDocument(templateFile, useData))
+            // The wrapper is kept open: it is disposed with this document.
+            Office.OpenXml.WordDocument od = new Office.OpenXml.WordDocument(templateFile, useData);
             {
                 WordDocument = (TDocument)(object)od;
             }
@@ -176,9 +175,8 @@ namespace GallaTor.Objets.Editions
         [CLSCompliant(false)]
         protected void SetInteropWordDocument(NetOffice.WordApi.Document wordDocument, Office.Interop.WordApplication wordApplication)
         {
-            // The wrapper is disposed when the using block ends, so the stored document refers to
-            // an object that has already been disposed.
-            using(Office.Interop.WordDocument nd = new Office.Interop.WordDocument(wordDocument, wordApplication))
+            // The wrapper is kept open: it is disposed with this document.
+            Office.Interop.WordDocument nd = new Office.Interop.WordDocument(wordDocument, wordApplication);
             {
                 WordDocument = (TDocument)(object)nd;
             }

@@ -19,8 +19,7 @@ namespace GallaTor.Objets.Editions
     {
         #region Fields
         /// <summary>
-        /// Each document creates its own Word instance when it opens, separate from the one held by
-        /// the mail merge.
+        /// The shared Word instance (WordApplication.NewInstance), the one the mail merge opened.
         /// </summary>
         private Office.Interop.WordApplication _wordApp;
         #endregion
@@ -154,15 +153,7 @@ namespace GallaTor.Objets.Editions
         /// </param>
         protected override void Dispose(bool disposing)
         {
-            if (disposing)
-            {
-                if (_wordApp is not null)
-                {
-                    // The Word instance is released, but Quit is not called on it here.
-                    _wordApp.Dispose();
-                }
-            }
-
+            // The Word instance is shared with the mail merge, which quits it: it is not released here.
             base.Dispose(disposing);
         }
         #endregion

@@ -36,10 +36,10 @@ namespace GallaTor.Office.Interop
 
             private void HandleDocumentClosed(object sender, DocumentEventArgs e)
             {
-                // The key used here is the event's FileName, so an entry is only removed when that
-                // matches the key it was added under.
-                if (ContainsKey(e.FileName))
-                    Remove(e.FileName);
+                // The entry is found by its document, since a document saved under another name
+                // no longer bears the key it was added under.
+                foreach (KeyValuePair<string, WordDocument> entry in this)
+                    if (entry.Value == sender) { Remove(entry.Key); break; }
             }
 
             protected virtual void Dispose(bool disposing)
@@ -48,9 +48,9 @@ namespace GallaTor.Office.Interop
                 {
                     if (disposing)
                     {
-                        // Disposing a document may raise DocumentClosed, which removes entries
-                        // while this loop enumerates Values.
-                        foreach (WordDocument wordDoc in base.Values)
+                        // Disposing a document raises DocumentClosed, which removes its entry: the
+                        // loop walks a copy of Values.
+                        foreach (WordDocument wordDoc in new List<WordDocument>(base.Values))
                         {
                             wordDoc?.Dispose();
                         }
@@ -143,12 +143,11 @@ namespace GallaTor.Office.Interop
                     // The printer is restored before quitting because the setting is changed on
                     // the running application and this is the last chance to reset it.
                     _wordApp.ActivePrinter = _initialPrinter;
-                    // Quits without saving; unsaved changes in any document are discarded.
-                    _wordApp.Quit(false);
-                    // Documents are disposed after the application has quit, so their wrappers
-                    // must cope with an already closed document.
+                    // Documents are closed before the application quits.
                     _openDocuments?.Dispose();
                     _openDocuments = null;
+                    // Quits without saving; unsaved changes in any document are discarded.
+                    _wordApp.Quit(false);
 
                     _wordApp.Dispose();
                     _wordApp = null;
