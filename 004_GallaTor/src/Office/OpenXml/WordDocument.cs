@@ -113,12 +113,16 @@ public sealed class WordDocument : IWordDocument
         foreach (OpenXmlElement element in Body.ChildElements)
         {
             if (element is Paragraph p)
-                yield return p.InnerText;
+                yield return Texte(p);
             else if (element is Table t)
                 foreach (TableRow row in t.Elements<TableRow>())
-                    yield return string.Join("\t", row.Elements<TableCell>().Select(c => c.InnerText));
+                    yield return string.Join("\t", row.Elements<TableCell>().Select(Texte));
         }
     }
+
+    /// <summary>Le texte affiché d'un élément (sans les codes de champ)</summary>
+    private static string Texte(OpenXmlElement element)
+        => string.Concat(element.Descendants<DocumentFormat.OpenXml.Wordprocessing.Text>().Select(t => t.Text));
 
     /// <inheritdoc/>
     public void SaveAs(string fileName)
