@@ -4,7 +4,6 @@ namespace GallaTor.Data.SqlServer
 
     using GallaTor.Core;
     using GallaTor.Extensions;
-    using Resources;
 
     /// <summary>
     /// Base class for database structure updater

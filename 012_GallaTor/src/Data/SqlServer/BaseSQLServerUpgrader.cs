@@ -4,11 +4,9 @@ namespace GallaTor.Data.SqlServer
     using System.Collections.Generic;
     using System.Data;
 
-    using GallaTor.Basics;
     using GallaTor.Core;
     using GallaTor.Extensions;
     using GallaTor.UI.Core;
-    using Resources;
 
     /// <summary>
     /// Main class to use for updating the database structure.
@@ -86,7 +84,7 @@ namespace GallaTor.Data.SqlServer
                         {
                             // Replace is case-sensitive and rewrites every occurrence, including
                             // any "CREATE PROCEDURE" text inside the body or comments.
-                            cmd = new SqlCheckCommand(schemaName, SqlModuleType.StoreProcedure, tmpModule.Replace("CREATE PROCEDURE", "ALTER PROCEDURE"));
+                            cmd = new SqlCheckCommand(schemaName, SqlModuleType.ProcedureStockee, tmpModule.Replace("CREATE PROCEDURE", "ALTER PROCEDURE"));
                         }
                         else
                         {
@@ -106,7 +104,7 @@ namespace GallaTor.Data.SqlServer
                             }
                             else
                             {
-                                cmd = new SqlCheckCommand(schemaName, SqlModuleType.View, tmpModule.Replace("CREATE VIEW", "ALTER VIEW"));
+                                cmd = new SqlCheckCommand(schemaName, SqlModuleType.Vue, tmpModule.Replace("CREATE VIEW", "ALTER VIEW"));
                             }
                         }
                         else
@@ -127,7 +125,7 @@ namespace GallaTor.Data.SqlServer
                             }
                             else
                             {
-                                cmd = new SqlCheckCommand(schemaName, SqlModuleType.Function, tmpModule.Replace("CREATE FUNCTION", "ALTER FUNCTION"));
+                                cmd = new SqlCheckCommand(schemaName, SqlModuleType.Fonction, tmpModule.Replace("CREATE FUNCTION", "ALTER FUNCTION"));
                             }
                         }
                         else
