@@ -3,7 +3,6 @@ using System.Data;
 using System.Runtime.Serialization;
 using System.Security;
 using System.Data.SqlTypes;
-using GallaTor.Printing;
 using GallaTor.Data.SqlServer;
 
 namespace GallaTor.Objets.Editions.SqlServer
