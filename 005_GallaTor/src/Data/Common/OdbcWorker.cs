@@ -107,7 +107,7 @@ namespace GallaTor.Data.Common
                 // Each remaining option is prefixed with a separator, so the complement is empty
                 // or starts with ";", e.g. {Server=a, Port=1} gives ";Server=a;Port=1"; this form
                 // is what the five-argument BuildConnectionString appends directly.
-                clsComplementBuilder.Append(";" + clsPro.Key + "=" + clsPro.Value);
+                if (!string.IsNullOrEmpty(clsPro.Key)) clsComplementBuilder.Append(";" + clsPro.Key + "=" + clsPro.Value);
             }
             this.ComplementChaineConnexion = clsComplementBuilder.ToString();
         }

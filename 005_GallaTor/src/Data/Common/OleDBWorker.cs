@@ -34,7 +34,7 @@ namespace GallaTor.Data.Common
         {
             //
             // On analyse la chaine de connexion
-            System.Collections.Generic.Dictionary<string, string> parsed = ParseConnectionString(sChaineConnexion);
+            System.Collections.Generic.Dictionary<string, string> parsed = sChaineConnexion.ParseConnectionString();
 
 
             //
@@ -127,7 +127,7 @@ namespace GallaTor.Data.Common
                 // Values are appended exactly as the parser returned them, with no quoting. A
                 // value containing ';' or '=' is only kept intact if the parser's output still
                 // holds it that way.
-                csb.Append(";" + oKeyValue.Key + "=" + oKeyValue.Value);
+                if (!string.IsNullOrEmpty(oKeyValue.Key)) csb.Append(";" + oKeyValue.Key + "=" + oKeyValue.Value);
             }
             // The leading ';' lets this string be appended straight after "Data Source=..." in
             // BuildConnectionString without adding a separator.

@@ -1,5 +1,4 @@
 using System.Web;
-using GallaTor.Data.DataLayer;
 using GallaTor.Extensions;
 using GallaTor.UI.Core;
 using System;

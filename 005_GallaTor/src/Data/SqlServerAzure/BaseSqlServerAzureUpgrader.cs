@@ -1,5 +1,4 @@
 using System.Data;
-using GallaTor.Data.DataLayer;
 using GallaTor.Extensions;
 using GallaTor.UI.Core;
 
@@ -60,7 +59,7 @@ namespace GallaTor.Data.SqlServerAzure
             // The match is ordinal and case-sensitive on "PROCEDURE schema.name". For dbo.GetX, a
             // definition "CREATE PROCEDURE [dbo].[GetX]" does not match and only raises a warning.
             if (strObjectDefinition.Contains("PROCEDURE " + strObjectFullName))
-              tmpSqlCmd = new SqlCheckCommand(strObjectFullName, SqlModuleType.SP, strObjectDefinition.Replace("CREATE PROCEDURE", "ALTER PROCEDURE"));
+              tmpSqlCmd = new SqlCheckCommand(strObjectFullName, SqlModuleType.ProcedureStockee, strObjectDefinition.Replace("CREATE PROCEDURE", "ALTER PROCEDURE"));
             else
             {
               tmpSqlCmd = null;
@@ -74,7 +73,7 @@ namespace GallaTor.Data.SqlServerAzure
               // Schema-bound views and functions are skipped without a warning.
               if (!strObjectDefinition.Contains("WITH SCHEMABINDING"))
               {
-                tmpSqlCmd = new SqlCheckCommand(strObjectFullName, SqlModuleType.VIEW, strObjectDefinition.Replace("CREATE VIEW", "ALTER VIEW"));
+                tmpSqlCmd = new SqlCheckCommand(strObjectFullName, SqlModuleType.Vue, strObjectDefinition.Replace("CREATE VIEW", "ALTER VIEW"));
               }
               else
                 tmpSqlCmd = null;
@@ -91,7 +90,7 @@ namespace GallaTor.Data.SqlServerAzure
             {
               if (!strObjectDefinition.Contains("WITH SCHEMABINDING"))
               {
-                tmpSqlCmd = new SqlCheckCommand(strObjectFullName, SqlModuleType.FUNC, strObjectDefinition.Replace("CREATE FUNCTION", "ALTER FUNCTION"));
+                tmpSqlCmd = new SqlCheckCommand(strObjectFullName, SqlModuleType.Fonction, strObjectDefinition.Replace("CREATE FUNCTION", "ALTER FUNCTION"));
               }
               else
                 tmpSqlCmd = null;

@@ -77,9 +77,6 @@ namespace GallaTor.Data.SqlServerAzure
 
                     case "Database":
                         {
-                            // This value is also used by GetTableNames as the TABLE_SCHEMA filter.
-                            // If the key is absent, it stays null and that query sends an empty
-                            // string.
                             Database = aData[1];
                             break;
                         }
@@ -1070,10 +1067,8 @@ namespace GallaTor.Data.SqlServerAzure
         /// <returns>La liste des tables existantes dans la base.</returns>
         public StringCollection GetTableNames()
         {
-            // The schema filter is the Database value parsed from the connection string, not the
-            // schema passed to the constructor. The null handler selects the handler overload with
-            // the base default timeout.
-            DataTable tTable = GetDataTable(null, CommandType.Text, "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_SCHEMA=@Schema;", new SqlParameter("@Schema", Database ?? string.Empty));
+            // The null handler selects the handler overload with the base default timeout.
+            DataTable tTable = GetDataTable(null, CommandType.Text, "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_SCHEMA=@Schema;", new SqlParameter("@Schema", Schema ?? string.Empty));
 
             var oRetour = new StringCollection();
             // An empty result yields an empty collection, never null.

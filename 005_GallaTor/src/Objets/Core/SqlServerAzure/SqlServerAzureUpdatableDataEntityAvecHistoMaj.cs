@@ -1,7 +1,6 @@
 namespace GallaTor.Objets.Core.SqlServerAzure
 {
     using GallaTor.Data.SqlServerAzure;
-    using GallaTor.Objets.Core.Base;
     using System;
     using System.Data;
     using System.Runtime.Serialization;
