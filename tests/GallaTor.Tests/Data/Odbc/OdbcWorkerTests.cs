@@ -42,5 +42,12 @@ public class OdbcWorkerTests
         w.CommitTransaction(uid);
         Assert.Equal("Martin", w.GetDataTable(CommandType.Text, "SELECT nom FROM client").Rows[0]["nom"]);
         Assert.Equal(1L, Convert.ToInt64(w.ExecuteScalar(CommandType.Text, "SELECT COUNT(*) FROM client")));
+
+        // The DSN form, the data source being declared in the user's ODBC settings.
+        string ini = Path.Combine(Path.GetTempPath(), "gallator-odbc.ini");
+        File.WriteAllText(ini, "[Boutique]\nDriver=MariaDB Unicode\nServer=" + DbServers.MySqlHost + "\nPort=" + DbServers.MySqlPort + "\nDatabase=" + db.Name + "\n");
+        Environment.SetEnvironmentVariable("ODBCINI", ini);
+        var dsn = new ShopOdbcWorker(OdbcWorker.BuildConnectionString("Boutique", DbServers.MySqlUser, DbServers.MySqlPassword));
+        Assert.Equal("Martin", dsn.ExecuteScalar(CommandType.Text, "SELECT nom FROM client WHERE id=?", new OdbcParameter("id", 2)));
     }
 }
