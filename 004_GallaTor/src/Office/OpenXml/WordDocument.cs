@@ -31,8 +31,9 @@ public sealed class WordDocument : IWordDocument
         if (templateFile is null)
             throw new ArgumentNullException(nameof(templateFile));
 
+        byte[] modele = File.ReadAllBytes(templateFile.FullName);
         _stream = new MemoryStream();
-        _stream.Write(File.ReadAllBytes(templateFile.FullName), 0, (int)templateFile.Length);
+        _stream.Write(modele, 0, modele.Length);
         _document = WordprocessingDocument.Open(_stream, true);
         // Un modèle (dotx) devient un document (docx)
         if (_document.DocumentType != WordprocessingDocumentType.Document)
