@@ -28,9 +28,9 @@ public class BaseLinkedObject
     /// </summary>
     public int TypeObjet { get; set; }
 
-    public static object operator !=(BaseLinkedObject obj1, BaseLinkedObject obj2) => !Equals(obj1, obj2);
+    public static bool operator !=(BaseLinkedObject obj1, BaseLinkedObject obj2) => !Equals(obj1, obj2);
 
-    public static object operator ==(BaseLinkedObject obj1, BaseLinkedObject obj2) => Equals(obj1, obj2);
+    public static bool operator ==(BaseLinkedObject obj1, BaseLinkedObject obj2) => Equals(obj1, obj2);
 
     /// <summary>
     ///     Détermine si deux objets sont égaux.

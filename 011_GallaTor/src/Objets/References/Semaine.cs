@@ -131,8 +131,8 @@ namespace GallaTor.Objets.References
         #region ISerializable Members
 
         /// <summary>
-        /// Only the base constructor runs here, so the fields written by InternalSerializeOwnedData
-        /// are not restored along this path.
+        /// Only the base constructor runs here; it restores the fields written by
+        /// InternalSerializeOwnedData through InternalDeserializeOwnedData.
         /// </summary>
         protected Semaine(SerializationInfo info, StreamingContext context)
             : base(info, context)
