@@ -1,6 +1,7 @@
 using System.ComponentModel;
 using System.Data;
 using System.Runtime.Serialization;
+using GallaTor.Data;
 using GallaTor.FastSerializer;
 using GallaTor.Objets.Core;
 using Xunit;
@@ -8,16 +9,17 @@ using Xunit;
 namespace GallaTor.Tests.Objets;
 
 /// <summary>
-/// Entité d'un programme : un client lu depuis une ligne de table.
+/// Entité d'un programme : un client lu depuis une ligne de table (jamais enregistré ici).
 /// </summary>
 [Serializable]
-public sealed class Client : DataEntity
+public sealed class Client : UpdatableDataEntity
 {
     private string _nom;
     private int _age;
 
     public Client() { }
-    public Client(DataRow row, int position) : base(row, position) { }
+    private Client(DataRow row, int position) : base(row, position) { }
+    internal static Client FromRow(DataRow row) => new Client(row, 1);
     private Client(SerializationInfo info, StreamingContext context) : base(info, context) { }
 
     public string Nom
@@ -31,6 +33,8 @@ public sealed class Client : DataEntity
     public override string TypeEntiteMetier => "Client";
     public override string IdentiteEntiteMetier => _nom;
     protected override DataRow ReloadDataRow => null;
+    protected override DBWorker UpdateDataWorker => null;
+    protected override bool InternalSaveEntityToDatabase(string mode) => false;
 
     protected override void FillEntityFromDataRow(DataRow dRow, int rowPosition)
     {
@@ -71,8 +75,9 @@ public class EntityTests
     [Fact]
     public void EntityLoadedFromARowTracksChangesAndRoundTrips()
     {
-        var client = new Client(Client.Table().Rows[0], 0);
+        var client = Client.FromRow(Client.Table().Rows[0]);
         Assert.True(client.EstPersistant);
+        Assert.Equal(DataState.Unchanged, client.DataState);
         Assert.False(client.IsDataLoading);
         Assert.Equal(3L, client.Cle);
         Assert.Equal("Client Martin", client.EntiteMetier);
@@ -82,7 +87,16 @@ public class EntityTests
         client.PropertyChanged += (s, e) => changes.Add("+" + e.PropertyName);
         client.Nom = "Martine";
         client.Selected = false;
-        Assert.Equal(new[] { "-Nom", "+Nom", "-Selected", "+Selected" }, changes);
+        Assert.Equal(new[] { "-Nom", "+Nom", "-Selected", "+Selected" }, changes.Where(c => c.EndsWith("Nom") || c.EndsWith("Selected")));
+        Assert.Equal(DataState.Modified, client.DataState);
+
+        client.Validator = () => client.Nom.Length > 2;
+        Assert.True(client.Validate());
+        client.Validating += (s, e) => e.Validated = client.Age < 40;
+        var echecs = 0;
+        client.ValidationFailed += (s, e) => echecs++;
+        Assert.False(client.Validate());
+        Assert.Equal(1, echecs);
 
         client.Tag = new DateTime(2024, 12, 30);
         foreach (Client copie in new[] { (Client)client.GetCopy(), (Client)CalendrierTests.RoundTrip(client) })
@@ -93,6 +107,7 @@ public class EntityTests
             Assert.Equal(41, copie.Age);
             Assert.Equal(3L, copie.Cle);
             Assert.True(copie.EstPersistant);
+            Assert.Equal(DataState.Modified, copie.DataState);
             Assert.False(copie.Selected);
             Assert.Equal(client.Tag, copie.Tag);
         }
@@ -101,9 +116,9 @@ public class EntityTests
     [Fact]
     public void CollectionFilledFromATableIsSortedSelectedAndNavigated()
     {
-        var rows = Client.Table().Rows.Cast<DataRow>().Select((r, i) => new Client(r, i));
-        var clients = EntityCollection<Client>.NewInstance(rows);
+        var clients = DataEntityCollection<Client>.NewInstance(Client.Table());
         Assert.Equal(3, clients.Count);
+        Assert.Equal(2, clients.FindObjectIndexByDatabasePrimaryKey(2L));
 
         ((IBindingList)clients).ApplySort(TypeDescriptor.GetProperties(typeof(Client))["Age"], ListSortDirection.Ascending);
         Assert.Equal(new[] { "Bernard", "Dubois", "Martin" }, clients.Select(c => c.Nom));
@@ -123,7 +138,7 @@ public class EntityTests
         Assert.Equal("Dubois", copie.Nom);
 
         clients.Remove(dubois);
-        var relue = (EntityCollection<Client>)CalendrierTests.RoundTrip(clients);
+        var relue = (DataEntityCollection<Client>)CalendrierTests.RoundTrip(clients);
         Assert.Equal(new[] { "Martin", "Bernard" }, relue.Select(c => c.Nom));
         Assert.Equal("Dubois", relue.RemovedItems.Single().Nom);
     }
