@@ -169,8 +169,6 @@ namespace GallaTor.UI.Core
 
         protected void ParentStatusSetInfo(Int32 iconIndex, String sMessage)
         {
-            // A hidden resource text reads empty here (see DEVELOPERS.md): there is nothing to show.
-            if (sMessage?.Length == 0) return;
             OnParentRequireStatusSetInfo(new StatusSetInfoEventArgs(iconIndex, sMessage));
         }
 
