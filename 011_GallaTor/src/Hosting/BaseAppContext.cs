@@ -3,6 +3,7 @@ using GallaTor.Common;
 using GallaTor.Domain.Authorization;
 using GallaTor.Domain.Authorization.Entities;
 using GallaTor.Domain.Authorization.StrongIds;
+using ApplicationId = GallaTor.Domain.Authorization.StrongIds.ApplicationId;
 
 namespace GallaTor.Hosting;
 

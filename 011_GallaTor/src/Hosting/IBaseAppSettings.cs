@@ -4,6 +4,7 @@ using GallaTor.Config;
 using GallaTor.Domain.Authorization;
 using GallaTor.Domain.Authorization.Entities;
 using GallaTor.Domain.Authorization.StrongIds;
+using ApplicationId = GallaTor.Domain.Authorization.StrongIds.ApplicationId;
 using GallaTor.Logging;
 using GallaTor.Objets.Security;
 using GallaTor.UI.Core;

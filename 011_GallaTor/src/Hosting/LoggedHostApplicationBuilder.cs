@@ -1,4 +1,4 @@
-#if NET10_0
+#if NET10_0 || NET48
 using Microsoft.Extensions.Hosting;
 using Microsoft.Extensions.Logging;
 
@@ -11,6 +11,15 @@ namespace GallaTor.Hosting;
 /// </summary>
 public sealed class LoggedHostApplicationBuilder : ILoggedApplicationBuilder<HostApplicationBuilder, ILoggerFactory>
 {
+    /// <summary>
+    /// Associe le builder d'application à la fabrique de journalisation utilisée pendant sa configuration.
+    /// </summary>
+    public LoggedHostApplicationBuilder(HostApplicationBuilder applicationBuilder, ILoggerFactory loggerFactory)
+    {
+        ApplicationBuilder = applicationBuilder;
+        LoggerFactory = loggerFactory;
+    }
+
     /// <summary>
     /// Gets the <see cref="HostApplicationBuilder"/> instance.
     /// </summary>
