@@ -147,8 +147,8 @@ public static class SetupDerivedClasses
     private static bool RegisterItem(IServiceCollection services, Type item,
         DIRegisterMode mode, bool onlySealedClasses)
     {
-        // The non-short-circuit & evaluates both operands, which gives the same result as && here.
-        if (onlySealedClasses & !item.IsSealed)
+        // Abstract classes cannot be instantiated by the container, so they are never registered.
+        if (item.IsAbstract || (onlySealedClasses & !item.IsSealed))
         {
             return false;
         }

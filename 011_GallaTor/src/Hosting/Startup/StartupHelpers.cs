@@ -157,14 +157,14 @@ namespace GallaTor.Hosting.Startup
 				// Sur le poste de développeur, on utilise les secrets .NET
 				if (environment.IsDevelopment())
 				{
-					_ = configurationBuilder.AddUserSecrets(Assembly.GetExecutingAssembly());
+					_ = configurationBuilder.AddUserSecrets(Assembly.GetEntryAssembly(), true);
 				}
 				else
 				{
 					// Attend le déchiffrage de secrets.json
 					var fileSystem = new FileSystem();
-					// This loop has no attempt limit, so startup blocks forever if secrets.json
-					// never appears. Each attempt waits 1 second before checking.
+					// After 60 attempts of 1 second the wait stops, and the missing file fails at Build
+					// instead of blocking startup forever.
 					var i = 0;
 					var secretFile = fileSystem.FileInfo.New(fileSystem.Path.Combine(environment.ContentRootPath, "secrets.json"));
 					do
@@ -179,7 +179,7 @@ namespace GallaTor.Hosting.Startup
 						// Refresh is required because FileInfo caches Exists. Without it, the loop
 						// would never see the file appear.
 						secretFile.Refresh();
-					} while (!secretFile.Exists);
+					} while (!secretFile.Exists && i < 60);
 
 					_ = FastLogger.LogInformation(logger, "  Configuration : Found secrets.json");
 					// The second pause gives the file time to finish being written before it is

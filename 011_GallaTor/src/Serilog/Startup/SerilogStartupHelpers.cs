@@ -78,9 +78,11 @@ public static class SerilogStartupHelpers
         SerilogFactory serilogLoggerFactory = SerilogFactory.Create(sink, minimumLevel);
 
         // On enregistre la config par défaut.
-        serilogLoggerFactory.RegisterDefaultConfiguration(logConfig);
+        // A LoggerConfiguration builds one logger only: the factory and the DI Serilog logger share it.
+        global::Serilog.Core.Logger serilogLogger = logConfig.CreateLogger();
+        serilogLoggerFactory.RegisterDefaultConfiguration(new LoggerConfiguration().MinimumLevel.Verbose().WriteTo.Logger(serilogLogger));
 
-        _ = services.AddSerilog(lc => lc = logConfig);
+        _ = services.AddSerilog(serilogLogger, true);
 
         // On enregistre une instance de type ILoggerFactory dans le conteneur d'injection de dépendances (on ne fait rien d'autre ici).
         // Une instance de type ILoggerFactory peut ensuite être injectée. Par la suite, on peut utiliser la
