@@ -137,7 +137,7 @@ namespace GallaTor.Update
                 {
                     cmdLineBuilder.AppendFormat(CultureInfo.InvariantCulture, " /A:{0}", Path.GetFileName(Assembly.GetEntryAssembly().Location).Replace(' ', '¤'));
                 }
-                cmdLineBuilder.AppendFormat(CultureInfo.InvariantCulture, " /D:{0}", (SourceDirectory.FullName + "\\").Replace(' ', '¤'));
+                cmdLineBuilder.AppendFormat(CultureInfo.InvariantCulture, " /D:{0}", (SourceDirectory.FullName + Path.DirectorySeparatorChar).Replace(' ', '¤'));
 
                 if (result.FichiersACharger.Count > 0)
                 {

@@ -63,7 +63,8 @@ public sealed class UpdateFileInstruction : IUpdateFileInstruction
   public static UpdateFileInstruction CreateOrUpdate(IApplicationFile file)
     {
     if (file == null) throw new ArgumentNullException(nameof(file));
-    if (file.FileId <= 0) throw new InvalidOperationException($"Le fichier '{file.NomFichier}{file.Extension}' qui devrait être récupéré par la mise à jour ne comporte pas d'identifiant valide.");
+    // -1 is the id of a file listed from disk (ApplicationFile), which is fetched by its path.
+    if (file.FileId <= 0 && file.FileId != -1) throw new InvalidOperationException($"Le fichier '{file.NomFichier}{file.Extension}' qui devrait être récupéré par la mise à jour ne comporte pas d'identifiant valide.");
 
     return new(UpdateAction.Dowload, file.FileId, file);
     }
