@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using GallaTor.Domain.Authorization;
 using GallaTor.Domain.Authorization.Entities;
+using GallaTor.Domain.Primitives;
 using GallaTor.Domain.Authorization.StrongIds;
 using ApplicationId = GallaTor.Domain.Authorization.StrongIds.ApplicationId;
 using GallaTor.Hosting;
@@ -133,5 +134,19 @@ public class StartupTests
             Environment.SetEnvironmentVariable("PasswordPolicy__MinimumLength", null);
             Directory.Delete(root, true);
         }
+    }
+
+    [Fact]
+    public void InitErrorCarriesTheRuntimeErrorAndErreurSurvivesJson()
+    {
+        var erreur = Erreur.CreateAppError("Config.Absente", "Section absente", System.Net.HttpStatusCode.NotFound);
+
+        var ex = Assert.Throws<ApplicationInitException>(() => ApplicationInitException.Throw(RuntimeError.FromError(erreur), "Configuration"));
+        var copie = System.Text.Json.JsonSerializer.Deserialize<Erreur>(System.Text.Json.JsonSerializer.Serialize(erreur));
+
+        Assert.Contains("'Configuration'", ex.Message);
+        Assert.Contains("Config.Absente [404] : Section absente", ex.Message);
+        Assert.Equal(erreur, copie);
+        Assert.Equal(erreur.ToString(), copie.ToString());
     }
 }
