@@ -38,7 +38,7 @@ namespace GallaTor.UI.Core
 
             // The requested button set is honoured for every message type, but only the Question
             // type reads the button the user pressed.
-            MessageBoxButtons buttons = e.QuestionType;
+            MessageBoxButtons buttons = (MessageBoxButtons)e.QuestionType;
 
             switch (e.TypeMessage)
             {
@@ -48,7 +48,7 @@ namespace GallaTor.UI.Core
                         break;
                     }
 
-                case UserMessageType.Attention:
+                case UserMessageType.Warning:
                     {
                         MessageBox.Show(e.Message, e.Titre, buttons, MessageBoxIcon.Exclamation);
                         break;
@@ -90,26 +90,26 @@ namespace GallaTor.UI.Core
                                 e.Reponse = UserMessageResponse.Yes;
                                 break;
 
-                            // None or an unmapped result is reported as Inconnu, so the caller
+                            // None or an unmapped result is reported as None, so the caller
                             // always gets a response value.
                             case DialogResult.None:
                             default:
-                                e.Reponse = UserMessageResponse.Inconnu;
+                                e.Reponse = UserMessageResponse.None;
                                 break;
                         }
 
                         break;
                     }
 
-                // Erreur and Critique share the same stop icon; they differ only in the type
+                // Exception and Critical share the same stop icon; they differ only in the type
                 // passed on to the base handling.
-                case UserMessageType.Erreur:
+                case UserMessageType.Exception:
                     {
                         MessageBox.Show(e.Message, e.Titre, buttons, MessageBoxIcon.Hand);
                         break;
                     }
 
-                case UserMessageType.Critique:
+                case UserMessageType.Critical:
                     {
                         MessageBox.Show(e.Message, e.Titre, buttons, MessageBoxIcon.Hand);
                         break;
