@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using ComponentFactory.Krypton.Toolkit;
 
 using GallaTor.Extensions;
-using GallaTor.Printing;
 using GallaTor.UI.Core;
 
 namespace GallaTor.Winforms.Krypton.Controls
@@ -35,7 +34,7 @@ namespace GallaTor.Winforms.Krypton.Controls
         {
             _dialSaveFile = new SaveFileDialog();
 
-            DefaultCellStyle = GetDefaultCellStyle(FieldColorStyle.ReadOnly);
+            DefaultCellStyle = GetDefaultCellStyle(FieldColorStyle.Defaut);
             AlternatingRowsDefaultCellStyle = GetAlternatingCellStyle();
             AutoGenerateColumns = false;
             AllowUserToResizeRows = false;
@@ -134,10 +133,10 @@ namespace GallaTor.Winforms.Krypton.Controls
 
                 switch (inf.FieldVisualType)
                 {
-                    case FieldVisualType.Check:
+                    case FieldVisualType.CheckBox:
                         col = new DataGridViewCheckBoxColumn();
                         break;
-                    case FieldVisualType.Combo:
+                    case FieldVisualType.ComboBox:
                         col = new DataGridViewComboBoxColumn();
                         var combo = (DataGridViewComboBoxColumn)col;
                         combo.DataSource = inf.ComboDataSource;
@@ -146,19 +145,19 @@ namespace GallaTor.Winforms.Krypton.Controls
                         combo.DisplayMember = "Description";
                         combo.ValueMember = "Id";
                         break;
-                    case FieldVisualType.Date:                        
+                    case FieldVisualType.DateTextBox:                        
                         col = new KryptonDataGridViewDateTimePickerColumn();
                         break;
-                    case FieldVisualType.Icone:
+                    case FieldVisualType.Image:
                         col = new DataGridViewImageColumn(false);
                         break;
                     case FieldVisualType.Icon:
                         col = new DataGridViewIconColumn();
                         break;                    
-                    case FieldVisualType.Decimal:
+                    case FieldVisualType.DecimalTextBox:
                         col = new DataGridViewDecimalTextBoxColumn();
                         break;                    
-                    case FieldVisualType.Text:
+                    case FieldVisualType.TextBox:
                         col = new DataGridViewTextBoxColumn();
                         break;
                     default:
@@ -186,10 +185,10 @@ namespace GallaTor.Winforms.Krypton.Controls
 
                 switch (inf.SortMode)
                 {
-                    case FieldSortMode.NonTrie:
+                    case FieldSortMode.NotSortable:
                         col.SortMode = DataGridViewColumnSortMode.NotSortable;
                         break;
-                    case FieldSortMode.Trie:
+                    case FieldSortMode.Automatic:
                         col.SortMode = DataGridViewColumnSortMode.Automatic;
                         break;                    
                     case FieldSortMode.Programmatic:
@@ -683,25 +682,25 @@ namespace GallaTor.Winforms.Krypton.Controls
 
             switch (eColorStyle)
             {
-                case FieldColorStyle.EnAjout:
+                case FieldColorStyle.Vert:
                     defaut.BackColor = Color.FromArgb(181, 230, 29);
                     break;
-                case FieldColorStyle.EnEdition:
+                case FieldColorStyle.Jaune:
                     defaut.BackColor = Color.FromArgb(236, 236, 0);
                     break;
-                case FieldColorStyle.EnControle:
+                case FieldColorStyle.Violet:
                     defaut.BackColor = Color.FromArgb(235, 215, 255);
                     break;
-                case FieldColorStyle.Total:
+                case FieldColorStyle.Rose:
                     defaut.BackColor = Color.FromArgb(255, 217, 255);
                     break;
-                case FieldColorStyle.ChampCalcule:
+                case FieldColorStyle.Gris:
                     defaut.BackColor = Color.FromArgb(224, 224, 224);
                     break;
-                case FieldColorStyle.Avertissement:
+                case FieldColorStyle.Brun:
                     defaut.BackColor = Color.FromArgb(255, 219, 108);
                     break;
-                case FieldColorStyle.ReadOnly:
+                case FieldColorStyle.Defaut:
                     defaut.BackColor = Color.FromArgb(181, 215, 254);
                     break;                
                 default:

@@ -209,7 +209,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             // treated as a usage error.
             if (DataGridView == null || DataGridView.EditingControl == null)
             {
-                throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxCell_DetachEditingControl_CellIsDetachedOrItsGridHasNoEditingControl);
+                throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxCell_DetachEditingControl_CellIsDetachedOrItsGridHasNoEditingControl);
             }
             var ctrl = DataGridView.EditingControl as DecimalTextBox;
             if (ctrl != null)

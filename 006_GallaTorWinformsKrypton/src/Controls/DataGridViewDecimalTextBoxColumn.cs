@@ -31,7 +31,7 @@ namespace GallaTor.Winforms.Krypton.Controls
                 // column whose template was never set.
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 return DecimalTextBoxCellTemplate.MinimumValue;
             }
@@ -39,7 +39,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 // The template is updated first, so rows added later copy the new limit.
                 DecimalTextBoxCellTemplate.MinimumValue = value;
@@ -84,7 +84,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 return DecimalTextBoxCellTemplate.MaximumValue;
             }
@@ -92,7 +92,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 // Same pattern as MinimumValue: template first, then every existing row's cell,
                 // then one repaint.
@@ -127,7 +127,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 return DecimalTextBoxCellTemplate.MaximumDecimales;
             }
@@ -135,7 +135,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 // Same pattern as MinimumValue: template first, then every existing row's cell,
                 // then one repaint. -1 means no limit on decimals.
@@ -170,7 +170,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 return DecimalTextBoxCellTemplate.ShowZero;
             }
@@ -178,7 +178,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 DecimalTextBoxCellTemplate.ShowZero = value;
 
@@ -213,7 +213,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 return DecimalTextBoxCellTemplate.MaxLength;
             }
@@ -221,7 +221,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             {
                 if (DecimalTextBoxCellTemplate == null)
                 {
-                    throw new InvalidOperationException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
+                    throw new InvalidOperationException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_InvalidOperationException);
                 }
                 // Same pattern as MinimumValue. -1 means no length limit.
                 DecimalTextBoxCellTemplate.MaxLength = value;
@@ -273,7 +273,7 @@ namespace GallaTor.Winforms.Krypton.Controls
                 // value was already rejected above.
                 if (value != null && !typeof(DataGridViewDecimalTextBoxCell).IsAssignableFrom(value.GetType()))
                 {
-                    throw new InvalidCastException(Resources.WelveLor_Controls.DataGridViewDecimalTextBoxColumn_CellTemplate_InvalidCastException);
+                    throw new InvalidCastException(WelveLor_Controls.DataGridViewDecimalTextBoxColumn_CellTemplate_InvalidCastException);
                 }
                 // Only reached after both checks pass, so DecimalTextBoxCellTemplate's cast cannot
                 // fail on a template set through this property.

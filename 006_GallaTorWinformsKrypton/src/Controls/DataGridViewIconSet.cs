@@ -11,7 +11,7 @@ namespace GallaTor.Winforms.Krypton.Controls
         /// Each BasicIcons entry is paired with its small resource image. The integer value of a
         /// cell selects among them through GrabImage.
         /// </summary>
-        public DataGridViewIconSet() : base(BitmapSetSize.Small)
+        public DataGridViewIconSet() : base(BitmapSetSize.Icon16)
         {
             AddIcon(BasicIcons.NoIcon, WelveLor_Controls.NoIcon);
             AddIcon(BasicIcons.Ok, WelveLor_Controls.OK);

@@ -90,5 +90,13 @@ public static class ObjectExtentions {
         return test == null ? null : test.Value;
     }
 
+    /// <summary>
+    /// Lève une <see cref="ArgumentNullException"/> si <paramref name="obj"/> est null.
+    /// </summary>
+    public static void ThrowIfNull<T>(this T obj, string paramName) where T : class {
+        if (obj == null)
+            throw new ArgumentNullException(paramName);
+    }
+
     #endregion
 }
