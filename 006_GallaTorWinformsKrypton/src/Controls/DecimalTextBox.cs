@@ -415,14 +415,14 @@ namespace GallaTor.Winforms.Krypton.Controls
                 return;
             }
 
-            // Subscribers get Validating before the text is parsed. The parse then turns '.' into
-            // ',' and reads the text with CurrentCulture.
+            // Subscribers get Validating before the text is parsed. The parse then turns ',' into
+            // '.' and reads the text invariantly, so ',' and '.' are the decimal separator in any culture.
             base.OnValidating(e);
 
             // Check si c'est un nombre
-            bool isValid = decimal.TryParse(innerTextBox.Text.Replace('.', ','),
+            bool isValid = decimal.TryParse(innerTextBox.Text.Replace(',', '.'),
                                             NumberStyles.Number,
-                                            CultureInfo.CurrentCulture,
+                                            CultureInfo.InvariantCulture,
                                             out decimal newValue
             );
 

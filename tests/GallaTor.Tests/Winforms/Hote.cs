@@ -1,0 +1,35 @@
+using System.Windows.Forms;
+
+namespace GallaTor.Tests.Winforms;
+
+/// <summary>Fenêtre de test qui héberge un contrôle comme la fenêtre d'un programme.</summary>
+internal static class Hote
+{
+    public static Form Afficher(params Control[] controles)
+    {
+        var form = new Form { Width = 400, Height = 300 };
+        foreach (var c in controles)
+            form.Controls.Add(c);
+        form.Show();
+        Application.DoEvents();
+        return form;
+    }
+
+    /// <summary>Clique, dès qu'elle s'ouvre, le bouton de la boîte modale qui rend <paramref name="reponse"/> (par son texte dans la boîte de message de Mono).</summary>
+    public static void Repondre(DialogResult reponse)
+    {
+        var timer = new System.Windows.Forms.Timer { Interval = 200 };
+        timer.Tick += (s, e) =>
+        {
+            foreach (Form f in Application.OpenForms)
+                foreach (Control c in f.Controls)
+                    if (c is Button b && (b.DialogResult == reponse || b.Text.Replace("&", "") == reponse.ToString()))
+                    {
+                        timer.Dispose();
+                        b.PerformClick();
+                        return;
+                    }
+        };
+        timer.Start();
+    }
+}
