@@ -3,7 +3,8 @@
 using System;
 using System.Windows.Forms;
 
-using GallaTor.Common;
+using BaseLogWriter = GallaTor.Common.BaseLogWriter;
+using MessageLogger = GallaTor.Common.MessageLogger;
 using GallaTor.Extensions;
 
 #endregion
