@@ -66,7 +66,7 @@ namespace GallaTor.Winforms.Krypton.Forms
         /// <returns>True si l'utilisateur a le droit</returns>
         public bool IsGranted(string idTypeDroit, TypeAutorisation typeAutorisation)
         {
-            // With no BaseUser as the thread principal, every right is refused; rights are never
+            // With no BaseUser as the thread principal's identity, every right is refused; rights are never
             // granted by default.
             if (CurrentUser == null)
                 return false;
@@ -82,9 +82,9 @@ namespace GallaTor.Winforms.Krypton.Forms
         [Bindable(false)]
         public BaseUser CurrentUser
         {
-            // The current user is read from the thread's principal, so a principal of any other
-            // type, or none, gives null here.
-            get { return Thread.CurrentPrincipal as BaseUser; }
+            // The current user is the identity of the thread's principal; an identity of any other
+            // type gives null here.
+            get { return Thread.CurrentPrincipal.Identity as BaseUser; }
         }
 
         #endregion
@@ -98,7 +98,7 @@ namespace GallaTor.Winforms.Krypton.Forms
             base.OnLoad(e);
             // StatusFormName is filled in OnLoad rather than in the constructor because Name is
             // only known once the designer code of the derived form has run.
-            StatusFormName.Text = WelveLor_Forms.BaseForm_Status_FormName.ToFormatInvariant(Name);
+            StatusFormName.Text = Name;
             // Starts every form with the cursor back to default, an empty status text, a hidden
             // progress bar and a fresh element count.
             ResetAllStatusInfo();

@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using ComponentFactory.Krypton.Toolkit;
 using GallaTor.UI.Core;
 using GallaTor.UI.Specialized;
-using GallaTor.Winforms.Krypton.Banner;
 using GallaTor.Objets.Editions;
 using GallaTor.Winforms.Krypton.Controls;
 
@@ -360,9 +359,9 @@ namespace GallaTor.Winforms.Krypton.Forms
         private void MajAffiche()
         {
             //cacher les buttons ( or gray them out ) depending on the case
-            this.btnPrint.Visible = _printMode != ModeTraitementEtat.ModeMultipleEtats;// print
-            this.btnPrintAll.Visible = _printMode == ModeTraitementEtat.ModeMultipleEtats;// print everything
-            this.btnApercu.Visible = _printMode != ModeTraitementEtat.ModeMultipleEtats;// preview
+            this.btnPrint.Visible = _printMode != ModeTraitementEtat.Multiples;// print
+            this.btnPrintAll.Visible = _printMode == ModeTraitementEtat.Multiples;// print everything
+            this.btnApercu.Visible = _printMode != ModeTraitementEtat.Multiples;// preview
             this.lblTypeImpression.Text = _libelleEdition;
             this.btnPrint.Enabled = true;
             this.btnPrintAll.Enabled = true;

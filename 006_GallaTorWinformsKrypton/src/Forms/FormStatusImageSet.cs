@@ -5,7 +5,7 @@ namespace GallaTor.Winforms.Krypton.Forms {
     /// Registers every shared status picture under its FormIcons key, at the big size.
     /// </summary>
     public class FormStatusImageSet : BaseBitmapSet {
-        public FormStatusImageSet() : base(BitmapSetSize.Big) {
+        public FormStatusImageSet() : base(BitmapSetSize.Icon32) {
             AddIcon(FormIcons.DangerJaune, WelveLor_Forms.DangerJaune);
             AddIcon(FormIcons.DangerRouge, WelveLor_Forms.DangerRouge);
             AddIcon(FormIcons.Sablier, WelveLor_Forms.Sablier);

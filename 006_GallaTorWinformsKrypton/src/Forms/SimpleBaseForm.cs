@@ -217,7 +217,7 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(eInitPos, owner);
-            base.Show();
+            base.Show(this.MdiParent == null ? owner : null);
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
@@ -233,11 +233,11 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(InitialFormPosition.None, null);
-            var dialogResult = base.ShowDialog();
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
             }
+            var dialogResult = base.ShowDialog();
             return dialogResult;
         }
 
@@ -255,11 +255,11 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(InitialFormPosition.None, owner);
-            var dialogResult = base.ShowDialog(owner);
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
             }
+            var dialogResult = base.ShowDialog(owner);
             return dialogResult;
         }
 
@@ -271,11 +271,11 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(eInitPos, null);
-            var dialogResult = base.ShowDialog(this.Owner);
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
             }
+            var dialogResult = base.ShowDialog(this.Owner);
             return dialogResult;
         }
 
@@ -292,11 +292,11 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(eInitPos, owner);
-            var dialogResult = base.ShowDialog(owner);
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
             }
+            var dialogResult = base.ShowDialog(owner);
             return dialogResult;
         }
         #endregion
@@ -411,6 +411,8 @@ namespace GallaTor.Winforms.Krypton.Forms
                     {
                         top = 1;
                     }
+                    // The computed place wins over the designer's StartPosition.
+                    this.StartPosition = FormStartPosition.Manual;
                     return new Point(left, top);
                 }
                 return Point.Empty;

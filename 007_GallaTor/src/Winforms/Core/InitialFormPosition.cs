@@ -12,6 +12,13 @@ namespace GallaTor.Winforms.Core
 
         CentrerMdiParent,
 
-        CentrerEcran
+        CentrerEcran,
+
+        // Noms anglais utilisés par les fenêtres de 006.
+        None = Defaut,
+        ParentCenter = CentrerOwner,
+        CenterParent = CentrerOwner,
+        CenterMdi = CentrerMdiParent,
+        Center = CentrerEcran
     }
 }
