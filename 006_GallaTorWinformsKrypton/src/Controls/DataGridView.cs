@@ -241,7 +241,7 @@ namespace GallaTor.Winforms.Krypton.Controls
         private void ExportFichierCsv()
         {
             // choix du fichier
-            var nomFichier = ChooseFileToSave(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "export.csv", WelveLor_Controls.DataGridView_ExportFichierCsv_Titel, "csv", WelveLor_Controls.DataGridView_ExportFichierCsv_InfoMessage);
+            var nomFichier = ChooseFileToSave(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "export.csv", "csv|*.csv", "csv", WelveLor_Controls.DataGridView_ExportFichierCsv_Titel);
             // An empty name means the dialog was cancelled, and nothing is written.
             if (string.IsNullOrEmpty(nomFichier))
                 return;

@@ -298,7 +298,7 @@ namespace GallaTor.Winforms.Krypton.Controls
         [Bindable(true)]
         public string SelectedText
         {
-            get { return cmbGeneric.SelectedText; }
+            get { return cmbGeneric.GetItemText(cmbGeneric.SelectedItem); }
         }
 
         /// <summary>

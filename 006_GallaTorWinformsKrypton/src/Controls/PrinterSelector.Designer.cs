@@ -287,7 +287,7 @@ namespace GallaTor.Winforms.Krypton.Controls
 			if(cmbGeneric.Count > 0)
 			{
 				var printer = new System.Drawing.Printing.PrinterSettings();
-				cmbGeneric.Text = printer.PrinterName;
+				cmbGeneric.SelectedValue = printer.PrinterName;
 			}
 		}
 

@@ -32,4 +32,36 @@ internal static class Hote
         };
         timer.Start();
     }
+
+    /// <summary>Dès qu'il s'ouvre, remplit le dialogue de fichier ou de dossier avec <paramref name="chemin"/> et le valide.</summary>
+    public static void Choisir(string chemin)
+    {
+        var timer = new System.Windows.Forms.Timer { Interval = 200 };
+        timer.Tick += (s, e) =>
+        {
+            foreach (Form f in Application.OpenForms)
+                if (f.AcceptButton is Button ok)
+                {
+                    timer.Dispose();
+                    foreach (Control c in f.Controls)
+                        if (c is ComboBox cb && cb.DropDownStyle != ComboBoxStyle.DropDownList)
+                            cb.Text = chemin;
+                    ok.PerformClick();
+                    return;
+                }
+        };
+        timer.Start();
+    }
+
+    /// <summary>Premier contrôle de type <typeparamref name="T"/> sous <paramref name="racine"/>.</summary>
+    public static T Trouver<T>(Control racine) where T : Control
+    {
+        foreach (Control c in racine.Controls)
+        {
+            if (c is T t) return t;
+            var sous = Trouver<T>(c);
+            if (sous != null) return sous;
+        }
+        return null;
+    }
 }
