@@ -398,13 +398,13 @@ namespace GallaTor.Winforms.Krypton.Controls
                 throw new ArgumentNullException("e");
             }
             // The culture's minus sign is mapped to a virtual key only when it is a single
-            // character; VkKeyScan returns a code that compares directly to the KeyCode values.
+            // character: '-' is the OemMinus key, compared directly to the KeyCode values.
             var ci = CultureInfo.CurrentCulture;
             var nfi = ci.NumberFormat;
             var negativeChar = 0;
             if (!string.IsNullOrEmpty(nfi.NegativeSign) && nfi.NegativeSign.Length == 1)
             {
-                negativeChar = (int)SafeNativeMethods.VkKeyScan(nfi.NegativeSign[0]);
+                negativeChar = nfi.NegativeSign[0] == '-' ? (int)Keys.OemMinus : 0;
             }
 
             var validKey = false;

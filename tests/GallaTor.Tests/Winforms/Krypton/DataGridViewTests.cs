@@ -59,6 +59,18 @@ public class DataGridViewTests
     }
 
     [Fact]
+    public void LesChiffresEtLeMoinsOuvrentLaSaisieDUneCelluleDecimale()
+    {
+        var grille = Grille(out var form);
+        var cellule = grille.Rows[1].Cells["col_Montant"];
+
+        Assert.True(cellule.KeyEntersEditMode(new KeyEventArgs(Keys.D7)));
+        Assert.True(cellule.KeyEntersEditMode(new KeyEventArgs(Keys.OemMinus)));
+        Assert.False(cellule.KeyEntersEditMode(new KeyEventArgs(Keys.A)));
+        form.Close();
+    }
+
+    [Fact]
     public void LExportEcritLesLignesVisiblesDansUnFichierCsv()
     {
         var grille = Grille(out var form);
