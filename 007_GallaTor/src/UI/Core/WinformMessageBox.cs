@@ -4,7 +4,6 @@ using System;
 using System.Windows.Forms;
 
 using GallaTor.Common;
-using GallaTor.Extensions;
 
 #endregion
 

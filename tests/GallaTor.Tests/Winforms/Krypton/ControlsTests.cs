@@ -86,6 +86,26 @@ public class ControlsTests
     }
 
     [Fact]
+    public void LeChoixDAnneeProposeLaPeriodeEtSignaleLAnneeChoisie()
+    {
+        var champ = new AnneeSelector();
+        var vues = new List<int?>();
+        champ.AnneeChanged += (s, e) => vues.Add(champ.Annee?.AnneeNumber);
+        var form = Hote.Afficher(champ);
+
+        champ.FillAnnees(2020, 2024);
+        var premiere = champ.Annee.AnneeNumber;
+        champ.Annee = new GallaTor.Objets.References.Annee(2021);
+        form.Close();
+
+        Assert.Equal(2024, premiere);
+        Assert.Equal(2021, champ.Annee.AnneeNumber);
+        Assert.Equal(2021, vues[vues.Count - 1]);
+        Assert.DoesNotContain(null, vues);
+        Assert.Throws<ArgumentOutOfRangeException>(() => champ.FillAnnees(2024, 2020));
+    }
+
+    [Fact]
     public void LeChoixDImprimanteListeLesFilesCupsEtPrendCelleParDefaut()
     {
         var champ = new PrinterSelector();
