@@ -97,6 +97,7 @@ public sealed class FenetreVentes : BaseForm
     private string ImprimerPdf()
     {
         var fichier = Path.Combine(Path.GetTempPath(), "ventes-" + _annee.Annee.AnneeNumber + "-" + _region.SelectedValue + ".pdf");
+        File.Delete(fichier);
         using (var rapport = new RapportVentes("Ventes " + _annee.Annee.AnneeNumber + " - " + _region.SelectedValue, (DataTable)_grille.DataSource))
             rapport.ImprimerPdf(fichier);
         StatusSetInfo(FormIcons.Imprime, "Rapport écrit : {0}", fichier);
