@@ -1,29 +1,28 @@
 using System.Diagnostics;
+using System.Drawing.Printing;
 using PdfSharp.Fonts;
 using Xunit;
+using Xunit.Abstractions;
+using Xunit.Sdk;
+
+[assembly: TestFramework("GallaTor.Tests.Editions.HoteImpression", "GallaTor.Tests")]
 
 namespace GallaTor.Tests.Editions;
 
 /// <summary>
-/// What a program that prints sets up on this host: PDFsharp's font source (the Liberation fonts of the
-/// Debian package fonts-liberation) and the CUPS queue (a cups-pdf printer, the default one, writing to
-/// ~/PDF). Reads PDF files back with poppler-utils.
+/// What a program that prints sets up on this host when it starts: PDFsharp's font source (the Liberation
+/// fonts of the Debian package fonts-liberation), and the printer list, read once before any thread makes a
+/// PrintDocument (Mono fills that list unguarded). The printer is the CUPS queue, a cups-pdf printer that
+/// is the default one and writes to ~/PDF. PDF files are read back with poppler-utils.
 /// </summary>
 public static class EditionsHost
 {
     private const string FontDir = "/usr/share/fonts/truetype/liberation/";
-    private static readonly object Lock = new object();
 
-    /// <summary>Sets the PDFsharp font resolver once for the process.</summary>
-    public static void Setup()
+    internal static void Setup()
     {
-        lock (Lock)
-        {
-            if (GlobalFontSettings.FontResolver == null)
-            {
-                GlobalFontSettings.FontResolver = new LiberationFonts();
-            }
-        }
+        GlobalFontSettings.FontResolver = new LiberationFonts();
+        _ = new PrinterSettings().PrinterName;
     }
 
     private sealed class LiberationFonts : IFontResolver
@@ -83,6 +82,12 @@ public static class EditionsHost
         } while (seen.Values.Count(f => f != null) < count && watch.Elapsed < TimeSpan.FromSeconds(60));
         return seen.Values.Where(f => f != null).ToList();
     }
+}
+
+/// <summary>The test run is the program here: it sets the host up once, before any test runs.</summary>
+public sealed class HoteImpression : XunitTestFramework
+{
+    public HoteImpression(IMessageSink messageSink) : base(messageSink) => EditionsHost.Setup();
 }
 
 /// <summary>Tests that print share the one CUPS queue: they run one after the other.</summary>

@@ -43,8 +43,6 @@ public sealed class LettresClients : BaseEtatMulti
 [Collection("Impression")]
 public class EtatMultiTests
 {
-    public EtatMultiTests() => EditionsHost.Setup();
-
     [Fact]
     public void ImprimerMultiplesPrintsOneJobPerCustomer()
     {

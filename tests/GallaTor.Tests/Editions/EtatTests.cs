@@ -48,8 +48,6 @@ public sealed class RapportVentes : BaseEtat
 [Collection("Impression")]
 public class EtatTests
 {
-    public EtatTests() => EditionsHost.Setup();
-
     [Theory]
     [InlineData(false)]
     [InlineData(true)]

@@ -6,8 +6,6 @@ namespace GallaTor.Tests.Editions;
 [Collection("Impression")]
 public class PublipostageTests
 {
-    public PublipostageTests() => EditionsHost.Setup();
-
     private static PublipostageCourrier Courrier(string[] objets, params string[] clients)
     {
         var publipostage = new PublipostageCourrier(objets);

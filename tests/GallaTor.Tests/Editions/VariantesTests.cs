@@ -7,8 +7,6 @@ namespace GallaTor.Tests.Editions;
 [Collection("Impression")]
 public class VariantesTests
 {
-    public VariantesTests() => EditionsHost.Setup();
-
     [Fact]
     public void AMonoGroupMailMergeUsesItsOneGroup()
     {
