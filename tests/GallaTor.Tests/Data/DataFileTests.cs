@@ -9,6 +9,7 @@ using Xunit;
 
 namespace GallaTor.Tests.Data;
 
+[Collection("MessageLogger")]
 public sealed class DataFileTests : IDisposable
 {
     private readonly string _dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "gt-data-" + Guid.NewGuid().ToString("N"))).FullName;

@@ -22,6 +22,8 @@ public sealed class RunLogFile(IServiceProvider provider) : BaseLogFile(provider
     public void Terminate(int lines) => InternalTerminate(lines);
 }
 
+// The program log (MessageLogger) is one file per process: the classes that write it run one at a time.
+[Collection("MessageLogger")]
 public class LoggingTests
 {
     [Fact]

@@ -19,6 +19,7 @@ public sealed class MonAppliUpdateChecker(DirectoryInfo source, DirectoryInfo lo
     protected override DirectoryInfo LocalBaseDirectory => local;
 }
 
+[Collection("MessageLogger")]
 public sealed class UpdateTests : IDisposable
 {
     private readonly string _root = Path.Combine(Path.GetTempPath(), "gt-upd-" + Guid.NewGuid().ToString("N"));

@@ -80,7 +80,7 @@ public static class SerilogStartupHelpers
         // On enregistre la config par défaut.
         // A LoggerConfiguration builds one logger only: the factory and the DI Serilog logger share it.
         global::Serilog.Core.Logger serilogLogger = logConfig.CreateLogger();
-        serilogLoggerFactory.RegisterDefaultConfiguration(new LoggerConfiguration().MinimumLevel.Verbose().WriteTo.Logger(serilogLogger));
+        serilogLoggerFactory.RegisterDefaultConfiguration(new LoggerConfiguration().MinimumLevel.Verbose().WriteTo.Sink(serilogLogger));
 
         _ = services.AddSerilog(serilogLogger, true);
 
