@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using GallaTor.Common;
 using GallaTor.Serilog;
 using GallaTor.Tests.Hosting;
 using GallaTor.UI.Core;
@@ -10,6 +11,7 @@ using Xunit;
 
 namespace GallaTor.Tests.UI;
 
+[Collection("MessageLogger")]
 public class UserMessageTests
 {
     private static string WithConsole(string input, Action action)
@@ -53,5 +55,21 @@ public class UserMessageTests
         Assert.Contains("Importer 3 lignes ?", output);
         Assert.Contains(sink.Messages, m => m.Contains("Importer 3 lignes ?") && m.Contains("Yes"));
         Assert.Contains(sink.Messages, m => m.Contains("Fichier b.csv vide"));
+    }
+
+    [Fact]
+    public void MessagesGoToTheProgramLogWhenNoDisplayIsSet()
+    {
+        // CB_UI_Core's titles are hidden (empty): the program supplies them, here their key names.
+        GallaTor.Tests.Data.KeyNameTexts.Use(typeof(UserMessage).Assembly.GetType("GallaTor.UI.Core.CB_UI_Core"));
+        UserMessage.Initialize(null, null, null, null, null);
+
+        UserMessage.MessageInformation("Import", "Fichier {0} importé", "c.csv");
+        var reponse = UserMessage.MessageQuestion(MessageQuestionType.YesNo, "Import", "Continuer ?");
+
+        var text = File.ReadAllText(MessageLogger.LogFileName, System.Text.Encoding.GetEncoding(28591));
+        Assert.Contains("Fichier c.csv importé", text);
+        Assert.Contains("Continuer ?", text);
+        Assert.Equal(UserMessageResponse.None, reponse);
     }
 }
