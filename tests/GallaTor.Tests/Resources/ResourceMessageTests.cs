@@ -1,4 +1,6 @@
 using GallaTor.Extensions;
+using GallaTor.TimeDateHelpers;
+using GallaTor.Update;
 using Xunit;
 
 namespace GallaTor.Tests.Resources;
@@ -29,5 +31,20 @@ public class ResourceMessageTests
     {
         var e = Assert.Throws<OverflowException>(() => 5000.ToChiffresRomains());
         Assert.Equal("Impossible de convertir le nombre 5000 en chiffres romains, nombre trop grand.", e.Message);
+    }
+
+    [Fact]
+    public void CalendarArgumentErrorsFormatTheirText()
+    {
+        var e = Assert.Throws<ArgumentException>(() => Annee.GetAnnees(2025, 2024));
+        Assert.Equal("L'année de début 2025 est plus grande que l'année de fin 2024", e.Message);
+    }
+
+    [Fact]
+    public void UpdateErrorsFormatTheirText()
+    {
+        var zip = new FileInfo(Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".zip"));
+        var e = Assert.Throws<InvalidOperationException>(() => new Publication("App").LoadZipFile(zip));
+        Assert.Equal("'" + zip.FullName + "' n'existe pas.", e.Message);
     }
 }
