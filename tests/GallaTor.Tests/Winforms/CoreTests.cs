@@ -8,6 +8,7 @@ using Xunit;
 
 namespace GallaTor.Tests.Winforms;
 
+[Collection("Fenêtres")]
 public class CoreTests
 {
     /// <summary>Utilisateur d'un programme, qui a le droit "FACT" en visualisation.</summary>

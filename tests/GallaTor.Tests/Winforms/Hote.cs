@@ -2,7 +2,8 @@ using System.Windows.Forms;
 
 namespace GallaTor.Tests.Winforms;
 
-/// <summary>Fenêtre de test qui héberge un contrôle comme la fenêtre d'un programme.</summary>
+/// <summary>Fenêtre de test qui héberge un contrôle comme la fenêtre d'un programme.
+/// Les classes de test qui ouvrent des fenêtres sont dans la collection « Fenêtres » : une seule à la fois.</summary>
 internal static class Hote
 {
     public static Form Afficher(params Control[] controles)

@@ -10,6 +10,7 @@ using Xunit;
 
 namespace GallaTor.Tests.Winforms.Krypton;
 
+[Collection("Fenêtres")]
 public class ControlsTests
 {
     /// <summary>Élément de liste d'un programme.</summary>

@@ -10,6 +10,7 @@ using Grille = GallaTor.Winforms.Krypton.Controls.DataGridView;
 
 namespace GallaTor.Tests.Winforms.Krypton;
 
+[Collection("Fenêtres")]
 public class DataGridViewTests
 {
     /// <summary>Ligne d'une liste d'un programme.</summary>
