@@ -1,5 +1,5 @@
 using Xunit;
 
-// The library keeps process-wide state (MessageLogger, UserMessage, PromptUser, resource managers, the printer list):
-// test classes run one after another.
+// The library keeps process-wide state (MessageLogger, UserMessage, PromptUser, resource managers, the printer list),
+// and Mono's X11 Windows Forms cannot make windows on several threads at once: test classes run one after another.
 [assembly: CollectionBehavior(DisableTestParallelization = true)]

@@ -10,6 +10,7 @@ using Xunit;
 
 namespace GallaTor.Tests.Winforms.Krypton;
 
+[Collection("Fenêtres")]
 public class ControlsTests
 {
     /// <summary>Élément de liste d'un programme.</summary>
@@ -83,6 +84,26 @@ public class ControlsTests
         Assert.Equal(default, champ.Value);
         Assert.Equal(DBNull.Value, champ.ValueNullable);
         Assert.True(changements >= 2);
+    }
+
+    [Fact]
+    public void LeChoixDAnneeProposeLaPeriodeEtSignaleLAnneeChoisie()
+    {
+        var champ = new AnneeSelector();
+        var vues = new List<int?>();
+        champ.AnneeChanged += (s, e) => vues.Add(champ.Annee?.AnneeNumber);
+        var form = Hote.Afficher(champ);
+
+        champ.FillAnnees(2020, 2024);
+        var premiere = champ.Annee.AnneeNumber;
+        champ.Annee = new GallaTor.Objets.References.Annee(2021);
+        form.Close();
+
+        Assert.Equal(2024, premiere);
+        Assert.Equal(2021, champ.Annee.AnneeNumber);
+        Assert.Equal(2021, vues[vues.Count - 1]);
+        Assert.DoesNotContain(null, vues);
+        Assert.Throws<ArgumentOutOfRangeException>(() => champ.FillAnnees(2024, 2020));
     }
 
     [Fact]
