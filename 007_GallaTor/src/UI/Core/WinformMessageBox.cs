@@ -3,9 +3,7 @@
 using System;
 using System.Windows.Forms;
 
-using BaseLogWriter = GallaTor.Common.BaseLogWriter;
-using MessageLogger = GallaTor.Common.MessageLogger;
-using GallaTor.Extensions;
+using GallaTor.Common;
 
 #endregion
 
