@@ -19,8 +19,7 @@ namespace GallaTor.Objets.Editions
     {
         #region Fields
         /// <summary>
-        /// Each document creates its own Word instance when it opens, separate from the one held by
-        /// the mail merge.
+        /// The shared Word instance (WordApplication.NewInstance), the one the mail merge opened.
         /// </summary>
         private Office.Interop.WordApplication _wordApp;
         #endregion
@@ -44,7 +43,7 @@ namespace GallaTor.Objets.Editions
 
         #region Constructors
         /// <summary>
-        /// Crée un nouvel objet de gestion de document WORD Interop de type <see cref="DocumentState.Created"/>
+        /// Crée un nouvel objet de gestion de document WORD Interop de type <see cref="DocumentState.Error"/>
         /// </summary>
         /// <param name="nombreExemplaires">Nombre d'exemplaires du document à imprimer</param>
         protected BaseWordInteropDocument(int nombreExemplaires) : base(nombreExemplaires)
@@ -104,7 +103,7 @@ namespace GallaTor.Objets.Editions
                 }
                 else
                 {
-                    SetState(DocumentState.DataWait);
+                    SetState(DocumentState.WaitingData);
                     OnDocumentOpened(EventArgs.Empty);
                 }
             }
@@ -154,15 +153,7 @@ namespace GallaTor.Objets.Editions
         /// </param>
         protected override void Dispose(bool disposing)
         {
-            if (disposing)
-            {
-                if (_wordApp is not null)
-                {
-                    // The Word instance is released, but Quit is not called on it here.
-                    _wordApp.Dispose();
-                }
-            }
-
+            // The Word instance is shared with the mail merge, which quits it: it is not released here.
             base.Dispose(disposing);
         }
         #endregion
