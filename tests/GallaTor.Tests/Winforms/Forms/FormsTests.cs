@@ -2,6 +2,7 @@ using System.Drawing;
 using System.Threading;
 using System.Windows.Forms;
 using ComponentFactory.Krypton.Toolkit;
+using GallaTor.Data;
 using GallaTor.Objets.Editions;
 using GallaTor.Objets.Security;
 using GallaTor.Tests.Editions;
@@ -51,6 +52,20 @@ public class FormsTests
         }
 
         public void Terminer() => ResetAllStatusInfo();
+
+        /// <summary>Relaie la requête puis la lecture de son travailleur (trois lignes).</summary>
+        public void Lire(Action pendantRequete, Action pendantLecture)
+        {
+            var id = Guid.NewGuid();
+            OnBeginExecQuery(new BeginExecQueryEventArgs(null, id));
+            pendantRequete();
+            OnEndExecQuery(new EndExecQueryEventArgs(id));
+            OnBeginLoadData(new BeginLoadDataEventArgs(3, id));
+            OnDataLoading(new DataLoadingEventArgs(2, 3, id));
+            OnDataLoading(new DataLoadingEventArgs(3, 3, Guid.NewGuid()));
+            pendantLecture();
+            OnEndLoadData(new EndLoadDataEventArgs(id));
+        }
 
         public ChoosePrinterEventArgs ChoisirImprimante()
         {
@@ -148,6 +163,22 @@ public class FormsTests
         Assert.Equal((true, false), AvecUtilisateur(() =>
             (fenetre.IsGranted("FACT", TypeAutorisation.Visualisation), fenetre.IsGranted("FACT", TypeAutorisation.Suppression))));
         Assert.False(fenetre.IsGranted("FACT", TypeAutorisation.Visualisation));
+    }
+
+    [Fact]
+    public void LaFenetreSuitLaRequeteEtLaLectureDuModele()
+    {
+        var modele = new ModeleFactures();
+        using var fenetre = new FenetreFactures(modele);
+        fenetre.Show(InitialFormPosition.Center);
+        var barre = (ToolStripProgressBar)fenetre.Statut("StatusPrgBar");
+        var vu = new List<string>();
+
+        modele.Lire(() => vu.Add("requête " + (fenetre.Cursor == Cursors.WaitCursor)),
+                    () => vu.Add($"lecture {barre.Visible} {barre.Value}/{barre.Maximum}"));
+
+        Assert.Equal(new[] { "requête True", "lecture True 2/3" }, vu);
+        Assert.Equal((false, false), (barre.Visible, fenetre.Cursor == Cursors.WaitCursor));
     }
 
     [Fact]
