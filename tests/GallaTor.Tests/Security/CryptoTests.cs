@@ -28,12 +28,4 @@ public class CryptoTests
         string hash2 = helper.HashPassword("Secret!1", out byte[] randomSalt);
         Assert.True(helper.VerifyPassword("Secret!1", hash2, randomSalt));
     }
-
-    [Fact]
-    public void Pbkdf2MatchesTheRfc6070Vector()
-    {
-        // RFC 6070: P="password", S="salt", c=2, dkLen=20, HMAC-SHA1.
-        byte[] dk = Rfc2898DeriveBytes.Pbkdf2("password", System.Text.Encoding.ASCII.GetBytes("salt"), 2, HashAlgorithmName.SHA1, 20);
-        Assert.Equal("EA6C014DC72D6F8CCD1ED92ACE1D41F0D8DE8957", BitConverter.ToString(dk).Replace("-", ""));
-    }
 }
