@@ -148,6 +148,7 @@ public static class SetupDerivedClasses
         DIRegisterMode mode, bool onlySealedClasses)
     {
         // Abstract classes cannot be instantiated by the container, so they are never registered.
+        // The non-short-circuit & evaluates both operands, which gives the same result as && here.
         if (item.IsAbstract || (onlySealedClasses & !item.IsSealed))
         {
             return false;
