@@ -27,7 +27,7 @@ namespace GallaTor.Extensions
                 using (MD5CryptoServiceProvider md5 = new MD5CryptoServiceProvider())
                 {
                     byte[] hash = md5.ComputeHash(fs);
-                    // The text form depends on ToHexString, so case and separators follow that
+                    // The text form depends on ToUpperHexString, so case and separators follow that
                     // helper.
                     return hash.ToUpperHexString();
                 }
