@@ -15,7 +15,6 @@ namespace GallaTor.Data
         /// <param name="value">Nom ou identifiant unique de la base de données.</param>
         public DBId(string value)
         {
-            ArgumentException.ThrowIfNullOrWhiteSpace(value);
             _value = value;
         }
 
