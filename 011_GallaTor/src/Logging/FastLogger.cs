@@ -17,7 +17,6 @@ public static class FastLogger
     /// <returns>True si le message a été écrit (niveau actif), sinon false.</returns>
     public static bool LogInformation(ILogger logger, string message)
     {
-        ArgumentNullException.ThrowIfNull(logger);
         if (!logger.IsEnabled(LogLevel.Information))
         {
             return false;
