@@ -8,3 +8,4 @@ namespace GallaTor.Objets.Core.Exceptions { }
 namespace GallaTor.Objets.Exceptions { }
 namespace GallaTor.Objets.Resources { }
 namespace GallaTor.Objets.Services.Portail.Metier { }
+namespace GallaTor.Startup { }

@@ -2,6 +2,7 @@ using System;
 using System.IO.Abstractions;
 using GallaTor.Serilog;
 using GallaTor.Serilog.Startup;
+using GallaTor.Startup;
 using Microsoft.Extensions.DependencyInjection;
 using Microsoft.Extensions.Hosting;
 using Microsoft.Extensions.Logging;
