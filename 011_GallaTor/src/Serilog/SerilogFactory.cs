@@ -92,7 +92,7 @@ public sealed class SerilogFactory : ILoggerFactory
         {
             // Unknown names are rejected, so this method never makes CurrentConfigName point at an
             // unregistered configuration.
-            throw new InvalidOperationException(CB_Serilog.SerilogFactory_SetCurrentConfigName_InvalidOperationException.ToFormatInvariant(configName));
+            throw new InvalidOperationException(CB_Serilog.SerilogFactory_SetCurrentConfigName_InvalidOperationException.Replace("{ConfigName}", configName));
         }
 
         this.CurrentConfigName = configName;
@@ -195,7 +195,7 @@ public sealed class SerilogFactory : ILoggerFactory
     {
         if (!_configs.TryGetValue(baseConfigName, out LoggerConfiguration? baseConfig))
         {
-            throw new InvalidOperationException(CB_Serilog.SerilogFactory_RegisterFromExistingConfiguration_InvalidOperationException.ToFormatInvariant(configName));
+            throw new InvalidOperationException(CB_Serilog.SerilogFactory_RegisterFromExistingConfiguration_InvalidOperationException.Replace("{ConfigName}", configName));
         }
 
         // If the base has not produced any logger yet, one is built here, and it is not stored in
@@ -227,7 +227,7 @@ public sealed class SerilogFactory : ILoggerFactory
     {
         if (!_configs.ContainsKey(configName))
         {
-            throw new InvalidOperationException(CB_Serilog.SerilogFactory_UnregisterConfiguration_InvalidOperationException.ToFormatInvariant(configName));
+            throw new InvalidOperationException(CB_Serilog.SerilogFactory_UnregisterConfiguration_InvalidOperationException.Replace("{ConfigName}", configName));
         }
 
         // Cached instances are released before the configuration is dropped, so no factory or
