@@ -13,37 +13,29 @@ public readonly struct DateOnly : IComparable, IComparable<DateOnly>, IEquatable
     public DateOnly(int year, int month, int day) : this(DayNumberOf(new DateTime(year, month, day))) { }
 
     public static DateOnly MinValue => new(0);
-    public static DateOnly MaxValue => FromDateTime(DateTime.MaxValue);
 
-    public int DayNumber => _dayNumber;
     public int Year => Date.Year;
     public int Month => Date.Month;
     public int Day => Date.Day;
     public DayOfWeek DayOfWeek => Date.DayOfWeek;
-    public int DayOfYear => Date.DayOfYear;
 
     private DateTime Date => new(_dayNumber * TimeSpan.TicksPerDay);
 
     private static int DayNumberOf(DateTime date) => (int)(date.Ticks / TimeSpan.TicksPerDay);
 
     public static DateOnly FromDateTime(DateTime dateTime) => new(DayNumberOf(dateTime));
-    public static DateOnly FromDayNumber(int dayNumber) => new(dayNumber);
 
     public DateOnly AddDays(int value) => new(checked(_dayNumber + value));
     public DateOnly AddMonths(int value) => FromDateTime(Date.AddMonths(value));
-    public DateOnly AddYears(int value) => FromDateTime(Date.AddYears(value));
 
     public DateTime ToDateTime(TimeOnly time) => Date.Add(time.ToTimeSpan());
     public DateTime ToDateTime(TimeOnly time, DateTimeKind kind) => DateTime.SpecifyKind(ToDateTime(time), kind);
 
-    public string ToShortDateString() => Date.ToShortDateString();
-    public string ToLongDateString() => Date.ToLongDateString();
     public override string ToString() => ToString("d", null);
     public string ToString(string format) => ToString(format, null);
     public string ToString(IFormatProvider provider) => ToString("d", provider);
     public string ToString(string format, IFormatProvider provider) => Date.ToString(string.IsNullOrEmpty(format) ? "d" : format, provider);
 
-    public static DateOnly Parse(string s) => FromDateTime(DateTime.Parse(s, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces));
 
     public int CompareTo(DateOnly value) => _dayNumber.CompareTo(value._dayNumber);
     public int CompareTo(object value) => value is null ? 1 : value is DateOnly d ? CompareTo(d) : throw new ArgumentException(nameof(DateOnly), nameof(value));

@@ -7,24 +7,19 @@ public readonly struct TimeOnly : IComparable, IComparable<TimeOnly>, IEquatable
     private readonly long _ticks;
 
     public TimeOnly(long ticks) => _ticks = ticks % TimeSpan.TicksPerDay;
-    public TimeOnly(int hour, int minute) : this(hour, minute, 0) { }
     public TimeOnly(int hour, int minute, int second) : this(hour, minute, second, 0) { }
     public TimeOnly(int hour, int minute, int second, int millisecond) : this(new TimeSpan(0, hour, minute, second, millisecond).Ticks) { }
 
-    public static TimeOnly MinValue => new(0);
 
     public int Hour => ToTimeSpan().Hours;
     public int Minute => ToTimeSpan().Minutes;
     public int Second => ToTimeSpan().Seconds;
-    public int Millisecond => ToTimeSpan().Milliseconds;
     public long Ticks => _ticks;
 
     public static TimeOnly FromDateTime(DateTime dateTime) => new(dateTime.TimeOfDay.Ticks);
-    public static TimeOnly FromTimeSpan(TimeSpan timeSpan) => new(timeSpan.Ticks);
     public TimeSpan ToTimeSpan() => new(_ticks);
 
     public override string ToString() => ToString("t", null);
-    public string ToString(string format) => ToString(format, null);
     public string ToString(string format, IFormatProvider provider) => DateTime.MinValue.AddTicks(_ticks).ToString(string.IsNullOrEmpty(format) ? "t" : format, provider);
 
     public int CompareTo(TimeOnly value) => _ticks.CompareTo(value._ticks);
