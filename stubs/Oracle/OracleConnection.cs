@@ -10,9 +10,7 @@ public sealed class OracleConnection : DbConnection
 {
     private string _connectionString = string.Empty;
 
-    internal NpgsqlConnection Inner { get; private set; } = new NpgsqlConnection();
-
-    public OracleConnection() { }
+    internal NpgsqlConnection Inner { get; } = new NpgsqlConnection();
 
     public OracleConnection(string connectionString) => ConnectionString = connectionString;
 
@@ -48,7 +46,6 @@ public sealed class OracleConnection : DbConnection
                     target.Host = ds;
                     break;
                 case "user id": target.Username = value; break;
-                case "connection timeout": target.Timeout = int.Parse(value); break;
                 default: target[key] = value; break;
             }
         }
