@@ -184,7 +184,7 @@ namespace GallaTor.Data.MySql
         /// <param name="destTableName">Nom de la table de destination (nouvelle table)</param>        
         protected void EnqueueSelectInto(string srcTableName, string destTableName)
         {
-            // The source is {0} and the destination {1}.
+            // The source is {0} and the destination {1}, the reverse of the order in the SQL text.
             Enqueue("CREATE TABLE `{1}` AS SELECT * FROM `{0}`;".ToFormatInvariant(srcTableName, destTableName));
         }
 
