@@ -48,8 +48,6 @@ public sealed class Client : UpdatableDataEntityAvecHistoMaj
     protected override DBWorker UpdateDataWorker => _worker;
     protected override DataRow ReloadDataRow => null;
 
-    protected override void FillEntityFromDataRow(DataRow dRow, int rowPosition) => base.FillEntityFromDataRow(dRow, rowPosition);
-
     protected override bool InternalSaveEntityToDatabase(string mode)
     {
         switch (mode)
