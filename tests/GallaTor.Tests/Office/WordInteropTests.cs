@@ -10,7 +10,6 @@ public class WordInteropTests
 {
     public WordInteropTests()
     {
-        EditionsHost.Setup();
         // 004's status texts are hidden (empty): the program supplies them, here their key names.
         GallaTor.Tests.Data.KeyNameTexts.Use(typeof(GallaTor.Office.Interop.ComInteropException).Assembly.GetType("GallaTor.Objets.Editions.CB_Objets_Editions"));
     }

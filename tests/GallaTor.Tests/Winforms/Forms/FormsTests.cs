@@ -17,8 +17,6 @@ namespace GallaTor.Tests.Winforms.Forms;
 [Collection("Impression")]
 public class FormsTests
 {
-    public FormsTests() => EditionsHost.Setup();
-
     /// <summary>Utilisateur d'un programme, qui a le droit "FACT" en visualisation.</summary>
     private sealed class Utilisateur : WinUser
     {
