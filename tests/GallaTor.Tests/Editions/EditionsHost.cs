@@ -89,9 +89,3 @@ public sealed class HoteImpression : XunitTestFramework
 {
     public HoteImpression(IMessageSink messageSink) : base(messageSink) => EditionsHost.Setup();
 }
-
-/// <summary>Tests that print share the one CUPS queue: they run one after the other.</summary>
-[CollectionDefinition("Impression", DisableParallelization = true)]
-public sealed class ImpressionCollection
-{
-}
