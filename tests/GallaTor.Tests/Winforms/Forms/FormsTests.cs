@@ -259,7 +259,7 @@ public class FormsTests
         fenetre.Show(InitialFormPosition.CenterParent, proprietaire);
         Application.DoEvents();
 
-                Assert.Same(proprietaire, fenetre.Owner);
+        Assert.Same(proprietaire, fenetre.Owner);
         Assert.Equal(Centre(proprietaire), Centre(fenetre));
 
         fenetre.KryptonMode = KryptonConfigurationMode.Office2007Black;
