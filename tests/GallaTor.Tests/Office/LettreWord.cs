@@ -3,8 +3,6 @@ using DocumentFormat.OpenXml.Packaging;
 using W = DocumentFormat.OpenXml.Wordprocessing;
 using GallaTor.Objets.Editions;
 using GallaTor.Tests.Editions;
-using Interop = GallaTor.Office.Interop;
-using OpenXml = GallaTor.Office.OpenXml;
 
 namespace GallaTor.Tests.Office;
 
@@ -17,10 +15,10 @@ public static class ModeleWord
     /// A Word template: the bookmark "Nom", the text form field "Ville", the table "Lignes" (a header and an empty
     /// row) inside a bookmark, and the run's mark (so a test finds its printed pages).
     /// </summary>
-    public static string Creer(string dossier, string extension = ".dotx")
+    public static string Creer(string dossier)
     {
-        string path = Path.Combine(dossier, "modele" + extension);
-        using var doc = WordprocessingDocument.Create(path, extension == ".dotx" ? WordprocessingDocumentType.Template : WordprocessingDocumentType.Document);
+        string path = Path.Combine(dossier, "modele.dotx");
+        using var doc = WordprocessingDocument.Create(path, WordprocessingDocumentType.Template);
         W.TableRow Ligne(params string[] textes) => new(textes.Select(t => new W.TableCell(new W.Paragraph(new W.Run(new W.Text(t))))));
         doc.AddMainDocumentPart().Document = new W.Document(new W.Body(
             new W.Paragraph(new W.Run(new W.Text("Objet : ") { Space = SpaceProcessingModeValues.Preserve }),
