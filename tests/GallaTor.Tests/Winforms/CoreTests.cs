@@ -33,24 +33,16 @@ public class CoreTests
     }
 
     /// <summary>Modèle d'écran d'un programme, qui demande à son interface.</summary>
-    private sealed class Modele : IGdiUserInterfaceEvents
+    private sealed class Modele : NetFxUIModel
     {
-        public event EventHandler UIRefresh, UICursorSetHourglass, UICursorSetDefaut, UICompteElements, UIResetAllStatusInfo, UIStatusClearInfo, UIProgressBarReset;
-        public event EventHandler<StatusSetInfoEventArgs> UIStatusSetInfo;
-        public event EventHandler<ProgressBarInitializeEventArgs> UIProgressBarInitialize;
-        public event EventHandler<ProgressBarSetValueEventArgs> UIProgressBarSetValue;
-        public event EventHandler<ChooseOptionsEventArgs> UIChooseOptionsUI;
-        public event EventHandler<ChoosePrinterEventArgs> UIChoosePrinterUI;
-        public event EventHandler<GdiPrintPreviewEventArgs> UIGdiPrintPreviewUI;
-
         public void Charger(ChoosePrinterEventArgs imprimante)
         {
-            UICursorSetHourglass?.Invoke(this, EventArgs.Empty);
-            UIStatusSetInfo?.Invoke(this, new StatusSetInfoEventArgs(1, "Chargement"));
-            UIProgressBarInitialize?.Invoke(this, new ProgressBarInitializeEventArgs(10));
-            UIProgressBarSetValue?.Invoke(this, new ProgressBarSetValueEventArgs(4));
-            UIChoosePrinterUI?.Invoke(this, imprimante);
-            UICursorSetDefaut?.Invoke(this, EventArgs.Empty);
+            CursorSetHourglass();
+            StatusSetInfo(1, "Chargement");
+            ProgressBarInitialize(10);
+            ProgressBarSetValue(4);
+            OnUIChoosePrinterUI(imprimante);
+            CursorSetDefaut();
         }
     }
 
