@@ -12,7 +12,7 @@ namespace GallaTor.Tests.Winforms;
 public class CoreTests
 {
     /// <summary>Utilisateur d'un programme, qui a le droit "FACT" en visualisation.</summary>
-    private sealed class Utilisateur : WinUser
+    internal sealed class Utilisateur : WinUser
     {
         private sealed class Droit : IDroitAffecte
         {

@@ -17,27 +17,6 @@ namespace GallaTor.Tests.Winforms.Forms;
 [Collection("Impression")]
 public class FormsTests
 {
-    /// <summary>Utilisateur d'un programme, qui a le droit "FACT" en visualisation.</summary>
-    private sealed class Utilisateur : WinUser
-    {
-        private sealed class Droit : IDroitAffecte
-        {
-            public string TypeDroitUniqueId => BaseUser.BuildUniqueId(0, "FACT");
-            public string CodeTypeDroit => "FACT";
-            public int CodeApplication => 0;
-            public bool Acces { get; set; } = true;
-            public bool Visualisation { get; set; } = true;
-            public bool Execution { get; set; }
-            public bool Ajout { get; set; }
-            public bool Modification { get; set; }
-            public bool Suppression { get; set; }
-        }
-
-        protected override bool CheckIsVelbeTro() => false;
-        protected override bool CheckIsRunningHome() => false;
-        protected override void OnPopulateAutorisations(AutorisationDictionary dic) => dic.Add(new Droit());
-    }
-
     /// <summary>Modèle de l'écran des factures d'un programme.</summary>
     private sealed class ModeleFactures : NetFxUIModel
     {
@@ -112,7 +91,7 @@ public class FormsTests
     private static T AvecUtilisateur<T>(Func<T> action)
     {
         var avant = Thread.CurrentPrincipal;
-        Thread.CurrentPrincipal = BaseUser.GetPrincipal(new Utilisateur());
+        Thread.CurrentPrincipal = BaseUser.GetPrincipal(new CoreTests.Utilisateur());
         try { return action(); }
         finally { Thread.CurrentPrincipal = avant; }
     }
