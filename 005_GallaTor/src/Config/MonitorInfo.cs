@@ -19,7 +19,7 @@ namespace GallaTor.Config
             {
                 // Passing a zero window handle gives a Graphics object for the whole desktop, so
                 // the values describe the primary display surface.
-                using Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
+                Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
                 System.IntPtr desktop = g.GetHdc();
 
                 int LogicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
@@ -43,7 +43,7 @@ namespace GallaTor.Config
         {
             get
             {
-                using Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
+                Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
                 System.IntPtr desktop = g.GetHdc();
 
                 // DESKTOPHORZRES and DESKTOPVERTRES report the real pixel size, which is not
@@ -64,7 +64,7 @@ namespace GallaTor.Config
         {
             get
             {
-                using Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
+                Graphics g = Graphics.FromHwnd(System.IntPtr.Zero);
                 System.IntPtr desktop = g.GetHdc();
 
                 // HORZRES and VERTRES report the size as seen by a process that is not DPI aware.
