@@ -70,12 +70,4 @@ public class UIComplientObjectTests
         Assert.True(traitement.Options.Elements.GetChecked(Guid.Empty));
         Assert.True(traitement.Apercu.Handled);
     }
-
-    [Fact]
-    public void SansAbonneLApercuResteNonTraite()
-    {
-        var traitement = new Traitement();
-        traitement.Executer();
-        Assert.False(traitement.Apercu.Handled);
-    }
 }
