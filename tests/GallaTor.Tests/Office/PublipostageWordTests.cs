@@ -13,7 +13,7 @@ public class PublipostageWordTests
     public PublipostageWordTests()
     {
         // 004's status texts are hidden (empty): the program supplies them, here their key names.
-        GallaTor.Tests.Data.KeyNameTexts.Use(typeof(GallaTor.Office.Interop.ComInteropException).Assembly.GetType("GallaTor.Objets.Editions.CB_Objets_Editions"));
+        KeyNameTexts.Use(typeof(GallaTor.Office.Interop.ComInteropException).Assembly.GetType("GallaTor.Objets.Editions.CB_Objets_Editions"));
     }
 
     [Fact]

@@ -11,7 +11,7 @@ public class WordInteropTests
     public WordInteropTests()
     {
         // 004's status texts are hidden (empty): the program supplies them, here their key names.
-        GallaTor.Tests.Data.KeyNameTexts.Use(typeof(GallaTor.Office.Interop.ComInteropException).Assembly.GetType("GallaTor.Objets.Editions.CB_Objets_Editions"));
+        KeyNameTexts.Use(typeof(GallaTor.Office.Interop.ComInteropException).Assembly.GetType("GallaTor.Objets.Editions.CB_Objets_Editions"));
     }
 
     internal static DirectoryInfo Dossier() => Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "word-" + Guid.NewGuid()));

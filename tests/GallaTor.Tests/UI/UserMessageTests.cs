@@ -61,7 +61,7 @@ public class UserMessageTests
     public void MessagesGoToTheProgramLogWhenNoDisplayIsSet()
     {
         // CB_UI_Core's titles are hidden (empty): the program supplies them, here their key names.
-        GallaTor.Tests.Data.KeyNameTexts.Use(typeof(UserMessage).Assembly.GetType("GallaTor.UI.Core.CB_UI_Core"));
+        KeyNameTexts.Use(typeof(UserMessage).Assembly.GetType("GallaTor.UI.Core.CB_UI_Core"));
         UserMessage.Initialize(null, null, null, null, null);
 
         UserMessage.MessageInformation("Import", "Fichier {0} importé", "c.csv");
