@@ -258,6 +258,9 @@ namespace GallaTor.Winforms.Krypton.Controls
             // Column content
             foreach (DataGridViewRow row in Rows)
             {
+                // The new-row placeholder is not data.
+                if (row.IsNewRow)
+                    continue;
                 // Each row starts with a line break instead of ending with one, so the file has no
                 // trailing empty line. Every field, header included, is still followed by ';', so
                 // each line ends with a separator.

@@ -46,10 +46,10 @@ namespace GallaTor.Winforms.Krypton.Controls
             }
 
             // Reset to no-value
-            if (e.KeyCode == Keys.Delete)
+            if (ClearOnDeletePressed && e.KeyCode == Keys.Delete)
             {
                 // Unchecking the picker is what represents "no date". When not read-only, it
-                // happens on every Delete release.
+                // happens on a Delete release if ClearOnDeletePressed is set.
                 Checked = false;
             }
         }

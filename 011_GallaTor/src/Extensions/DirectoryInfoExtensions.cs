@@ -113,8 +113,13 @@ namespace GallaTor.Extensions
                 }
             }
 
-            // Never true here, even when every child was removed; the parent is only deleted if an
-            // outer call finds it empty on its own pass.
+            //Le répertoire a pu devenir vide : on le supprime
+            if (System.IO.Directory.GetDirectories(dir.FullName).Length == 0
+                && System.IO.Directory.GetFiles(dir.FullName, "*.*", SearchOption.TopDirectoryOnly).Length == 0)
+            {
+                System.IO.Directory.Delete(dir.FullName);
+                return true;
+            }
             return false;
         }
     }

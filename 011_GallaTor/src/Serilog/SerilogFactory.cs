@@ -195,14 +195,16 @@ public sealed class SerilogFactory : ILoggerFactory
     {
         if (!_configs.TryGetValue(baseConfigName, out LoggerConfiguration? baseConfig))
         {
-            throw new InvalidOperationException(CB_Serilog.SerilogFactory_RegisterFromExistingConfiguration_InvalidOperationException.Replace("{ConfigName}", configName));
+            throw new InvalidOperationException(CB_Serilog.SerilogFactory_RegisterFromExistingConfiguration_InvalidOperationException.Replace("{ConfigName}", baseConfigName));
         }
 
-        // If the base has not produced any logger yet, one is built here, and it is not stored in
-        // _loggers.
+        // If the base has not produced any logger yet, one is built here and kept, with its
+        // factory, as the base configuration's (as CreateLogger does).
         if (!_loggers.TryGetValue(baseConfigName, out Logger? logger))
         {
             logger = baseConfig.CreateLogger();
+            _loggers.Add(baseConfigName, logger);
+            _factories.Add(baseConfigName, new SerilogLoggerFactory(logger));
         }
 
         // Verbose lets every event reach the base logger, which then applies its own minimum

@@ -27,9 +27,7 @@ namespace GallaTor.Wrappers
 
         public IFileInfo CopyTo(string destFileName)
         {
-            _fInfo.CopyTo(destFileName);
-
-            return new FileInfoProvider(_fInfo.FullName);
+            return new FileInfoProvider(_fInfo.CopyTo(destFileName).FullName);
         }
 
         public void Delete()

@@ -3,6 +3,7 @@ using System.Data;
 using System.IO;
 using System.Text.Json;
 using GallaTor.Data.Common;
+using GallaTor.Extensions;
 using GallaTor.Text.Json.Converters;
 using GallaTor.Wrappers;
 using Xunit;
@@ -74,5 +75,28 @@ public sealed class DataFileTests : IDisposable
         zip.ExtractToDirectory(dest);
 
         Assert.Equal("contenu", File.ReadAllText(Path.Combine(dest.FullName, "note.txt")));
+    }
+
+    [Fact]
+    public void FileCopyGivesTheCopy()
+    {
+        File.WriteAllText(Path.Combine(_dir, "source.txt"), "contenu");
+
+        var copie = new FileInfoProvider(Path.Combine(_dir, "source.txt")).CopyTo(Path.Combine(_dir, "copie.txt"));
+
+        Assert.Equal(Path.Combine(_dir, "copie.txt"), copie.FullName);
+    }
+
+    [Fact]
+    public void EmptyDirectoriesAreRemovedUpTheChain()
+    {
+        Directory.CreateDirectory(Path.Combine(_dir, "vide", "x", "y"));
+        Directory.CreateDirectory(Path.Combine(_dir, "plein", "z"));
+        File.WriteAllText(Path.Combine(_dir, "plein", "note.txt"), "contenu");
+
+        new DirectoryInfo(_dir).RemoveEmptyDirectories();
+
+        Assert.Equal([Path.Combine(_dir, "plein")], Directory.GetDirectories(_dir));
+        Assert.Empty(Directory.GetDirectories(Path.Combine(_dir, "plein")));
     }
 }

@@ -207,8 +207,7 @@ public class PublipostageCourrier : BasePublipostage<Client>
     protected override bool UpdateEditToDatabase(IEditHistoView edit) => true;
 }
 
-// The program's editions, as its catalogue finds them: two with one model code (a slip of the
-// program), a mono-group one and an archive.
+// The program's editions, as its catalogue finds them: two mail merges, a mono-group one and an archive.
 public sealed class CourrierFacture : PublipostageCourrier
 {
     public CourrierFacture() : base("Facture") { }
@@ -219,7 +218,7 @@ public sealed class CourrierFacture : PublipostageCourrier
 
 public sealed class CourrierRappel : PublipostageCourrier
 {
-    public override int CodeModele => 7;
+    public override int CodeModele => 10;
 }
 
 public sealed class PublipostageAvis : BaseMonoGroupPublipostage<Client>

@@ -36,13 +36,13 @@ public class VariantesTests
     }
 
     [Fact]
-    public void TheCatalogueFindsTheEditionsAndKeepsThemWhenTwoShareACode()
+    public void TheCatalogueFindsTheEditions()
     {
         var catalogue = new CatalogueCourrier();
 
         catalogue.Charger();
 
-        Assert.Equal(new[] { 7, 8, 9 }, catalogue.Dictionary.Keys.OrderBy(k => k));
+        Assert.Equal(new[] { 7, 8, 9, 10 }, catalogue.Dictionary.Keys.OrderBy(k => k));
         Assert.Equal((typeof(CourrierFacture), "Courrier"), (catalogue.GetEdition(8).ClassType, catalogue.GetEdition(8).Titre));
     }
 

@@ -45,6 +45,24 @@ public class LoggingTests
     }
 
     [Fact]
+    public void SerilogFactoryDerivesTwiceFromAConfigurationThatHasNotLoggedYet()
+    {
+        var main = new ListSink();
+        using var factory = SerilogFactory.Create(SerilogSinks.Debug, LogEventLevel.Information);
+        factory.RegisterDefaultConfiguration(new LoggerConfiguration().WriteTo.Sink(main));
+        factory.RegisterFromDefaultConfiguration("AUDIT", null);
+        factory.RegisterFromDefaultConfiguration("EXPORT", null);
+
+        factory.CreateLogger("Facturation").LogInformation("Défaut");
+        factory.SetCurrentConfigurationTo("EXPORT");
+        factory.CreateLogger("Facturation").LogInformation("Export");
+
+        Assert.Equal(["Défaut", "Export"], main.Messages);
+        var ex = Assert.Throws<InvalidOperationException>(() => factory.RegisterFromExistingConfiguration("ABSENTE", "NOUVELLE", null));
+        Assert.Contains("ABSENTE", ex.Message);
+    }
+
+    [Fact]
     public void SerilogFactoryNamesTheUnknownConfiguration()
     {
         using var factory = SerilogFactory.Create(SerilogSinks.Debug, LogEventLevel.Information);

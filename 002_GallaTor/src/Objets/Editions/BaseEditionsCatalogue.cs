@@ -183,7 +183,7 @@ namespace GallaTor.Objets.Editions
 #endif
 								}
 
-								else Dictionary.Add(currentEdition.CodeModele, currentEdition);
+								Dictionary.Add(currentEdition.CodeModele, currentEdition);
 							}
 						}
 

@@ -310,7 +310,10 @@ namespace GallaTor.Objets.Editions
                 // sent, so the group still counts it as done.
                 if (this.State == DocumentState.PrintReady)
                 {
-                    // The état prints its own copies (its NombreCopies), so it is sent once.
+                    // One print job per copy, 1 to NombreExemplaires inclusive: with 3 copies,
+                    // three jobs go out; with 0 copies, none go out but the document is still
+                    // marked Printed.
+                    for (int i = 1; i <= this.NombreExemplaires; i++)
                     {
                         // When printing is disabled in the application context, nothing reaches
                         // the printer, yet the event fires and the state becomes Printed as if it

@@ -19,6 +19,12 @@ public class ControlsTests
         public Pays(int id, string nom) : base(id, nom, nom.ToUpperInvariant()) { }
     }
 
+    /// <summary>Sélecteur dont le test relâche une touche.</summary>
+    private sealed class DateAuClavier : DateSelector
+    {
+        public void Relacher(Keys touche) => OnKeyUp(new KeyEventArgs(touche));
+    }
+
     private static void Saisir(Control champ, string texte) => Hote.Trouver<TextBox>(champ).Text = texte;
 
     [Theory]
@@ -84,6 +90,19 @@ public class ControlsTests
         Assert.Equal(default, champ.Value);
         Assert.Equal(DBNull.Value, champ.ValueNullable);
         Assert.True(changements >= 2);
+    }
+
+    [Fact]
+    public void SupprEffaceLaDateSeulementSiClearOnDeletePressed()
+    {
+        var efface = new DateAuClavier { ValueNullable = new DateTime(2024, 3, 1) };
+        var garde = new DateAuClavier { ClearOnDeletePressed = false, ValueNullable = new DateTime(2024, 3, 1) };
+
+        efface.Relacher(Keys.Delete);
+        garde.Relacher(Keys.Delete);
+
+        Assert.False(efface.Checked);
+        Assert.True(garde.Checked);
     }
 
     [Fact]

@@ -71,12 +71,9 @@ public class DataGridViewTests
         form.Close();
     }
 
-    [Fact]
-    public void LExportEcritLesLignesVisiblesDansUnFichierCsv()
+    /// <summary>Lance l'export CSV de la grille comme son menu, et rend les lignes du fichier.</summary>
+    private static string[] Exporter(Grille grille, Form form)
     {
-        var grille = Grille(out var form);
-        grille.Columns["col_Etat"].Visible = false;
-        grille.Columns["col_Voir"].Visible = false;
         var fichier = Path.Combine(Path.GetTempPath(), "gallator-export.csv");
         File.Delete(fichier);
         var boite = new WinformMessageBox(false);
@@ -95,12 +92,33 @@ public class DataGridViewTests
             UserMessage.Initialize(null, null, null, null, null);
             form.Close();
         }
+        return File.ReadAllLines(fichier);
+    }
 
-        var lignes = File.ReadAllLines(fichier);
+    [Fact]
+    public void LExportEcritLesLignesVisiblesDansUnFichierCsv()
+    {
+        var grille = Grille(out var form);
+        grille.Columns["col_Etat"].Visible = false;
+        grille.Columns["col_Voir"].Visible = false;
+
+        var lignes = Exporter(grille, form);
+
         Assert.Equal(3, lignes.Length);
         Assert.Equal("Client;Montant;Payée;", lignes[0]);
         Assert.StartsWith("Dupont;12", lignes[1]);
         Assert.EndsWith(";Oui;", lignes[1]);
         Assert.EndsWith(";Non;", lignes[2]);
+    }
+
+    [Fact]
+    public void LExportLaisseDeCoteLaLigneDeSaisieDUneNouvelleLigne()
+    {
+        var grille = Grille(out var form);
+        grille.DataSource = new System.ComponentModel.BindingList<Facture>((List<Facture>)grille.DataSource);
+        Application.DoEvents();
+        Assert.True(grille.Rows[grille.Rows.Count - 1].IsNewRow);
+
+        Assert.Equal(3, Exporter(grille, form).Length);
     }
 }
