@@ -115,9 +115,8 @@ namespace GallaTor.Objets.Editions
                 e.Validated = false;
                 return;
             }
-            // This assumes ExternalLink has been assigned; it is dereferenced without a null
-            // check.
-            if (!_externalLink.Validate())
+            // An unassigned ExternalLink counts as incomplete input.
+            if (_externalLink == null || !_externalLink.Validate())
             {
                 UserMessage.MessageWarning(
                     CB_Objets_Editions.BaseEditHisto_OnValidating_SaisieIncomplete,
