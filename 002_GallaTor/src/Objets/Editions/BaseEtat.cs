@@ -1579,7 +1579,7 @@ namespace GallaTor.Objets.Editions {
                     }
 
                 case EtatPrintType.Pdf: {
-                        this._pdfGraphics.DrawImage(image.ToXImage(), this._pHelper.PdfConvert(destRect), this._pHelper.PdfConvert(srcRect), srcUnit.ToXGraphicUnit());
+                        this._pdfGraphics.DrawImage(image.ToXImage(), this._pHelper.PdfConvert(destRect), new XRect(srcRect.X, srcRect.Y, srcRect.Width, srcRect.Height), srcUnit.ToXGraphicUnit());
                         break;
                     }
 
@@ -1606,7 +1606,7 @@ namespace GallaTor.Objets.Editions {
                     }
 
                 case EtatPrintType.Pdf: {
-                        this._pdfGraphics.DrawImage(image.ToXImage(), this._pHelper.PdfConvert(destRect), this._pHelper.PdfConvert(srcRect), srcUnit.ToXGraphicUnit());
+                        this._pdfGraphics.DrawImage(image.ToXImage(), this._pHelper.PdfConvert(destRect), new XRect(srcRect.X, srcRect.Y, srcRect.Width, srcRect.Height), srcUnit.ToXGraphicUnit());
                         break;
                     }
 
@@ -2636,6 +2636,13 @@ namespace GallaTor.Objets.Editions {
             tf.DrawString(text, font.ToXFont(), brush.ToXSolidBrush(), this._pHelper.PdfConvert(layoutR), XStringFormats.TopLeft);
         }
 
+        private RectangleF PdfLayoutFromPoint(PointF point) {
+            var pageSize = this._pdfGraphics.PageSize;
+            var width = (float)(XUnit.FromPoint(pageSize.Width).Inch * this._pHelper.DpiResolution) - this._pHelper.Origin.X;
+            var height = (float)(XUnit.FromPoint(pageSize.Height).Inch * this._pHelper.DpiResolution) - this._pHelper.Origin.Y;
+            return new RectangleF(point.X, point.Y, width - point.X, height - point.Y);
+        }
+
         protected void DrawString(string text, Font font, Brush brush, Point point) {
             if (font == null) {
                 throw new ArgumentNullException(nameof(font));
@@ -2733,7 +2740,7 @@ namespace GallaTor.Objets.Editions {
                 case EtatPrintType.Pdf: {
                         // With only a point given, the layout box runs from the point to the right
                         // and bottom edges of the PDF page.
-                        var layout = new RectangleF(point.X, point.Y, this._pdfGraphics.PageSize.ToSizeF().Width - point.X, this._pdfGraphics.PageSize.ToSizeF().Height - point.Y);
+                        var layout = this.PdfLayoutFromPoint(point);
                         this.DrawStringForPdf(text, font, brush, layout, this.TxtAlignTopLeft);
                         break;
                     }
@@ -2800,7 +2807,7 @@ namespace GallaTor.Objets.Editions {
                     }
 
                 case EtatPrintType.Pdf: {
-                        var layout = new RectangleF(point.X, point.Y, this._pdfGraphics.PageSize.ToSizeF().Width - point.X, this._pdfGraphics.PageSize.ToSizeF().Height - point.Y);
+                        var layout = this.PdfLayoutFromPoint(point);
                         this.DrawStringForPdf(text, font, brush, layout, format);
                         break;
                     }
