@@ -921,6 +921,7 @@ namespace GallaTor.Objets.Editions
 
             this.OnPrintStarted(EventArgs.Empty);
             this.ParentStatusSetInfo(FormIcons.Imprime, IxviTra_Editions.BasePublipostage_Print_EnregistrementEnCours);
+            HashSet<string> usedFileNames = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
             if (e.IsHandlingPrintProgressCount)
                 this.ParentProgressBarInitialize(e.NombreTotal); // NombreTotalAavancement
             else
@@ -932,8 +933,10 @@ namespace GallaTor.Objets.Editions
 
                 Int32 nombreDocumentsTotal = 0;
                 // The file name comes from SaveFileName, which by default is EntiteMetier. Two
-                // entities with the same value are written to the same path.
-                string entityFileName = this.SaveFileName(entity) + ".pdf";
+                // entities with the same value get a numbered suffix so each has its own path.
+                string baseFileName = string.Join("_", (this.SaveFileName(entity) ?? "").Split(Path.GetInvalidFileNameChars()));
+                string entityFileName = baseFileName + ".pdf";
+                for (int suffix = 2; !usedFileNames.Add(entityFileName); suffix++) entityFileName = baseFileName + " (" + suffix + ").pdf";
                 string statusText = IxviTra_Editions.BasePublipostage_InternalSaveAsPdfFile_SauvegardeEnCours.ToFormatInvariant(entityFileName);
                 this.ParentStatusSetInfo(FormIcons.Imprime, statusText);
                 foreach (BaseGroupeDocument<TEntity> group in this.Groups.Values)
@@ -941,8 +944,8 @@ namespace GallaTor.Objets.Editions
                     if (group.WriteDataEditInitiale(entity) == false) goto ErreurOnSave;
                 }
 
-                // The file name is not sanitized. Characters that are invalid in paths make the
-                // FileInfo constructor throw.
+                // Characters that are invalid in file names were replaced above, so the FileInfo
+                // constructor receives a usable name.
                 FileInfo file = new FileInfo(Path.Combine(folder.FullName, entityFileName));
                 foreach (BaseGroupeDocument<TEntity> group in this.Groups.Values)
                 {
