@@ -184,8 +184,9 @@ namespace GallaTor.Objets.Editions
                 {
                     if (_wordApplication != null)
                     {
-                        // Only Dispose is called here, not Quit, so a Word instance still open at
-                        // this point is released without being asked to close.
+                        // Quit is called before Dispose, so a Word instance still open at this
+                        // point is asked to close before being released.
+                        _wordApplication.Quit();
                         _wordApplication.Dispose();
                     }
                 }
