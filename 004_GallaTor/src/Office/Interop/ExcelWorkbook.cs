@@ -108,9 +108,8 @@ namespace GallaTor.Office.Interop
             {
                 Collection<ExcelWorksheet> oList = new Collection<ExcelWorksheet>();
 
-                // The cast to Worksheet fails on a chart sheet in Sheets, and that failure is not
-                // a COMException.
-                foreach (NetOffice.ExcelApi.Worksheet feuille in _excelWorkbook.Sheets)
+                // Worksheets holds only worksheets, so chart sheets are not listed.
+                foreach (NetOffice.ExcelApi.Worksheet feuille in _excelWorkbook.Worksheets)
                 {
                     oList.Add(new ExcelWorksheet(feuille));
                 }
