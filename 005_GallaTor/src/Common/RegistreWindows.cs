@@ -206,7 +206,7 @@ namespace GallaTor.Common
             {
                 // Registry.GetValue returns null when the section key does not exist. A read error
                 // is treated the same way, so the value is then written.
-                valeurClee = Registry.GetValue(argSSection, sCodeOption, "");
+                valeurClee = Registry.GetValue(argSSection, sCodeOption, null);
             }
             catch (IOException)
             {
@@ -291,6 +291,10 @@ namespace GallaTor.Common
             {
                 // The parent is opened writable because DeleteSubKeyTree needs write access on it.
                 objParentKey = Registry.CurrentUser.OpenSubKey(sSectionParent, true);
+                if (objParentKey is null)
+                {
+                    return false;
+                }
                 // Removes the section and all of its subkeys and values. A section that does not
                 // exist throws ArgumentException, which returns false.
                 objParentKey.DeleteSubKeyTree(sSection);
