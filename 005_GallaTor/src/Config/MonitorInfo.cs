@@ -31,6 +31,8 @@ namespace GallaTor.Config
                 // of 0 would give Infinity or NaN rather than throwing.
                 float ScreenScalingFactor = (float)PhysicalScreenHeight / (float)LogicalScreenHeight;
 
+                g.Dispose();
+
                 return ScreenScalingFactor; // 1.25 = 125%
             }
         }
@@ -52,6 +54,8 @@ namespace GallaTor.Config
                 int PhysicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.DESKTOPVERTRES);
                 g.ReleaseHdc(desktop);
 
+                g.Dispose();
+
                 return new Size(PhysicalScreenWidth, PhysicalScreenHeight);
             }
         }
@@ -72,6 +76,8 @@ namespace GallaTor.Config
                 int LogicalScreenWidth = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.HORZRES);
                 int LogicalScreenHeight = SafeNativeMethods.GetDeviceCaps(desktop, (int)DeviceCap.VERTRES);
                 g.ReleaseHdc(desktop);
+
+                g.Dispose();
 
                 return new Size(LogicalScreenWidth, LogicalScreenHeight);
             }
