@@ -269,10 +269,10 @@ namespace GallaTor.Config
             bool check9 = CheckNetFx45(461814, 461808, 461814);
             if (check9) { release = 9; }
             //bool check10 : test net48 release is exist
-            bool check10 = CheckNetFx45(528040, 528049);
+            bool check10 = CheckNetFx45(528040, 528049, 528372, 528449);
             if (check10) { release = 10; }
             //bool check11 : test net5 release is exist
-            bool check11 = CheckNetFx45Next(528049);
+            bool check11 = CheckNetFx45Next(528449);
             // 100 is far above the 1–10 range, so every "release > n" test below also marks all
             // older 4.5+ versions as Compatible.
             if (check11) { release = 100; }
