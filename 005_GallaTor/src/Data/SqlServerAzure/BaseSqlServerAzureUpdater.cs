@@ -128,7 +128,7 @@ namespace GallaTor.Data.SqlServerAzure
         // Create a temporary `null` value for the newly created column
         Enqueue(strFormat.ToFormatInvariant(tableSchema, tableName, columnName, dataType));
         // Update the new column of the existing rows to the default new value
-        Enqueue("UPDATE {0}.{1} SET {2}={3};".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue));
+        Enqueue("UPDATE {0}.{1} SET {2}={3} WHERE {2} IS NULL;".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue));
         // Update the new column value type to the target type
         Enqueue("ALTER TABLE {0}.{1} ALTER COLUMN {2} {3} NOT NULL;".ToFormatInvariant(tableSchema, tableName, columnName, dataType));
       }
