@@ -478,11 +478,9 @@ namespace GallaTor.Winforms.Krypton.Controls
             if (command == null)
                 throw new ArgumentNullException("command");
 
-            using (var menu = new KryptonContextMenuItem(command.Text))
-            {
-                menu.KryptonCommand = command;
-                return menu;
-            }
+            var menu = new KryptonContextMenuItem(command.Text);
+            menu.KryptonCommand = command;
+            return menu;
         }
 
         private void CdExporterFichierCsv_Execute(object sender, EventArgs e)
