@@ -299,7 +299,7 @@ namespace GallaTor.Winforms.Krypton.Controls
 
             // Only changes made while the editor has focus count as user edits. Setting Value in
             // InitializeEditingControl does not mark the cell dirty.
-            if (Focused)
+            if (ContainsFocus)
             {
                 NotifyDataGridViewOfValueChange();
             }
