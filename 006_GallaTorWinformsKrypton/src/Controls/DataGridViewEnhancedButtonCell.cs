@@ -95,7 +95,7 @@ namespace GallaTor.Winforms.Krypton.Controls
             // Si il n'y a pas de bouton, peindre sans Enabled (ne dessine plus le bouton, seulement les bordures et fond)
             if (ButtonVisible == false)
             {
-                // Whatever parts the grid asked for are replaced by DataGridViewPaintParts.None,
+                // Only the background and border parts the grid asked for are kept,
                 // and Enabled is not looked at on this path.
                 base.Paint(
                     graphics,
@@ -108,7 +108,7 @@ namespace GallaTor.Winforms.Krypton.Controls
                     errorText,
                     cellStyle,
                     advancedBorderStyle,
-                    DataGridViewPaintParts.None
+                    paintParts & (DataGridViewPaintParts.Background | DataGridViewPaintParts.Border)
                 );
                 // Returning here keeps the disabled drawing below from running for a hidden
                 // button.
@@ -151,7 +151,7 @@ namespace GallaTor.Winforms.Krypton.Controls
                 ButtonRenderer.DrawButton(graphics, buttonArea, PushButtonState.Disabled);
 
                 // Text
-                if (FormattedValue is string cellText)
+                if (formattedValue is string cellText)
                 {
                     // Only a string formatted value is drawn, using the grid font in the system
                     // grey. Any other value leaves the disabled button without a caption.
