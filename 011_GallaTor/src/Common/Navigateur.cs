@@ -25,7 +25,7 @@ namespace GallaTor.Common
                 return null;
             }
 
-            var psi = new ProcessStartInfo(url.ToString());
+            var psi = new ProcessStartInfo(url.ToString()) { UseShellExecute = true };
 
             try
             {
