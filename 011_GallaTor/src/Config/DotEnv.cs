@@ -47,10 +47,10 @@ public static class DotEnv
 		// ReadLines streams the file, so variables are set one line at a time as it is read.
 		foreach (string sLine in fs.File.ReadLines(envFile.FullName))
 			{
-			// Empty pieces are dropped, so "KEY=" gives one part and is skipped. "A=B=C" gives
-			// three parts and is also skipped. Only lines with exactly one key and one value are
-			// used.
-			string[] aParts = sLine.Split('=', StringSplitOptions.RemoveEmptyEntries);
+			// Empty pieces are dropped, so "KEY=" gives one part and is skipped. Only the first
+			// "=" splits, so "A=B=C" gives the key "A" and the value "B=C". Only lines with one
+			// key and one value are used.
+			string[] aParts = sLine.Split('=', 2, StringSplitOptions.RemoveEmptyEntries);
 
 			if (aParts.Length == 2)
 				{

@@ -12,12 +12,13 @@ public class ConfigTests
     {
         var fs = new FileSystem();
         string path = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".env");
-        File.WriteAllLines(path, ["GALLATOR_TEST_A=un", "GALLATOR_TEST_B=", "# commentaire"]);
+        File.WriteAllLines(path, ["GALLATOR_TEST_A=un", "GALLATOR_TEST_B=", "# commentaire", "GALLATOR_TEST_C=Server=srv;Database=db"]);
         try
         {
             Assert.True(DotEnv.Load(fs.FileInfo.New(path)));
             Assert.Equal("un", Environment.GetEnvironmentVariable("GALLATOR_TEST_A"));
             Assert.Null(Environment.GetEnvironmentVariable("GALLATOR_TEST_B"));
+            Assert.Equal("Server=srv;Database=db", Environment.GetEnvironmentVariable("GALLATOR_TEST_C"));
         }
         finally
         {
