@@ -34,7 +34,7 @@ internal static class CBAes
         byte[] concatPwdArray = SHA256.HashData(Encoding.UTF8.GetBytes(concatPwd));
 
         //Salage
-        string salt = "CBAes" + DateTime.UtcNow.Date.ToCustomString("*dd!*.MM.;!yyyy@^", CultureInfo.InvariantCulture);
+        string salt = "CBAes";
         byte[] saltArray = SHA256.HashData(Encoding.UTF8.GetBytes(salt));
 
         //Instance de AES + vecteur d'initialisation
