@@ -628,9 +628,9 @@ namespace GallaTor.Data
 
 			DatabaseWorker.DataProcessingEventOccured -= HandleDataProcessingEvents;
 
-			// The result is true even when some modules failed; failures are only reported through
+			// The result is false when some modules failed; failures are also reported through
 			// the warning and ModuleCheckErrorText.
-			return true;
+			return (cErr.Total == 0);
 		}
 
 		/// <summary>
