@@ -77,8 +77,9 @@ public sealed class VersionDb : IDataModelKey, IEquatable<VersionDb>
             throw new ArgumentNullException(nameof(vers));
         }
 
-        vers.Add(number);
-        return vers;
+        var result = new VersionDb(vers._version, true);
+        result.Add(number);
+        return result;
     }
 
     public static VersionDb operator -(VersionDb vers, int number)
@@ -88,8 +89,9 @@ public sealed class VersionDb : IDataModelKey, IEquatable<VersionDb>
             throw new ArgumentNullException(nameof(vers));
         }
 
-        vers.Subtract(number);
-        return vers;
+        var result = new VersionDb(vers._version, true);
+        result.Subtract(number);
+        return result;
     }
 
     #endregion
