@@ -102,17 +102,17 @@ namespace GallaTor.Extensions
 		/// <returns>Le décimal arrondi.</returns>
 		public static decimal Arrondi(this decimal number, int nbDecimales)
 		{
-			// Shifting by the precision means 2.345 at 2 decimals becomes about 234.5. The
-			// fraction text is then checked for exactly "5".
-			var multiple = (double)number * Math.Pow(10, nbDecimales);
-			// Commas are normalised to split integer from fraction. Double values printed in
-			// exponent form contain no "." and so skip the special case.
+			// Shifting the fraction by the precision means 2.345 at 2 decimals gives 34.5. The
+			// fraction text, without trailing zeros, is then checked for exactly "5".
+			var multiple = (number - decimal.Truncate(number)) * (decimal)Math.Pow(10, nbDecimales);
+			// Commas are normalised to split integer from fraction. Values without a "." skip
+			// the special case.
 			var tabDec = multiple.ToString(CultureInfo.InvariantCulture).Replace(".", ",").Split(',');
-			if (tabDec.Length > 1 && tabDec[1].Trim() == "5")
+			if (tabDec.Length > 1 && tabDec[1].Trim().TrimEnd('0') == "5")
 			{
-				// Adding 10^-(n+1) pushes an exact half upward. For example, 2.345 becomes 2.3451,
+				// Adding 10^-(n+1) pushes an exact half upward. For example, 2.345 becomes 2.346,
 				// which rounds to 2.35 instead of the banker's 2.34.
-				return (decimal)Math.Round((double)number + (1 / Math.Pow(10, nbDecimales + 1)), nbDecimales);
+				return Math.Round(number + (0.1m / (decimal)Math.Pow(10, nbDecimales)), nbDecimales);
 			}
 
 			// Math.Round on decimal uses banker's rounding by default. For example, 2.5 becomes 2.
