@@ -64,7 +64,7 @@ namespace GallaTor.Extensions
                 // Each pass finds the separator before the previous one; depth 1 on
                 // "c:\a\b\c\n.ext" stops at the separator before "c", giving "...\c\n.ext". Depth
                 // 0 still runs once to keep the file name.
-                separatorPos = filePath.LastIndexOf(separatorChar, separatorPos - 1);
+                separatorPos = separatorPos > 0 ? filePath.LastIndexOf(separatorChar, separatorPos - 1) : -1;
                 // No separator left means the depth goes past the root, so the full path is
                 // returned untouched.
                 if (separatorPos == -1) break;
