@@ -105,11 +105,11 @@ public static class IFileInfoExtensions {
         // On utilise la methode LastIndexOf
         for (int i = depth; i >= 0; i--) {
             // On recherche la position de l'occurence.
-            search = input.LastIndexOf(separator, search - 1);
+            search = search > 0 ? input.LastIndexOf(separator, search - 1) : -1;
 
             // Fewer separators than requested means there is nothing to shorten, and the whole
-            // path is returned. A search value that reaches 0 makes the next LastIndexOf start at
-            // -1 and throw ArgumentOutOfRangeException.
+            // path is returned. A search value that reaches 0 leaves nothing before it to search,
+            // so the next pass gives -1 as well.
             if (search == -1) {
                 // The loop runs depth + 1 times, so for C:\a\b\c\f.txt with depth 1 it finds the
                 // separator before "b" and returns "...\b\c\f.txt". A negative depth searches
