@@ -49,7 +49,7 @@ public static class ObjectExtentions {
         // On parcoure la liste des propriétés associées.
         foreach (var keyValue in dictionary) {
             // on définit la propriété
-            typeBuilder.DefineProperty(keyValue.Key, PropertyAttributes.None, keyValue.Value.GetType(), null);
+            typeBuilder.DefineProperty(keyValue.Key, PropertyAttributes.None, keyValue.Value?.GetType() ?? typeof(object), null);
         }
 
         // On retourne le résultat.
