@@ -509,13 +509,13 @@ namespace GallaTor.Extensions
         if (!(char.IsWhiteSpace(jsonChar) && !insideJSonSchemaString))
         {
           // A quote preceded by a backslash does not toggle the string state. An escaped backslash
-          // before a closing quote ("\\") is also read as an escape.
+          // before a closing quote ("\\") does not escape that quote.
           if (jsonChar == jsonQuote && previousChar != jsonSlash)
           {
             insideJSonSchemaString = !insideJSonSchemaString;
           }
           jsonResult.Append(jsonChar);
-          previousChar = jsonChar;
+          previousChar = (jsonChar == jsonSlash && previousChar == jsonSlash) ? '\0' : jsonChar;
         }
       }
       return jsonResult.ToString();
