@@ -3,6 +3,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 using System.Reflection;
+using System.Text;
 using System.Text.Json;
 using GallaTor.Extensions;
 using Microsoft.Extensions.Logging;
@@ -144,9 +145,20 @@ internal sealed class HideSecretsHelper
                 var arrayPropertyInfo = InnerCheckPropertyForAttribute(property);
                 // Items of the collection and JSON array elements are paired by position, so both
                 // must enumerate in the same order and with the same count.
-                var valueForArray = (IEnumerable?)property.GetValue(obj);
+                var isOwner = property.DeclaringType!.IsInstanceOfType(obj);
+                var valueForArray = isOwner ? (IEnumerable?)property.GetValue(obj) : obj as IEnumerable;
                 var jsonElements = jsonElement.EnumerateArray().ToArray();
                 var i = 0;
+                var arrayReplace = arrayPropertyInfo == null ? replace : arrayPropertyInfo.Remplacement;
+                if (isOwner && !string.IsNullOrEmpty(arrayReplace))
+                {
+                    string arrayColon = indented ? ": " : ":";
+                    replacements.Add(new ReplaceData
+                    {
+                        Real = $"\"{property.Name}\"{arrayColon}{jsonElement.GetRawText()}",
+                        Log = $"\"{property.Name}\"{arrayColon}{MaskArrayText(jsonElement, arrayReplace)}",
+                    });
+                }
                 if (valueForArray != null)
                 {
                     foreach (var o in valueForArray)
@@ -210,6 +222,29 @@ internal sealed class HideSecretsHelper
         }
 
         return replacements;
+    }
+
+    private static string MaskArrayText(JsonElement array, string replaceItem)
+    {
+        var raw = array.GetRawText();
+        var masked = new StringBuilder();
+        var pos = 0;
+        foreach (var item in array.EnumerateArray())
+        {
+            var itemRaw = item.GetRawText();
+            var start = raw.IndexOf(itemRaw, pos, StringComparison.Ordinal);
+            masked.Append(raw, pos, start - pos);
+            masked.Append(item.ValueKind switch
+            {
+                JsonValueKind.Array => MaskArrayText(item, replaceItem),
+                JsonValueKind.Object => itemRaw,
+                JsonValueKind.String => $"\"{replaceItem}\"",
+                _ => replaceItem,
+            });
+            pos = start + itemRaw.Length;
+        }
+        masked.Append(raw, pos, raw.Length - pos);
+        return masked.ToString();
     }
 
     private static HideInLogAttribute? InnerCheckPropertyForAttribute(PropertyInfo property)

@@ -78,6 +78,15 @@ public class LoggingTests
 
         Assert.DoesNotContain("p@ss-Secret", json);
         Assert.Contains("\"AdGenericPassword\": \"********\"", json);
+
+        json = LoggingHelper.ConvertToJsonForLog(null, new Acces());
+        Assert.Equal("{\"Nom\":\"prod\",\"Codes\":[\"********\",\"********\"]}", json);
+    }
+
+    private sealed class Acces
+    {
+        public string Nom { get; set; } = "prod";
+        [HideInLog] public string[] Codes { get; set; } = ["p@ss-1", "p@ss-2"];
     }
 
     [Fact]
