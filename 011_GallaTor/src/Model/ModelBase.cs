@@ -251,9 +251,9 @@ namespace GallaTor.Model
         {
             get
             {
-                // Starts from the global errors and appends every per-property entry, including
-                // empty ones, each after a newline.
-                return this._validationErrors.Values.Aggregate(this._errors, (agg, err) => agg + Environment.NewLine + err);
+                // Starts from the global errors and appends every non-empty per-property entry,
+                // each after a newline.
+                return this._validationErrors.Values.Where(err => !string.IsNullOrEmpty(err)).Aggregate(this._errors, (agg, err) => agg + Environment.NewLine + err);
             }
         }
 
@@ -343,8 +343,8 @@ namespace GallaTor.Model
         {
             get
             {
-                // Note that this is true when Error is empty.
-                return string.IsNullOrEmpty(this.Error) || this._validationErrors.Values.Any(err => !string.IsNullOrEmpty(err));
+                // Note that this is true when Error is not empty.
+                return !string.IsNullOrEmpty(this.Error) || this._validationErrors.Values.Any(err => !string.IsNullOrEmpty(err));
             }
         }
 
@@ -383,7 +383,7 @@ namespace GallaTor.Model
             this._deleted = false;
             this.AutoEdit = false;
 
-            this.EntityId = Guid.Empty;
+            this.EntityId = Guid.NewGuid();
 
             if (dataPersisted)
             {
@@ -700,10 +700,9 @@ namespace GallaTor.Model
             // Restores a copy of the baseline, so the baseline itself is never edited. If no data
             // was ever loaded, both sources are null and this throws.
             this.InnerData = this.IsDataPersited ? (T)this.PersistedData.Clone() : (T)this._initialData.Clone();
-            this.RaisePropertyChanged();
-
             //Annule la suppression d'une entrée
             this._deleted = false;
+            this.RaisePropertyChanged();
 
             this.OnUndoneChanges(new EventArgs());
         }
