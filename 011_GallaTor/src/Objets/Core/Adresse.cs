@@ -170,21 +170,21 @@ namespace GallaTor.Objets.Core
 
         public Adresse(string dest1, string dest2, string complAdr, string adrVoie, string distSpec, string cPostal, string commune, string pays, string tel1, string tel2, string fax, string mail, string nomContact)
         {
-            // Values are stored as given, untrimmed and possibly null. The Set methods normalize
-            // their input, but this constructor does not.
-            _destinataire1 = dest1;
-            _destinataire2 = dest2;
-            _complementAdresse =  complAdr;
-            _adresseVoie = adrVoie;
-            _distributionSpeciale = distSpec;
-            _codePostal = cPostal;
-            _commune = commune;
-            _pays = pays;
-            _telephone1 = tel1;
-            _telephone2 = tel2;
-            _fax = fax;
-            _mail = mail;
-            _nomContact = nomContact;
+            // Values are stored as given and untrimmed, with null replaced by an empty string. The
+            // Set methods also trim their input, but this constructor does not.
+            _destinataire1 = dest1 ?? string.Empty;
+            _destinataire2 = dest2 ?? string.Empty;
+            _complementAdresse =  complAdr ?? string.Empty;
+            _adresseVoie = adrVoie ?? string.Empty;
+            _distributionSpeciale = distSpec ?? string.Empty;
+            _codePostal = cPostal ?? string.Empty;
+            _commune = commune ?? string.Empty;
+            _pays = pays ?? string.Empty;
+            _telephone1 = tel1 ?? string.Empty;
+            _telephone2 = tel2 ?? string.Empty;
+            _fax = fax ?? string.Empty;
+            _mail = mail ?? string.Empty;
+            _nomContact = nomContact ?? string.Empty;
         }
 
         #endregion Constructeur(s)
@@ -587,19 +587,19 @@ namespace GallaTor.Objets.Core
 
             // A simple address has a single name and two address lines. The second recipient and
             // the complement are cleared so no old values remain.
-            _destinataire1 = adr.NomComplet;
+            _destinataire1 = adr.NomComplet ?? string.Empty;
             _destinataire2 = string.Empty;
             _complementAdresse = string.Empty;
-            _adresseVoie = adr.Adresse1;
-            _distributionSpeciale = adr.Adresse2;
-            _codePostal = adr.CodePostal;
-            _commune = adr.Commune;
-            _pays = pays;
-            _telephone1 = adr.Telephone1;
-            _telephone2 = adr.Telephone2;
-            _fax = adr.Fax;
-            _mail = adr.Mail;
-            _nomContact = adr.NomContact;
+            _adresseVoie = adr.Adresse1 ?? string.Empty;
+            _distributionSpeciale = adr.Adresse2 ?? string.Empty;
+            _codePostal = adr.CodePostal ?? string.Empty;
+            _commune = adr.Commune ?? string.Empty;
+            _pays = pays ?? string.Empty;
+            _telephone1 = adr.Telephone1 ?? string.Empty;
+            _telephone2 = adr.Telephone2 ?? string.Empty;
+            _fax = adr.Fax ?? string.Empty;
+            _mail = adr.Mail ?? string.Empty;
+            _nomContact = adr.NomContact ?? string.Empty;
         }
 
         #endregion Méthodes d'Affectation
