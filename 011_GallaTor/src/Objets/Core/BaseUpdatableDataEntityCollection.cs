@@ -645,7 +645,7 @@ namespace GallaTor.Objets.Core
 			// succeeded in the database and those that were only added and never saved.
 			IEnumerable<T> oCollection = RemovedItems.Where(elt =>
 				!((elt.DataState == DataState.Deleted) && (elt.UpdateState == UpdateState.UpdateOk)) &&
-				!(elt.DataState == DataState.Added));
+				!(elt.DataState == DataState.Added)).ToList();
 			// The query is deferred, so it is materialised before Clear. Otherwise it would run
 			// over the emptied list.
 			RemovedItems.Clear();
@@ -813,14 +813,29 @@ namespace GallaTor.Objets.Core
 				oChangedItem.DataSaved += HandleDataSaved;
 				oChangedItem.DataSaveError += HandleDataSaveError;
 				// Sauvegardeer l'objet :
-				var bResult = oChangedItem.SaveToDatabase();
-				// Enlever les écouteurs :
-				oChangedItem.DataSaving -= HandleDataSaving;
-				oChangedItem.DataSaved -= HandleDataSaved;
-				oChangedItem.DataSaveError -= HandleDataSaveError;
+				bool bResult;
+				try
+				{
+					bResult = oChangedItem.SaveToDatabase();
+				}
+				catch
+				{
+					if (!bTransactionDejaEnCours)
+					{
+						RollbackTransaction();
+					}
+					throw;
+				}
+				finally
+				{
+					// Enlever les écouteurs :
+					oChangedItem.DataSaving -= HandleDataSaving;
+					oChangedItem.DataSaved -= HandleDataSaved;
+					oChangedItem.DataSaveError -= HandleDataSaveError;
+				}
 				// The first failure rolls back the transaction this method opened and returns at
 				// once. Elements already saved are not reverted in memory. An exception thrown by
-				// SaveToDatabase skips both the handler removal and the rollback.
+				// SaveToDatabase also rolls back that transaction and still removes the handlers.
 				if (!bResult)
 				{
 					// S'il y a un problème, annuler
