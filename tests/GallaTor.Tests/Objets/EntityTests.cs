@@ -81,6 +81,7 @@ public class EntityTests
         Assert.False(client.IsDataLoading);
         Assert.Equal(3L, client.Cle);
         Assert.Equal("Client Martin", client.EntiteMetier);
+        Assert.True(client.IsAllowedModification);
 
         var changes = new List<string>();
         client.PropertyChanging += (s, e) => changes.Add("-" + e.PropertyName);

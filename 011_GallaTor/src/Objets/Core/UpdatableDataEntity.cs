@@ -53,9 +53,9 @@ namespace GallaTor.Objets.Core{
         private bool _isDataSaving;
 
         //Flags de gestions des validations
-        private bool _isAllowedAjout;
-        private bool _isAllowedModification;
-        private bool _isAllowedSuppression;
+        private bool _isAllowedAjout = true;
+        private bool _isAllowedModification = true;
+        private bool _isAllowedSuppression = true;
 
         //Propriété d'accès au datacontoller 
         protected abstract DBWorker UpdateDataWorker { get; }
@@ -643,7 +643,7 @@ namespace GallaTor.Objets.Core{
                         }
                     }
                 }
-            }catch (NullReferenceException ex) { //Erreur courante à traité pour les entités
+            }catch (Exception ex) { //Erreur courante à traité pour les entités
                 UserMessage.MessageException(ex);
                 UserMessage.MessageCritical(CB_Objets_Core.UpdatableDataEntity_SaveToDatabase_Exception_Titel, CB_Objets_Core.UpdatableDataEntity_SaveToDatabase_ExceptionMessage);
             }
