@@ -25,7 +25,7 @@ namespace GallaTor.Objets.References
         private string _siecle;
 
         /// <summary>
-        /// Easter Sunday for AnneeNumber; computed once at construction and left at its default for
+        /// Easter Sunday for AnneeNumber; computed in IntializeVariables and not computed for
         /// the all-years value 9999.
         /// </summary>
         private DateTime _dtPaques;
@@ -331,7 +331,7 @@ namespace GallaTor.Objets.References
             if (jour < 1 | jour > 31)
                 throw new ArgumentOutOfRangeException(CB_Objets_References.Annee_Day_ArgumentException);
 
-            // The year comes from the 4-digit notation set at construction, not from AnneeNumber.
+            // The year comes from the 4-digit notation set in IntializeVariables, not from AnneeNumber.
             int an = int.Parse(_notation4Chiffres, CultureInfo.InvariantCulture);
             return new DateTime(an, mois, jour);
         }
@@ -347,7 +347,7 @@ namespace GallaTor.Objets.References
             if (mois < 1 | mois > 12)
                 throw new ArgumentOutOfRangeException(CB_Objets_References.Annee_Month_ArgumentException);
 
-            // The year is read from the notation fixed at construction.
+            // The year is read from the notation set in IntializeVariables.
             int an = int.Parse(_notation4Chiffres, CultureInfo.InvariantCulture);
             return new DateTime(an, mois, 1);
         }
@@ -493,7 +493,7 @@ namespace GallaTor.Objets.References
         /// Additionne l'Année en paramètre à l'Instance courante.
         /// </summary>
         /// <param name="other">Une instance d'Annee.</param>
-        public void Add(int other) => AnneeNumber += other;
+        public void Add(int other) => IntializeVariables(AnneeNumber + other);
         /// <summary>
         /// Additionne l'Année en paramètre à l'Instance courante.
         /// </summary>
@@ -505,7 +505,7 @@ namespace GallaTor.Objets.References
         /// Soustrait l'Année en paramètre à l'Instance courante.
         /// </summary>
         /// <param name="other">Une instance d'Annee.</param>
-        public void Subtract(int other) => AnneeNumber -= other;
+        public void Subtract(int other) => IntializeVariables(AnneeNumber - other);
 
         /// <summary>
         /// Soustrait l'Année en paramètre à l'Instance courante.
