@@ -123,6 +123,7 @@ internal sealed class DepartementDictionary : Dictionary<Departement, string>
         this.Add(Departement.ValDoise, "Val d'Oise");
         this.Add(Departement.Guadeloupe, "Guadeloupe");
         this.Add(Departement.Martinique, "Martinique");
+        this.Add(Departement.Guyane, "Guyane");
         this.Add(Departement.Reunion, "Réunion");
         this.Add(Departement.Mayotte, "Mayotte");
         // Catch-all for departments. It sits between the last department and the first region
