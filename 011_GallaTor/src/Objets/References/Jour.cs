@@ -283,8 +283,8 @@ namespace GallaTor.Objets.References
         ///<summary>Retourner le code de hachage de l'objet.</summary>
         public override int GetHashCode()
         {
-            // The hash mixes in the calendar as well as the date.
-            return this.InnerDateJour.GetHashCode() ^ (int)this.TypeCalendrier;
+            // The hash uses the date alone, matching Equals.
+            return this.InnerDateJour.GetHashCode();
         }
 
         ///<summary>Retourner la valeur textuelle de la date au format de date brève.</summary>
