@@ -372,7 +372,7 @@ namespace GallaTor.Objets.References
         /// </summary>
         /// <param name="dt"> The dt. </param>
         /// <returns> </returns>
-        public bool Contains(DateTime dt) { if (dt == default(DateTime)) { throw new ArgumentNullException("dt"); } return PremierJour <= dt & dt <= DernierJour; }
+        public bool Contains(DateTime dt) { if (dt == default(DateTime)) { throw new ArgumentNullException("dt"); } return PremierJour <= dt & dt.Date <= DernierJour; }
 
         /// <summary>
         /// This gives a number like 202403 for March 2024, which is ordered by year then month. It
@@ -396,10 +396,10 @@ namespace GallaTor.Objets.References
 
         public static bool operator !=(Mois mo1, Mois mo2)
         {
-            // The comparison with null here calls == above, which checks the reference and does
-            // not recurse. A null on either side gives true, even when both sides are null.
-            if (mo1 == null) { return true; }
-            if (mo2 == null) { return true; }
+            // The null checks use the reference only and do not recurse. A null on exactly one
+            // side gives true, and two nulls give false.
+            if (ReferenceEquals(mo1, null)) { return !ReferenceEquals(mo2, null); }
+            if (ReferenceEquals(mo2, null)) { return true; }
             return !object.Equals(mo1, mo2);
         }
 
