@@ -170,7 +170,7 @@ namespace GallaTor.Objets.References
             return PeriodeUniqueID == other.PeriodeUniqueID;
         }
 
-        public override int GetHashCode() { return TypeCalendrier.GetHashCode() ^ JoursTravail.GetHashCode() ^ PremierJour.GetHashCode() ^ DernierJour.GetHashCode(); }
+        public override int GetHashCode() { return PeriodeUniqueID.GetHashCode(); }
 
         public override string ToString() { var cultFra = CultureInfo.GetCultureInfo("fr-FR"); return PremierJour.ToString("d", cultFra) + " au " + DernierJour.ToString("d", cultFra); }
         /// <summary>
@@ -242,8 +242,8 @@ namespace GallaTor.Objets.References
 
         public static bool operator !=(Periode pe1, Periode pe2)
         {
-            // A null on either side gives true, even when both sides are null.
-            if (pe1 == null) { return true; }
+            // A null on one side only gives true. Two nulls are equal.
+            if (ReferenceEquals(pe1, null)) { return !ReferenceEquals(pe2, null); }
             if (pe2 == null) { return true; }
             return !object.Equals(pe1, pe2);
         }
