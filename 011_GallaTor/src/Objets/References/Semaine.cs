@@ -116,7 +116,7 @@ namespace GallaTor.Objets.References
                 {
                     return SituationTemporelle.Passe;
                 }
-                else if (this == weekNow)
+                else if (this <= weekNow)
                 {
                     return SituationTemporelle.Present;
                 }
@@ -506,6 +506,8 @@ namespace GallaTor.Objets.References
                         PremierJour = _dateInterne.AddDays(-6);
                     }
 
+                    PremierJour = PremierJour.Date;
+
                     break;
 
                 default:
@@ -846,7 +848,7 @@ namespace GallaTor.Objets.References
         {
             if (ReferenceEquals(sem1, null))
             {
-                return true;
+                return !ReferenceEquals(sem2, null);
             }
 
             if (ReferenceEquals(sem2, null))
@@ -1106,33 +1108,41 @@ namespace GallaTor.Objets.References
         #region Méthodes statiques permettant de compter les jours ouvrables et ouvrés de la semaine
 
         private static Int32 _isAddingToCache = 0;
+        private static readonly object _cacheLock = new object();
 
         [System.Diagnostics.CodeAnalysis.ExcludeFromCodeCoverage]
         private static StatsJours GetStatsJour(Semaine w)
         {
-            // Spin until this thread holds the flag; a thread that loses the race retries the
-            // whole check.
-            while (true)
+            lock (_cacheLock)
             {
-                if (!JourCache.ContainsKey(w.SemaineUniqueID))
+                // Spin until this thread holds the flag; a thread that loses the race retries the
+                // whole check.
+                while (true)
                 {
-                    if (System.Threading.Interlocked.Exchange(ref _isAddingToCache, 1) != 0)
+                    if (!JourCache.ContainsKey(w.SemaineUniqueID))
                     {
-                        continue;
+                        if (System.Threading.Interlocked.Exchange(ref _isAddingToCache, 1) != 0)
+                        {
+                            continue;
+                        }
+
+                        // The flag is reset even if CompteJoursOuvr throws.
+                        try
+                        {
+                            JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
+                        }
+                        finally
+                        {
+                            System.Threading.Interlocked.Exchange(ref _isAddingToCache, 0);
+                        }
                     }
 
-                    // If CompteJoursOuvr throws, the flag stays at 1 and every later call that
-                    // needs to add an entry spins forever.
-                    JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
-                    System.Threading.Interlocked.Exchange(ref _isAddingToCache, 0);
+                    break;
                 }
 
-                break;
+                // Read while holding the lock, so no other thread is adding to the dictionary.
+                return JourCache[w.SemaineUniqueID];
             }
-
-            // Read without holding the flag, while another thread may be adding to the same
-            // dictionary.
-            return JourCache[w.SemaineUniqueID];
         }
 
         /// <summary>
