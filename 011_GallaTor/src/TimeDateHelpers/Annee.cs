@@ -866,8 +866,8 @@ namespace GallaTor.TimeDateHelpers
 				throw new ArgumentOutOfRangeException(Annee_Day_ArgumentException);
 			}
 			#endregion Check des arguments
-			// The year is read back from the four-digit notation set at construction, not from
-			// AnneeNumber, so Add and Subtract do not affect it.
+			// The year is read back from the four-digit notation, which Add and Subtract keep in
+			// step with AnneeNumber.
 			int an = int.Parse(_notation4Chiffres, CultureInfo.InvariantCulture);
 			return new(an, mois, jour);
 		}
@@ -955,9 +955,9 @@ namespace GallaTor.TimeDateHelpers
 		/// <param name="other">Numéro de l'année à ajouter</param>
 		public void Add(int other)
 		{
-			// Only AnneeNumber changes; Easter, notations, first and last day and week count keep
-			// the values of the original year.
-			AnneeNumber += other;
+			// AnneeNumber and every derived value (Easter, notations, first and last day, week
+			// count) are recomputed for the new year.
+			IntializeVariables(AnneeNumber + other);
 		}
 		/// <summary>
 		/// <div>
@@ -967,7 +967,7 @@ namespace GallaTor.TimeDateHelpers
 		/// <param name="other">Numéro de l'année à soustraire</param>
 		public void Subtract(int other)
 		{
-			AnneeNumber -= other;
+			IntializeVariables(AnneeNumber - other);
 		}
 		#endregion les méthodes
 
