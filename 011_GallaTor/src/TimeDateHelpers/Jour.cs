@@ -583,9 +583,9 @@ namespace GallaTor.TimeDateHelpers
 				throw new ArgumentException(CB_TimeDateHelpers.Jour_GetDays_Calendrier_ArgumentException.ToFormatInvariant(cal));
 			}
 
-			var d = fromDate;
+			var d = fromDate.Date;
 			var list = new List<Jour>();
-			// d keeps the time of fromDate, but each Jour keeps only the date part.
+			// d starts at midnight of fromDate, and each Jour keeps only the date part.
 			while (d <= toDate)
 			{
 				list.Add(new Jour(d, cal));
