@@ -181,10 +181,9 @@ namespace GallaTor.TimeDateHelpers {
             get {
                 var now = CurrentMois;
                 // Compared against the current month built with the default calendar and
-                // work-week. Ordering looks only at year and month, but equality also requires the
-                // same calendar and work-week. So the same month under another calendar is neither
-                // before nor equal to the current one, and it yields Futur.
-                return this < now ? SituationTemporelle.Passe : this == now ? SituationTemporelle.Present : SituationTemporelle.Futur;
+                // work-week. Both the ordering and the equality used here look only at year and
+                // month, so the same month under another calendar still yields Present.
+                return this < now ? SituationTemporelle.Passe : ToSortableNumber() == now.ToSortableNumber() ? SituationTemporelle.Present : SituationTemporelle.Futur;
             }
         }
 
@@ -476,7 +475,7 @@ namespace GallaTor.TimeDateHelpers {
         /// <returns>True si la date donnée est comprise au sein du mois, False sinon.</returns>
         public bool Contains(DateTime dt) {
             if (dt != default(DateTime)) {
-                return PremierJour <= dt && dt <= DernierJour;
+                return PremierJour <= dt && dt.Date <= DernierJour;
             }
 
             throw new ArgumentNullException(nameof(dt));
@@ -641,8 +640,8 @@ namespace GallaTor.TimeDateHelpers {
             // February 2023 gives 28.
             NombreJours = DateTime.DaysInMonth(iAnnee, iMois);
             PremierJour = new DateTime(iAnnee, iMois, 1);
-            // DernierJour is midnight of the last day, so Contains returns false for any later
-            // time on that same day.
+            // DernierJour is midnight of the last day; Contains compares only the date part, so any
+            // later time on that same day still counts.
             DernierJour = new DateTime(iAnnee, iMois, NombreJours);
 
             #pragma warning disable S3358
