@@ -206,7 +206,7 @@ namespace GallaTor.TimeDateHelpers {
         /// </summary>
         /// <returns>A 32-bit signed integer that is the hash code for this instance.</returns>
         public override int GetHashCode() {
-            return HashCode.Combine(TypeCalendrier, JoursTravail, PremierJour, DernierJour);
+            return PeriodeUniqueID.GetHashCode(StringComparison.Ordinal);
         }
 
         /// <summary>
@@ -248,11 +248,12 @@ namespace GallaTor.TimeDateHelpers {
         static StatsJours GetStatsJour(Periode p) {
             // As in Mois, two threads may both count the same key. The first stored value is kept
             // and returned to both.
-            if (!JourCache.ContainsKey(p.PeriodeUniqueID)) {
+            var cacheKey = p.PeriodeUniqueID + "¤" + p.NombreJours.ToString(CultureInfo.InvariantCulture);
+            if (!JourCache.ContainsKey(cacheKey)) {
                 var newcompte = CompteJoursOuvres(p);
-                _ = JourCache.AddOrUpdate(p.PeriodeUniqueID, newcompte, (key, oldValue) => oldValue);
+                _ = JourCache.AddOrUpdate(cacheKey, newcompte, (key, oldValue) => oldValue);
             }
-            return JourCache[p.PeriodeUniqueID];
+            return JourCache[cacheKey];
         }
 
         [MemberNotNull(nameof(JoursTravail))]
