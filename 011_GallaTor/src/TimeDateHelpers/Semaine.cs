@@ -26,6 +26,10 @@ namespace GallaTor.TimeDateHelpers
         /// </summary>
         static private int s_IsAddingToCache;
         /// <summary>
+        /// Verrou protégeant les accès au cache des jours.
+        /// </summary>
+        static private readonly object s_CacheLock = new();
+        /// <summary>
         /// Filled lazily by GetStatsJour, keyed by SemaineUniqueID, and shared by every instance
         /// for the life of the process.
         /// </summary>
@@ -163,10 +167,9 @@ namespace GallaTor.TimeDateHelpers
 
                 if (this < current)
                     return SituationTemporelle.Passe;
-                // The ordering operators compare only year and week, but != also compares calendar
-                // and working days. A week with the same number but a different calendar therefore
-                // reports Futur.
-                if (this != current)
+                // The ordering operators compare only year and week, so a week with the same number
+                // but a different calendar or working days reports Present.
+                if (this > current)
                     return SituationTemporelle.Futur;
                 return SituationTemporelle.Present;
             }
@@ -366,9 +369,9 @@ namespace GallaTor.TimeDateHelpers
                 throw new ArgumentNullException(nameof(dt));
             }
 
-            // The week's bounds are midnight dates, so a time later than midnight on Sunday falls
-            // outside the week.
-            return PremierJour <= dt && dt <= DernierJour;
+            // The week's bounds are compared by date only, so any time from Monday through Sunday
+            // falls inside the week.
+            return PremierJour.Date <= dt && dt.Date <= DernierJour.Date;
         }
         /// <summary>
         /// Vérifie si le numéro de jour est compris dans cette semaine.
@@ -522,22 +525,30 @@ namespace GallaTor.TimeDateHelpers
         private static StatsJours GetStatsJour(Semaine w)
         {
             // Crée un mini verrou pour éviter les ajouts concomitants dans le cache des jours.
-            while (!JourCache.ContainsKey(w.SemaineUniqueID))
+            lock (s_CacheLock)
             {
-                // The thread that changes the flag from 0 to 1 does the only insertion. Other
-                // threads spin until the key appears.
-                if (Interlocked.Exchange(ref s_IsAddingToCache, 1) == 0)
+                while (!JourCache.ContainsKey(w.SemaineUniqueID))
                 {
-                    // The dictionary is read by the loop condition and on return without holding
-                    // the flag.
-                    JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
-                    Interlocked.Exchange(ref s_IsAddingToCache, 0);
-                    break;
+                    // The thread that changes the flag from 0 to 1 does the only insertion. Other
+                    // threads wait on the lock until the key appears.
+                    if (Interlocked.Exchange(ref s_IsAddingToCache, 1) == 0)
+                    {
+                        // The dictionary is read and written only while holding the lock.
+                        try
+                        {
+                            JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
+                        }
+                        finally
+                        {
+                            Interlocked.Exchange(ref s_IsAddingToCache, 0);
+                        }
+                        break;
+                    }
                 }
+                // The result is read after the loop, because a thread that finds the key already
+                // cached leaves by the loop condition.
+                return JourCache[w.SemaineUniqueID];
             }
-            // The result is read after the loop, because a thread that lost the race leaves by the
-            // loop condition.
-            return JourCache[w.SemaineUniqueID];
         }
 
         /// <summary>
