@@ -163,14 +163,14 @@ namespace GallaTor.UI.Core
             }
             else
             {
-                // TargetSite is null for an exception that was never thrown, and GetParameters
-                // would then throw.
+                // TargetSite is null for an exception that was never thrown; the location lines
+                // are then left out.
                 var iMethode = ex.TargetSite;
                 var sbParams = new StringBuilder();
                 
                 var i = 0;
                 // Lists parameter names only, comma-separated; for (a, b) this gives "a, b".
-                foreach (var param in iMethode.GetParameters())
+                foreach (var param in iMethode?.GetParameters() ?? Array.Empty<System.Reflection.ParameterInfo>())
                 {
                     if (i != 0)
                         sbParams = sbParams.Append(", ");
@@ -178,8 +178,11 @@ namespace GallaTor.UI.Core
                     sbParams = sbParams.Append(param.Name);
                     i += 1;
                 }
-                msg.AppendLine(CB_UI_Core.BaseUserMessage_MessageException_ErrorLocation.ToFormatInvariant(iMethode.DeclaringType.FullName, iMethode.Name, sbParams.ToString()));
-                stack.AppendLine(CB_UI_Core.BaseUserMessage_MessageException_ErrorLocation.ToFormatInvariant(iMethode.DeclaringType.FullName, iMethode.Name, sbParams.ToString()));
+                if (iMethode is not null)
+                {
+                    msg.AppendLine(CB_UI_Core.BaseUserMessage_MessageException_ErrorLocation.ToFormatInvariant(iMethode.DeclaringType.FullName, iMethode.Name, sbParams.ToString()));
+                    stack.AppendLine(CB_UI_Core.BaseUserMessage_MessageException_ErrorLocation.ToFormatInvariant(iMethode.DeclaringType.FullName, iMethode.Name, sbParams.ToString()));
+                }
 
                 msg.AppendLine();
                 stack.AppendLine();
