@@ -85,6 +85,16 @@ namespace GallaTor.UI.Core
         }
 
         /// <summary>
+        /// Retrait d'un élément de la collection
+        /// </summary>
+        /// <param name="index">Index de l'element a retirer</param>
+        protected override void RemoveItem(int index)
+        {
+            this._hSet.Remove(this[index].Id);
+            base.RemoveItem(index);
+        }
+
+        /// <summary>
         /// Ajout d'un élément a la collection
         /// </summary>
         /// <param name="item">Element a insérer</param>
