@@ -48,7 +48,8 @@ namespace GallaTor.Update
             Id = dRow["ID"].ToString();
             CheminRelatif = dRow["CheminRelatif"].ToString();
             NomFichier = dRow["NomFichier"].ToString();
-            DateModification = DateTime.Parse(dRow["DateModif"].ToString(), CultureInfo.InvariantCulture);
+            object dateModif = dRow["DateModif"];
+            DateModification = dateModif is DateTime date ? date : DateTime.Parse(dateModif.ToString(), CultureInfo.InvariantCulture);
             Taille = long.Parse(dRow["Taille"].ToString(), CultureInfo.InvariantCulture);
             MD5Hash = dRow["MD5Hash"].ToString();
             ExtensionFichier = dRow["ExtensionFichier"].ToString();
