@@ -65,16 +65,16 @@ namespace GallaTor.Update
                 ds.Locale = CultureInfo.InvariantCulture;
                 ds.ReadXml(files.FullName);
 
-                // Both tables must exist in the XML; a missing table makes the indexer return null
-                // and the loop throws.
-                foreach (DataRow dr in ds.Tables[FILE_TABLENAME].Rows)
+                // A table that was empty when saved is not written to the XML, so it is missing here
+                // and gives no rows.
+                foreach (DataRow dr in ds.Tables[FILE_TABLENAME]?.Select() ?? [])
                 {
                     // Goes through Add, so two rows whose IDs differ only by case throw on the
                     // duplicate key.
                     Add(new FichierPublication(dr));
                 }
 
-                foreach (DataRow dr in ds.Tables[EXT_TABLENAME].Rows)
+                foreach (DataRow dr in ds.Tables[EXT_TABLENAME]?.Select() ?? [])
                 {
                     Add(new ExtensionPublication(dr));
                 }
