@@ -69,6 +69,9 @@ public class ZipFileWrapper
 
       foreach (ZipArchiveEntry entry in zipArchive.Entries)
         {
+        if (string.IsNullOrEmpty(entry.Name))
+          continue;
+
         using Stream entryStream = entry.Open();
 
         string path2 = path.Combine(destDir.FullName, entry.Name);

@@ -71,6 +71,10 @@ public sealed class DataFileTests : IDisposable
         var zip = new ZipFileWrapper(fs.FileInfo.New(Path.Combine(_dir, "note.zip")));
 
         zip.CreateArchiveFromFile(fs.FileInfo.New(Path.Combine(_dir, "note.txt")));
+        using (var archive = System.IO.Compression.ZipFile.Open(Path.Combine(_dir, "note.zip"), System.IO.Compression.ZipArchiveMode.Update))
+        {
+            archive.CreateEntry("dossier/");
+        }
         var dest = fs.Directory.CreateDirectory(Path.Combine(_dir, "extrait"));
         zip.ExtractToDirectory(dest);
 
