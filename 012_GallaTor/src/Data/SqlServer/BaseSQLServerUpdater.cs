@@ -194,11 +194,11 @@ namespace GallaTor.Data.SqlServer
                 // Add sql commands
                 Enqueue(addSql.ToFormatInvariant(tableSchema, tableName, columnName, dataType));
                 // nullFillValue is inserted as raw SQL, so string literals must include their own
-                // quotes, e.g. "'N/A'", while numbers are passed bare, e.g. "0". Every row is
-                // overwritten, not only null ones.
-                Enqueue("UPDATE {0}.{1} SET {2}={3};".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue));
+                // quotes, e.g. "'N/A'", while numbers are passed bare, e.g. "0". Only null rows
+                // are filled; existing values are kept.
+                Enqueue("UPDATE {0}.{1} SET {2}={3} WHERE {2} IS NULL;".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue));
                 // This runs even when the existence check skipped the ADD, so an existing column
-                // is still refilled and switched to NOT NULL.
+                // still has its nulls filled and is switched to NOT NULL.
                 Enqueue("ALTER TABLE {0}.{1} ALTER COLUMN {2} {3} NOT NULL;".ToFormatInvariant(tableSchema, tableName, columnName, dataType));
             }
         }

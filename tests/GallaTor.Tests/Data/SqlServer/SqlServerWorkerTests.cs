@@ -78,7 +78,7 @@ public class SqlServerWorkerTests
         Assert.Equal(new[]
         {
             "IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA='dbo' AND TABLE_NAME='client' AND COLUMN_NAME='points') " + nl + "BEGIN" + nl + "  ALTER TABLE dbo.client ADD points int NULL;" + nl + "END",
-            "UPDATE dbo.client SET points=0;",
+            "UPDATE dbo.client SET points=0 WHERE points IS NULL;",
             "ALTER TABLE dbo.client ALTER COLUMN points int NOT NULL;",
             "IF EXISTS (SELECT * FROM dbo.sysobjects WHERE id = OBJECT_ID(N'dbo.client_copie') AND OBJECTPROPERTY(id, N'IsUserTable') = 1) DROP TABLE dbo.client_copie;",
             "-- DatabaseVersion = 2" + nl + "Mise à jour de la base de données" + nl + "UPDATE dbo.client SET dmaj='05-03-2024 00:00:00';",
