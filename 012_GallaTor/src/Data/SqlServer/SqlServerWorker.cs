@@ -71,18 +71,17 @@ namespace GallaTor.Data.SqlServer
                         this.Database = oArgumentConnexionSplit[1];
                         break;
                     case "Trusted_Connection":
-                        // "True"/"Yes" and "False"/"No" are accepted in exactly this casing. Any
-                        // other text goes to bool.Parse, which accepts "true" or "false" in any
-                        // casing and throws FormatException for anything else, such as "yes" or
-                        // "sspi".
-                        switch (oArgumentConnexionSplit[1])
+                        // "True"/"Yes"/"Sspi" and "False"/"No" are accepted in any casing. Any
+                        // other text goes to bool.Parse, which throws FormatException.
+                        switch (oArgumentConnexionSplit[1].ToLowerInvariant())
                         {
-                            case "True":
-                            case "Yes":
+                            case "true":
+                            case "yes":
+                            case "sspi":
                                 this.TrustedConnection = true;
                                 break;
-                            case "False":
-                            case "No":
+                            case "false":
+                            case "no":
                                 this.TrustedConnection = false;
                                 break;
                             default:
@@ -301,10 +300,9 @@ namespace GallaTor.Data.SqlServer
                 default:
                     throw new InvalidOperationException("Le format de date par défaut du moteur de base de données ('{0}') n'est pas pris en charge.".ToFormatInvariant(this.ServerDefaultDateFormat));
             }
-            // ToString uses the current culture. '-' is written literally, but ':' is the
-            // culture's time separator, so the output depends on the client culture as well as on
-            // the server option.
-            return dt.ToString(sDateFormat);
+            // ToString uses the invariant culture, so the output depends only on the server
+            // option and not on the client culture.
+            return dt.ToString(sDateFormat, CultureInfo.InvariantCulture);
         }
 
         /// <summary>

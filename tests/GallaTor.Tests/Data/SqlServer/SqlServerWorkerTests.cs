@@ -47,7 +47,11 @@ public class SqlServerWorkerTests
         w.ChaineConnexion = SqlServerWorker.BuildConnectionString("srv2", null, "compta");
         Assert.Equal(("srv2", "", "compta", Environment.UserName, "", true), (w.Serveur, w.InstanceSqlServer, w.Database, w.User, w.Pwd, w.TrustedConnection));
 
-        Assert.Throws<FormatException>(() => w.ChaineConnexion = "Server=srv;Trusted_Connection=sspi");
+        w.ChaineConnexion = "Server=srv;Trusted_Connection=no";
+        Assert.False(w.TrustedConnection);
+        w.ChaineConnexion = "Server=srv;Trusted_Connection=sspi";
+        Assert.True(w.TrustedConnection);
+        Assert.Throws<FormatException>(() => w.ChaineConnexion = "Server=srv;Trusted_Connection=peut-être");
         Assert.Throws<ArgumentNullException>(() => w.ChaineConnexion = "");
     }
 
