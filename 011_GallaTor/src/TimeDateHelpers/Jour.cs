@@ -630,7 +630,7 @@ namespace GallaTor.TimeDateHelpers
 
 		public override int GetHashCode()
 		{
-			return HashCode.Combine(Date.Date, TypeCalendrier);
+			return Date.Date.GetHashCode();
 		}
 
 		public override string ToString()
