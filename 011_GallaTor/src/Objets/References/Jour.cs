@@ -827,10 +827,9 @@ namespace GallaTor.Objets.References
 
             JourCollection outputColl = JourCollection.NewInstance();
 
-            // Time of day matters: stepping starts from fromDate's time. From 10:00 with an end at
-            // 09:00 three days later, the last day is left out. Called with DateTime.Now and a
-            // midnight start, today is included.
-            for (DateTime iDate = fromDate; iDate <= toDate; iDate = iDate.AddDays(1))
+            // Stepping starts at midnight of fromDate, so the end day is included whatever the
+            // times of day. Called with DateTime.Now and a midnight start, today is included.
+            for (DateTime iDate = fromDate.Date; iDate <= toDate; iDate = iDate.AddDays(1))
             {
                 // Each Jour keeps only the date part, so the times on the loop variable do not
                 // show in the result.
