@@ -733,9 +733,9 @@ namespace GallaTor.Objets.References
                 throw new ArgumentNullException("dt");
             }
 
-            // Compares full DateTime values, so a time later than midnight on DernierJour falls
-            // outside the week.
-            return ((this.PremierJour <= dt) & (dt <= this.DernierJour));
+            // The end compares the date part only, so any time on DernierJour falls inside the
+            // week.
+            return ((this.PremierJour <= dt) & (dt.Date <= this.DernierJour));
         }
 
         /// <summary>
