@@ -318,10 +318,10 @@ namespace GallaTor.Objets.References
         public SituationTemporelle Situation {
             get {
                 var maintenant = CurrentMois;
-                // The < operator compares only year and month, so a past month is reported as
-                // Passe whatever its calendar.
+                // The < and <= operators compare only year and month, so the month is placed
+                // whatever its calendar.
                 if (this < maintenant) { return SituationTemporelle.Passe; }
-                if (this == maintenant) { return SituationTemporelle.Present; }
+                if (this <= maintenant) { return SituationTemporelle.Present; }
                 return SituationTemporelle.Futur;
             }
         }
