@@ -124,18 +124,16 @@ Namespace GallaTor.Data.SqlServer
                 ' NOT NULL step is done separately further down.
                 sqlStatement = "ALTER TABLE {0}.{1} ADD {2} {3} NULL;"
                 ' Only the ADD is inside the existence check. The UPDATE and ALTER COLUMN queued
-                ' below run either way, so if the column already exists, all its values are
-                ' replaced by nullFillValue.
+                ' below run either way, so if the column already exists, its nulls are filled.
                 If bCheckExistence Then
                     sqlStatement = "IF NOT EXISTS (SELECT * FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA='{0}' AND TABLE_NAME='{1}' AND COLUMN_NAME='{2}') " & Environment.NewLine & "BEGIN" & Environment.NewLine & "  " & sqlStatement & Environment.NewLine & "END"
                 End If
 
                 Me.Enqueue(sqlStatement.ToFormatInvariant(tableSchema, tableName, columnName, dataType))
-                ' Every row gets the value, not only the null ones, because the column was just
-                ' added and holds nothing else. nullFillValue goes into the statement as SQL text,
-                ' so a string value must carry its own quotes, e.g. N'none', while a number is
-                ' passed bare, e.g. 0.
-                Me.Enqueue("UPDATE {0}.{1} SET {2}={3};".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue))
+                ' Only null rows get the value, so an existing column keeps its data. nullFillValue
+                ' goes into the statement as SQL text, so a string value must carry its own quotes,
+                ' e.g. N'none', while a number is passed bare, e.g. 0.
+                Me.Enqueue("UPDATE {0}.{1} SET {2}={3} WHERE {2} IS NULL;".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue))
                 ' This has to run after the UPDATE, because the ALTER fails while any row is still
                 ' null. dataType must repeat the type used in the ADD, or the column's type
                 ' changes here as well.

@@ -121,9 +121,8 @@ Public MustInherit Class BaseSqlServerAzureUpdater
             End If
             Me.Enqueue(sql.ToFormatInvariant(tableSchema, tableName, columnName, dataType))
 
-            ' This statement has no WHERE clause, so every existing row is overwritten with
-            ' nullFillValue.
-            Me.Enqueue("UPDATE {0}.{1} SET {2}={3};".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue))
+            ' Only null rows get nullFillValue, so a column that already existed keeps its values.
+            Me.Enqueue("UPDATE {0}.{1} SET {2}={3} WHERE {2} IS NULL;".ToFormatInvariant(tableSchema, tableName, columnName, nullFillValue))
 
             ' This must follow the UPDATE, because any NULL left in the column makes this ALTER
             ' fail.
