@@ -460,21 +460,22 @@ Namespace GallaTor.Common
         <Extension()>
         Public Function Arrondi(number As Decimal, nbDecimales As Integer) As Decimal
 
-            Dim sBuffer As Double
-            ' The value is scaled so that the digit to round on sits just after the decimal point.
-            ' Example: 2.5 with 0 decimals gives 2.5, with fraction "5".
-            sBuffer = System.Convert.ToDouble(number) * (10 ^ nbDecimales)
+            Dim sBuffer As Decimal
+            ' The fraction is scaled so that the digit to round on sits just after the decimal
+            ' point. Example: 2.5 with 0 decimals gives 0.5, with fraction "5".
+            sBuffer = (number - Decimal.Truncate(number)) * CDec(10 ^ nbDecimales)
             Dim maData() As String
             ' Invariant formatting always uses "." for the decimal point, so the split separates
             ' the integer part from the fraction.
             maData = sBuffer.ToString(CultureInfo.InvariantCulture).Replace(".", ",").Split(","c)
 
-            ' A fraction of exactly "5" is a midpoint. A tenth of a unit is added before
-            ' Math.Round, so the tie goes up instead of to the even value. Example: 2.5 with 0
-            ' decimals gives Math.Round(2.6) = 3, where Math.Round(2.5) alone gives 2.
-            If maData.Length > 1 AndAlso maData(1).Trim() = "5" Then
+            ' A fraction of exactly "5", trailing zeros aside, is a midpoint. A tenth of a unit
+            ' is added before Math.Round, so the tie goes up instead of to the even value.
+            ' Example: 2.5 with 0 decimals gives Math.Round(2.6) = 3, where Math.Round(2.5)
+            ' alone gives 2.
+            If maData.Length > 1 AndAlso maData(1).Trim().TrimEnd("0"c) = "5" Then
 
-                Return New Decimal(Math.Round(System.Convert.ToDouble(number) + 1.0 / (10 ^ (nbDecimales + 1)), nbDecimales))
+                Return Math.Round(number + 0.1D / CDec(10 ^ nbDecimales), nbDecimales)
 
             Else
 
