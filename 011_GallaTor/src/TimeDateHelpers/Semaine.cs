@@ -22,10 +22,6 @@ namespace GallaTor.TimeDateHelpers
         private const CalendarWeekRule WEEK_RULE = CalendarWeekRule.FirstFourDayWeek;
 
         /// <summary>
-        /// Cache statique permettant d'optimiser le temps de recherche.
-        /// </summary>
-        static private int s_IsAddingToCache;
-        /// <summary>
         /// Verrou protégeant les accès au cache des jours.
         /// </summary>
         static private readonly object s_CacheLock = new();
@@ -527,26 +523,10 @@ namespace GallaTor.TimeDateHelpers
             // Crée un mini verrou pour éviter les ajouts concomitants dans le cache des jours.
             lock (s_CacheLock)
             {
-                while (!JourCache.ContainsKey(w.SemaineUniqueID))
+                if (!JourCache.ContainsKey(w.SemaineUniqueID))
                 {
-                    // The thread that changes the flag from 0 to 1 does the only insertion. Other
-                    // threads wait on the lock until the key appears.
-                    if (Interlocked.Exchange(ref s_IsAddingToCache, 1) == 0)
-                    {
-                        // The dictionary is read and written only while holding the lock.
-                        try
-                        {
-                            JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
-                        }
-                        finally
-                        {
-                            Interlocked.Exchange(ref s_IsAddingToCache, 0);
-                        }
-                        break;
-                    }
+                    JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
                 }
-                // The result is read after the loop, because a thread that finds the key already
-                // cached leaves by the loop condition.
                 return JourCache[w.SemaineUniqueID];
             }
         }

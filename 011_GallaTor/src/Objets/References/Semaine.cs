@@ -1107,40 +1107,20 @@ namespace GallaTor.Objets.References
 
         #region Méthodes statiques permettant de compter les jours ouvrables et ouvrés de la semaine
 
-        private static Int32 _isAddingToCache = 0;
         private static readonly object _cacheLock = new object();
 
         [System.Diagnostics.CodeAnalysis.ExcludeFromCodeCoverage]
         private static StatsJours GetStatsJour(Semaine w)
         {
+            // The dictionary is read and written only while holding the lock, so no thread reads it
+            // while another adds to it, and a failed count leaves nothing locked.
             lock (_cacheLock)
             {
-                // Spin until this thread holds the flag; a thread that loses the race retries the
-                // whole check.
-                while (true)
+                if (!JourCache.ContainsKey(w.SemaineUniqueID))
                 {
-                    if (!JourCache.ContainsKey(w.SemaineUniqueID))
-                    {
-                        if (System.Threading.Interlocked.Exchange(ref _isAddingToCache, 1) != 0)
-                        {
-                            continue;
-                        }
-
-                        // The flag is reset even if CompteJoursOuvr throws.
-                        try
-                        {
-                            JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
-                        }
-                        finally
-                        {
-                            System.Threading.Interlocked.Exchange(ref _isAddingToCache, 0);
-                        }
-                    }
-
-                    break;
+                    JourCache.Add(w.SemaineUniqueID, CompteJoursOuvr(w));
                 }
 
-                // Read while holding the lock, so no other thread is adding to the dictionary.
                 return JourCache[w.SemaineUniqueID];
             }
         }
