@@ -123,13 +123,18 @@ Public NotInheritable Class WindowsFont
         Using process As New System.Diagnostics.Process
             With process
                 .StartInfo = processF
-                .Start()
-                ' Waits for the batch to finish so the file and registry checks below see its
-                ' result.
-                .WaitForExit()
+                Try
+                    .Start()
+                    ' Waits for the batch to finish so the file and registry checks below see its
+                    ' result.
+                    .WaitForExit()
+                Catch ex As System.ComponentModel.Win32Exception
+                    ' The batch did not run; the checks below report the failure.
+                End Try
             End With
         End Using
 
+        batFile.Refresh()
         If batFile.Exists Then
             File.Delete(batFile.FullName)
         End If
@@ -198,11 +203,16 @@ Public NotInheritable Class WindowsFont
         Using process As New System.Diagnostics.Process
             With process
                 .StartInfo = processF
-                .Start()
-                .WaitForExit()
+                Try
+                    .Start()
+                    .WaitForExit()
+                Catch ex As System.ComponentModel.Win32Exception
+                    ' The batch did not run; the checks below report the failure.
+                End Try
             End With
         End Using
 
+        batFile.Refresh()
         If batFile.Exists Then
             File.Delete(batFile.FullName)
         End If
