@@ -50,7 +50,7 @@ Namespace GallaTor.Data.SqlServerAzure
             Dim User As String = ""
 
             For iLoop As Integer = 0 To ValeursCnx.Length - 1
-                subVal = ValeursCnx(iLoop).Split("=".ToCharArray())
+                subVal = ValeursCnx(iLoop).Split("=".ToCharArray(), 2)
 
                 Select Case subVal(0)
                     Case "Server"
@@ -64,17 +64,15 @@ Namespace GallaTor.Data.SqlServerAzure
                         _Database = CStr(subVal(1))
                     Case "Trusted_Connection"
                         ' Il peut y avoir plusieures possibilisé
-                        Select Case subVal(1)
-                            ' Only these exact spellings match here. "true" or "yes" in another
-                            ' case fall through to CBool.
-                            Case "True", "Yes"
+                        Select Case subVal(1).ToUpperInvariant()
+                            ' These spellings match here in any case.
+                            Case "TRUE", "YES"
                                 _TrustedCnx = True
-                            Case "False", "No"
+                            Case "FALSE", "NO"
                                 _TrustedCnx = False
                             Case Else
-                                ' CBool accepts "true" or "false" in any case and numbers such as
-                                ' "1" or "0", where non-zero is True. Any other text, for example
-                                ' "yes", raises InvalidCastException.
+                                ' CBool accepts numbers such as "1" or "0", where non-zero is
+                                ' True. Any other text raises InvalidCastException.
                                 _TrustedCnx = CBool(subVal(1))
                         End Select
                     Case "User"
@@ -479,9 +477,10 @@ Namespace GallaTor.Data.SqlServerAzure
             ' on a database without that table. The version row starts at "0", which
             ' FindDatabaseVersion reads back as version 0.
             ExecuteNonQuery(CommandType.Text, "INSERT dbo.DB_PROPERTIES (PropName, Value) VALUES ('{0}', '{1}')".ToFormatInvariant(DatabaseVersionPropertyName, "0"))
-            ' The invariant culture writes the date as "MM/dd/yyyy HH:mm:ss", well within the 100
-            ' characters of Value. The property names must fit the 50 characters of PropName.
-            ExecuteNonQuery(CommandType.Text, "INSERT dbo.DB_PROPERTIES (PropName, Value) VALUES ('{0}', '{1}')".ToFormatInvariant(DatabaseUpdateDatePropertyName, Date.Now.ToString(Globalization.CultureInfo.InvariantCulture)))
+            ' The date is written in the current culture, as the updater writes it and as CDate in
+            ' FindDatabaseUpdateDate reads it. The property names must fit the 50 characters of
+            ' PropName.
+            ExecuteNonQuery(CommandType.Text, "INSERT dbo.DB_PROPERTIES (PropName, Value) VALUES ('{0}', '{1}')".ToFormatInvariant(DatabaseUpdateDatePropertyName, Date.Now.ToString(Globalization.CultureInfo.CurrentCulture)))
         End Sub
 
         <SuppressMessage("Microsoft.Design", "CA1024:UsePropertiesWhereAppropriate")>
@@ -490,8 +489,8 @@ Namespace GallaTor.Data.SqlServerAzure
 
             ' A Database of Nothing is replaced by an empty string, because SqlClient treats a
             ' parameter whose value is Nothing as not supplied and the query then fails. The
-            ' filter compares TABLE_SCHEMA with this value.
-            dt = GetDataTable(Nothing, CommandType.Text, "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_SCHEMA=@schema;", New SqlClient.SqlParameter("@schema", If(Database, String.Empty)))
+            ' filter compares TABLE_CATALOG with this value.
+            dt = GetDataTable(Nothing, CommandType.Text, "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_CATALOG=@catalog;", New SqlClient.SqlParameter("@catalog", If(Database, String.Empty)))
 
             Dim lst As New StringCollection
 
