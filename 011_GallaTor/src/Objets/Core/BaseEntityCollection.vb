@@ -333,19 +333,22 @@ Namespace GallaTor.Objets.Core
                 Counter = 0
             End If
             ' One lock covers the whole batch, so bound controls get no per-item ListChanged. The
-            ' single-argument unlock sends no Reset afterwards.
+            ' unlock sends a single Reset afterwards.
             Dim LockKey As Guid = LockListChangedEvent()
-            For Each element As T In elements
-                If element IsNot Nothing Then
-                    element = ProcessLoadingElement(element)
-                    If CheckElementLoading(element) Then Me.Add(element)
-                End If
-                ' Nulls and elements rejected by CheckElementLoading are still counted, so
-                ' progress reaches elements.Count even when fewer items were added.
-                Counter += 1
-                OnDataLoading(New DataLoadingEventArgs(Counter, elements.Count, processID))
-            Next
-            UnlockListChangedEvent(LockKey)
+            Try
+                For Each element As T In elements
+                    If element IsNot Nothing Then
+                        element = ProcessLoadingElement(element)
+                        If CheckElementLoading(element) Then Me.Add(element)
+                    End If
+                    ' Nulls and elements rejected by CheckElementLoading are still counted, so
+                    ' progress reaches elements.Count even when fewer items were added.
+                    Counter += 1
+                    OnDataLoading(New DataLoadingEventArgs(Counter, elements.Count, processID))
+                Next
+            Finally
+                UnlockListChangedEvent(LockKey, True)
+            End Try
             If (elements.Count > 0) Then OnEndLoadData(New EndLoadDataEventArgs(processID))
         End Sub
 
@@ -627,9 +630,9 @@ Namespace GallaTor.Objets.Core
         ''' </summary>
         Protected Overrides Sub ClearItems()
             CheckReadOnly()
-            Do Until Me.Items.Count = 0
-                Me.RemoveAt(0)
-            Loop
+            For Index As Integer = Me.Items.Count - 1 To 0 Step -1
+                Me.RemoveAt(Index)
+            Next
             MyBase.ClearItems()
         End Sub
 
@@ -770,14 +773,16 @@ Namespace GallaTor.Objets.Core
             Select Case direction
                 Case CollectionItemMovingDirection.Previous
                     ' Items.RemoveAt works on the inner list: RemoveItem is skipped, so nothing
-                    ' goes to RemovedItems and no ListChanged is raised for the removal.
+                    ' goes to RemovedItems, and ItemDeleted is raised here for the removal.
                     ' MyBase.InsertItem then raises ItemAdded without this class's hooks,
                     ' read-only check or Parent assignment. With [A,B,C], B Next gives [A,C,B] and
                     ' B Previous gives [B,A,C].
                     Me.Items.RemoveAt(ItemPosition)
+                    If Me.RaiseListChangedEvents Then OnListChanged(New ListChangedEventArgs(ListChangedType.ItemDeleted, ItemPosition))
                     MyBase.InsertItem(ItemPosition - 1, item)
                 Case CollectionItemMovingDirection.Next
                     Me.Items.RemoveAt(ItemPosition)
+                    If Me.RaiseListChangedEvents Then OnListChanged(New ListChangedEventArgs(ListChangedType.ItemDeleted, ItemPosition))
                     MyBase.InsertItem(ItemPosition + 1, item)
                 Case CollectionItemMovingDirection.NoChange
                     '  Do nothing.
