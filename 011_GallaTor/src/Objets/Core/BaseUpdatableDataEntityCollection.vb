@@ -445,11 +445,14 @@ Namespace GallaTor.Objets.Core
 
             ' With AutoValidateOnAdding True, the item's own Validate result replaces the base
             ' check entirely; with False, only the base check applies.
+            Dim bAccepted As Boolean
             If Not AutoValidateOnAdding Then
-                Return MyBase.BeforeInsertItem(index, item)
+                bAccepted = MyBase.BeforeInsertItem(index, item)
             Else
-                Return item.Validate()
+                bAccepted = item.Validate()
             End If
+            If Not bAccepted Then RemoveHandler item.DataStateChanged, AddressOf FireListChangedFromDataState
+            Return bAccepted
 
         End Function
 
@@ -588,7 +591,10 @@ Namespace GallaTor.Objets.Core
             ' failed Delete stops the loop and returns False; the items removed before it stay
             ' removed and the rest stay in the list.
             While Count > 0
-                If Not Items(0).Delete Then Return False
+                If Not Items(0).Delete Then
+                    UnlockListChangedEvent(iIndexEvent, False)
+                    Return False
+                End If
                 RemoveAt(0)
             End While
             UnlockListChangedEvent(iIndexEvent, False)
@@ -616,6 +622,7 @@ Namespace GallaTor.Objets.Core
                     Else
                         ' Selected items removed before the failure stay removed; the item that
                         ' failed and those after it remain.
+                        UnlockListChangedEvent(iIndexEvent, False)
                         Return False
                     End If
 
