@@ -54,10 +54,11 @@ namespace GallaTor.Data.SqlServerAzure
             // est en mode d'authentification par Windows NT ou bien par authentification SQL Server
             for (int i = 0, loopTo = aConnexion.Length - 1; i <= loopTo; i++)
             {
-                // Each segment is split on "=" and only aData[1] is read. A recognised key written
-                // without "=" (for example a bare "Database") therefore throws
-                // IndexOutOfRangeException, while an unknown bare word is ignored.
-                string[] aData = aConnexion[i].Split("=".ToCharArray());
+                // Each segment is split on its first "=" and only aData[1] is read, so a value may
+                // itself hold "=". A recognised key written without "=" (for example a bare
+                // "Database") therefore throws IndexOutOfRangeException, while an unknown bare
+                // word is ignored.
+                string[] aData = aConnexion[i].Split("=".ToCharArray(), 2);
                 // Keys are matched exactly as written: case-sensitive and untrimmed. "server=x" or
                 // " Server=x" falls through and leaves the property unset. Unknown keys are
                 // ignored, and when a key appears twice the last occurrence wins.
@@ -83,20 +84,20 @@ namespace GallaTor.Data.SqlServerAzure
 
                     case "Trusted_Connection":
                         {
-                            // Only these four exact spellings are accepted. "true", "yes", "SSPI"
-                            // or any other casing or value falls to the default branch and aborts
-                            // parsing with an exception.
-                            switch (aData[1])
+                            // Only these four words are accepted, in any case. "SSPI" or any
+                            // other value falls to the default branch and aborts parsing with an
+                            // exception.
+                            switch (aData[1].ToUpperInvariant())
                             {
-                                case "True":
-                                case "Yes":
+                                case "TRUE":
+                                case "YES":
                                     {
                                         TrustedConnection = true;
                                         break;
                                     }
 
-                                case "False":
-                                case "No":
+                                case "FALSE":
+                                case "NO":
                                     {
                                         TrustedConnection = false;
                                         break;
@@ -1055,10 +1056,10 @@ namespace GallaTor.Data.SqlServerAzure
             // Value is VARCHAR(100), so every property is stored as text.
             _ = ExecuteNonQuery(CommandType.Text, sSQL, new SqlParameter("@PropName", DatabaseVersionPropertyName ?? string.Empty), new SqlParameter("@Value", "0"));
 
-            // The date is written with the invariant culture, which produces a month/day/year
-            // pattern. FindDatabaseUpdateDate parses it back with the current culture. The
-            // PropName primary key means each of the two names can be inserted only once.
-            _ = ExecuteNonQuery(CommandType.Text, sSQL, new SqlParameter("@PropName", DatabaseUpdateDatePropertyName ?? string.Empty), new SqlParameter("@Value", DateTime.Now.ToString(CultureInfo.InvariantCulture)));
+            // The date is written with the current culture, as the updater writes it and as
+            // FindDatabaseUpdateDate parses it back. The PropName primary key means each of the
+            // two names can be inserted only once.
+            _ = ExecuteNonQuery(CommandType.Text, sSQL, new SqlParameter("@PropName", DatabaseUpdateDatePropertyName ?? string.Empty), new SqlParameter("@Value", DateTime.Now.ToString(CultureInfo.CurrentCulture)));
         }
 
         /// <summary>

@@ -65,7 +65,11 @@ public class SqlServerAzureTests
         w.ChaineConnexion = SqlServerAzureWorker.BuildConnectionString("srv2", "", "compta") + ";";
         Assert.Equal(("srv2", "", "compta", Environment.UserName, "", true), (w.Serveur, w.InstanceSqlServer, w.Database, w.User, w.Pwd, w.TrustedConnection));
 
-        Assert.Throws<InvalidOperationException>(() => w.ChaineConnexion = "Server=srv;Trusted_Connection=true");
+        w.ChaineConnexion = "Server=srv;User=dupont;Pwd=se=cret;Trusted_Connection=no";
+        Assert.Equal(("se=cret", false), (w.Pwd, w.TrustedConnection));
+        w.ChaineConnexion = "Server=srv;Trusted_Connection=yes";
+        Assert.True(w.TrustedConnection);
+        Assert.Throws<InvalidOperationException>(() => w.ChaineConnexion = "Server=srv;Trusted_Connection=peut-être");
     }
 
     [Fact]
