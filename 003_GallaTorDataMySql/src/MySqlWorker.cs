@@ -47,9 +47,9 @@ namespace GallaTor.Data.MySql
             string[] cols = sChaineConnexion.Split(";".ToCharArray());
             for (int i = 0; i <= cols.Length - 1; i++)
             {
-                // Only the text before the first '=' and up to the second '=' is kept. A value
-                // containing '=' is cut short, e.g. "password=a=b" yields "a".
-                string[] sCel = cols[i].Split("=".ToCharArray());
+                // The key is the text before the first '=' and the value all that follows, so
+                // "password=a=b" yields "a=b".
+                string[] sCel = cols[i].Split("=".ToCharArray(), 2);
                 // Keys are matched trimmed and in any case, as the connector reads them; other
                 // names such as "uid=" are ignored. An empty entry, such as after the final ';',
                 // matches nothing.

@@ -47,14 +47,14 @@ namespace GallaTor.Data.PostgreSql
             // The base parsing runs first, so the values found here overwrite anything the base
             // has set for the same keys.
             base.ProcessConnectionString(sChaineConnexion);
-            // A plain split on ';' and '=' means a value that itself contains either character,
-            // such as a password with '=', is cut short.
+            // A plain split on ';' means a value that itself contains ';' is cut short; a value
+            // keeps any '=' after the first.
             string[] tokens = sChaineConnexion.Split(";".ToCharArray());
             for (int i = 0; i <= tokens.Length - 1; i++)
             {
                 // A token without '=' gives a one-element array; that only matches no case, but a
                 // key like "Server" with nothing after it throws an index error on subtoken[1].
-                string[] subtoken = tokens[i].Split("=".ToCharArray());
+                string[] subtoken = tokens[i].Split("=".ToCharArray(), 2);
                 // Keys must match case and spacing exactly; "server" or "UserId" are silently
                 // ignored, as are keys not listed.
                 switch (subtoken[0])

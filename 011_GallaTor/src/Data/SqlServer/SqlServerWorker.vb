@@ -50,8 +50,8 @@ Namespace GallaTor.Data.SqlServer
         End Sub
 
         ''' <summary>
-        ''' Splits the string on ';' and then each segment on '=', matching the key text exactly as
-        ''' written. The base parse runs first and this class then fills its own fields. Unknown
+        ''' Splits the string on ';' and then each segment on its first '=', matching the key text
+        ''' exactly as written. The base parse runs first and this class then fills its own fields. Unknown
         ''' keys are ignored. A trailing ';' leaves an empty segment that matches no key. A field
         ''' whose key is absent keeps the value it already had, so reparsing a shorter string does
         ''' not clear it.
@@ -70,7 +70,7 @@ Namespace GallaTor.Data.SqlServer
             ' same result. When no User key is present, an empty name is passed.
             Dim sUser As String = ""
             For i As Integer = 0 To aAttributes.Length - 1
-                Dim aKeyVal() As String = aAttributes(i).Split("=".ToCharArray)
+                Dim aKeyVal() As String = aAttributes(i).Split("=".ToCharArray, 2)
                 Select Case aKeyVal(0)
                     Case "Server"
                         ' Only a value with exactly one backslash sets an instance.
@@ -84,12 +84,12 @@ Namespace GallaTor.Data.SqlServer
                         _Database = aKeyVal(1)
 
                     Case "Trusted_Connection"
-                        Select Case aKeyVal(1)
-                            Case "True", "Yes" : _TrustedCnx = True
-                            Case "False", "No" : _TrustedCnx = False
-                            ' Any other value goes through CBool, so "1", "0" and lowercase "true"
-                            ' are accepted as well. Text that CBool cannot convert raises
-                            ' InvalidCastException and ends the parse at this key.
+                        Select Case aKeyVal(1).ToUpperInvariant()
+                            Case "TRUE", "YES" : _TrustedCnx = True
+                            Case "FALSE", "NO" : _TrustedCnx = False
+                            ' Any other value goes through CBool, so "1" and "0" are accepted as
+                            ' well. Text that CBool cannot convert raises InvalidCastException and
+                            ' ends the parse at this key.
                             Case Else : _TrustedCnx = CBool(aKeyVal(1))
                         End Select
 

@@ -43,15 +43,15 @@ namespace GallaTor.Data.SqlServer
         private void Local_ProcessConnectionString(string sChaineConnexion)
         {
             base.ProcessConnectionString(sChaineConnexion);
-            // The string is split on ';' and then each part on '=', so a value that itself
-            // contains '=' keeps only the text before its second '='. An empty segment, such as
+            // The string is split on ';' and then each part on its first '=', so a value may
+            // itself contain '='. An empty segment, such as
             // one left by a trailing ';', gives an empty key that matches no case and is skipped.
             string[] oChaineConnexionSplit = sChaineConnexion.Split(";".ToCharArray());
             string sUser = string.Empty;
 
             for (int i = 0; i <= oChaineConnexionSplit.Length - 1; i++)
             {
-                string[] oArgumentConnexionSplit = oChaineConnexionSplit[i].Split("=".ToCharArray());
+                string[] oArgumentConnexionSplit = oChaineConnexionSplit[i].Split("=".ToCharArray(), 2);
                 string sClehParametre = oArgumentConnexionSplit[0];
                 // Keys are matched exactly and case-sensitively, with no trimming. "server", "
                 // Server" or synonyms such as "Data Source" are silently ignored, and the matching

@@ -47,8 +47,8 @@ public class SqlServerWorkerTests
         w.ChaineConnexion = SqlServerWorker.BuildConnectionString("srv2", null, "compta");
         Assert.Equal(("srv2", "", "compta", Environment.UserName, "", true), (w.Serveur, w.InstanceSqlServer, w.Database, w.User, w.Pwd, w.TrustedConnection));
 
-        w.ChaineConnexion = "Server=srv;Trusted_Connection=no";
-        Assert.False(w.TrustedConnection);
+        w.ChaineConnexion = "Server=srv;User=dupont;Pwd=se=cret;Trusted_Connection=no";
+        Assert.Equal(("se=cret", false), (w.Pwd, w.TrustedConnection));
         w.ChaineConnexion = "Server=srv;Trusted_Connection=sspi";
         Assert.True(w.TrustedConnection);
         Assert.Throws<FormatException>(() => w.ChaineConnexion = "Server=srv;Trusted_Connection=peut-être");
