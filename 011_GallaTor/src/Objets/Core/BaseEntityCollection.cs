@@ -412,28 +412,33 @@ namespace GallaTor.Objets.Core
                 i = 0;
             }
 
-            // ListChanged is suppressed for the whole batch; the unlock passes no reset flag, so
-            // no Reset event is raised afterwards.
+            // ListChanged is suppressed for the whole batch; the unlock then raises a single
+            // Reset, even when an Add throws.
             Guid lockGuid = LockListChangedEvent();
 
-            foreach (var element in elements)
+            try
             {
-                if (element != null)
+                foreach (var element in elements)
                 {
-                    T processedElements = ProcessLoadingElement(element);
-
-                    if (CheckElementLoading(processedElements))
+                    if (element != null)
                     {
-                        Add(processedElements);
+                        T processedElements = ProcessLoadingElement(element);
+
+                        if (CheckElementLoading(processedElements))
+                        {
+                            Add(processedElements);
+                        }
                     }
+
+                    i++;
+
+                    OnDataLoading(new DataLoadingEventArgs(i, elements.Count(), uid));
                 }
-
-                i++;
-
-                OnDataLoading(new DataLoadingEventArgs(i, elements.Count(), uid));
             }
-
-            UnlockListChangedEvent(lockGuid);
+            finally
+            {
+                UnlockListChangedEvent(lockGuid, true);
+            }
 
             if(elements.Any())
             {
@@ -670,11 +675,11 @@ namespace GallaTor.Objets.Core
             CheckReadOnly();
 
             // Items are removed one at a time through RemoveItem so each one lands in RemovedItems
-            // and gets its Parent cleared. An item rejected by BeforeRemoveItem would keep this
-            // loop running.
-            while (Items.Count > 0)
+            // and gets its Parent cleared. An item rejected by BeforeRemoveItem is left to
+            // base.ClearItems.
+            for (int index = Items.Count - 1; index >= 0; index--)
             {
-                RemoveAt(0);
+                RemoveAt(index);
             }
 
             base.ClearItems();
@@ -1069,14 +1074,22 @@ namespace GallaTor.Objets.Core
                 case CollectionItemMovingDirection.Previous:
                     // Removes through Items so the item skips RemoveItem and is not added to
                     // RemovedItems; base.InsertItem then bypasses the read-only check and the
-                    // insert hooks. The remove raises no ListChanged event; the re-insert does.
-                    // For example, with Next from index 1 in a list of 3, the item ends up at
-                    // index 2.
+                    // insert hooks. ItemDeleted is raised here for the remove; the re-insert
+                    // raises ItemAdded. For example, with Next from index 1 in a list of 3, the
+                    // item ends up at index 2.
                     Items.RemoveAt(idx);
+                    if (RaiseListChangedEvents)
+                    {
+                        OnListChanged(new ListChangedEventArgs(ListChangedType.ItemDeleted, idx));
+                    }
                     base.InsertItem(idx - 1, item);
                     break;
                 case CollectionItemMovingDirection.Next:
                     Items.RemoveAt(idx);
+                    if (RaiseListChangedEvents)
+                    {
+                        OnListChanged(new ListChangedEventArgs(ListChangedType.ItemDeleted, idx));
+                    }
                     base.InsertItem(idx + 1, item);
                     break;
             }
