@@ -374,45 +374,51 @@ namespace GallaTor.Objets.Core
 				iPosition = 0;
 			}
 			#region Lock Évènement ListChanged
-			// ListChanged is held back during the loop so bound views get no event per row. If an
-			// exception escapes before the unlock, the lock stays taken.
+			// ListChanged is held back during the loop so bound views get no event per row, and
+			// the unlock then raises a single Reset, even when an exception escapes.
 			Guid eLockGuid = LockListChangedEvent();
 			#endregion
-			if (bClearCollectionBefore)
-			{
-				Clear();
-			}
 			// AutoValidateOnAdding is swapped for the loading value only during the loop, because
 			// BeforeInsertItem reads it, and it is restored afterwards.
 			bool bTemp = AutoValidateOnAdding;
-			AutoValidateOnAdding = bAutoValidateOnElementLoading;
-			foreach (DataRow dRow in dTable.Rows)
+			try
 			{
-				// Positions are 1-based. For a 3-row table the elements receive 1, 2 and 3, and
-				// progress reports 1/3, 2/3, 3/3.
-				iPosition += 1;
-				// Calls the element type's non-public (DataRow, int) constructor. A type without
-				// one yields null, and that row is skipped.
-				newElement = ItemType.CreateInstance(
-					BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.DeclaredOnly,
-					dRow,
-					iPosition);
-				if ((newElement != null))
+				if (bClearCollectionBefore)
 				{
-					newElement = ProcessLoadingElement((T)newElement);
-					// A row that CheckElementLoading rejects is not added, but it still counts
-					// toward progress.
-					if (CheckElementLoading((T)newElement))
-					{
-						Add((T)newElement);
-					}
+					Clear();
 				}
-				OnDataLoading(new DataLoadingEventArgs(iPosition, dTable.Rows.Count, eTransGuid));
+				AutoValidateOnAdding = bAutoValidateOnElementLoading;
+				foreach (DataRow dRow in dTable.Rows)
+				{
+					// Positions are 1-based. For a 3-row table the elements receive 1, 2 and 3, and
+					// progress reports 1/3, 2/3, 3/3.
+					iPosition += 1;
+					// Calls the element type's non-public (DataRow, int) constructor. A type without
+					// one yields null, and that row is skipped.
+					newElement = ItemType.CreateInstance(
+						BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.DeclaredOnly,
+						dRow,
+						iPosition);
+					if ((newElement != null))
+					{
+						newElement = ProcessLoadingElement((T)newElement);
+						// A row that CheckElementLoading rejects is not added, but it still counts
+						// toward progress.
+						if (CheckElementLoading((T)newElement))
+						{
+							Add((T)newElement);
+						}
+					}
+					OnDataLoading(new DataLoadingEventArgs(iPosition, dTable.Rows.Count, eTransGuid));
+				}
 			}
-			AutoValidateOnAdding = bTemp;
-			#region Unlock Évènement ListChanged
-			UnlockListChangedEvent(eLockGuid);
-			#endregion
+			finally
+			{
+				AutoValidateOnAdding = bTemp;
+				#region Unlock Évènement ListChanged
+				UnlockListChangedEvent(eLockGuid, true);
+				#endregion
+			}
 			if (dTable.Rows.Count > 0)
 			{
 				OnEndLoadData(new EndLoadDataEventArgs(eTransGuid));
@@ -452,25 +458,31 @@ namespace GallaTor.Objets.Core
 			Guid eLockGuid = LockListChangedEvent();
 			#endregion
 			bool bTemp = AutoValidateOnAdding;
-			AutoValidateOnAdding = bAutoValidateOnElementLoading;
-			foreach (T newElement in elements)
+			try
 			{
-				if ((newElement != null))
+				AutoValidateOnAdding = bAutoValidateOnElementLoading;
+				foreach (T newElement in elements)
 				{
-					T newT = ProcessLoadingElement(newElement);
-					if (CheckElementLoading(newT))
+					if ((newElement != null))
 					{
-						Add(newT);
+						T newT = ProcessLoadingElement(newElement);
+						if (CheckElementLoading(newT))
+						{
+							Add(newT);
+						}
 					}
+					// Null elements still advance the position, so progress always reaches Count.
+					iPosition++;
+					OnDataLoading(new DataLoadingEventArgs(iPosition, elements.Count(), eTransGuid));
 				}
-				// Null elements still advance the position, so progress always reaches Count.
-				iPosition++;
-				OnDataLoading(new DataLoadingEventArgs(iPosition, elements.Count(), eTransGuid));
 			}
-			AutoValidateOnAdding = bTemp;
-			#region Unlock Évènement ListChanged
-			UnlockListChangedEvent(eLockGuid);
-			#endregion
+			finally
+			{
+				AutoValidateOnAdding = bTemp;
+				#region Unlock Évènement ListChanged
+				UnlockListChangedEvent(eLockGuid, true);
+				#endregion
+			}
 			if (elements.Any())
 			{
 				OnEndLoadData(new EndLoadDataEventArgs(eTransGuid));
@@ -527,8 +539,13 @@ namespace GallaTor.Objets.Core
 			item.DataStateChanged += FireListChangedFromDataState;
 
 			// When auto-validation is on, the element's Validate result replaces the base check
-			// and decides whether the insert goes ahead.
-			return AutoValidateOnAdding ? item.Validate() : base.BeforeInsertItem(index, item);
+			// and decides whether the insert goes ahead. A refused element is no longer watched.
+			bool bAccepted = AutoValidateOnAdding ? item.Validate() : base.BeforeInsertItem(index, item);
+			if (!bAccepted)
+			{
+				item.DataStateChanged -= FireListChangedFromDataState;
+			}
+			return bAccepted;
 		}
 
 		/// <summary>
