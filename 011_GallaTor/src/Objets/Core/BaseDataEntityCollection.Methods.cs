@@ -43,42 +43,47 @@ namespace GallaTor.Objets.Core
             // On lock l'envoi des notifications (le flag est remis à sa valeur initiale lors du unlock
             Guid guidLock = base.LockListChangedEvent();
 
-            if (bClearCollectionBefore)
+            try
             {
-                // Clearing happens while change notifications are locked, so listeners never see
-                // the collection in its emptied state.
-                this.Clear();
-            }
-
-            foreach (DataRow row in dTable.Rows)
-            {
-                nLoadedRows++;
-                // Each entity is built through a non-public instance constructor declared on the
-                // item type, taking the row and its 1-based position.
-                newEntity =
-                    TypeExtensions.CreateInstance(this.ItemType, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.DeclaredOnly, new object[] { row, nLoadedRows });
-
-                if (newEntity != null)
+                if (bClearCollectionBefore)
                 {
-                    // A subclass may substitute or adjust the entity before the filter decides
-                    // whether it is kept. The result is what gets added.
-                    newEntity = this.ProcessLoadingElement((T)newEntity);
-
-                    // Pour filtrer par le code lors du loading
-                    // Par défaut return true -> item added
-                    if (this.CheckElementLoading((T)newEntity))
-                    {
-                        base.Add((T)newEntity);
-                    }
+                    // Clearing happens while change notifications are locked, so listeners never see
+                    // the collection in its emptied state.
+                    this.Clear();
                 }
 
-                // Progress is reported for every row read, including rows the filter rejected, so
-                // the count always reaches the table's row count.
-                OnDataLoading(new DataLoadingEventArgs(nLoadedRows, dTable.Rows.Count, guidLoading));      //Cela est nécessaire pour s'assurer des événements ProcessCountChanged lors du premier événement DataLoading
-            }
+                foreach (DataRow row in dTable.Rows)
+                {
+                    nLoadedRows++;
+                    // Each entity is built through a non-public instance constructor declared on the
+                    // item type, taking the row and its 1-based position.
+                    newEntity =
+                        TypeExtensions.CreateInstance(this.ItemType, BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.DeclaredOnly, new object[] { row, nLoadedRows });
 
-            // Débloquer l'envoi des notifications
-            base.UnlockListChangedEvent(guidLock);
+                    if (newEntity != null)
+                    {
+                        // A subclass may substitute or adjust the entity before the filter decides
+                        // whether it is kept. The result is what gets added.
+                        newEntity = this.ProcessLoadingElement((T)newEntity);
+
+                        // Pour filtrer par le code lors du loading
+                        // Par défaut return true -> item added
+                        if (this.CheckElementLoading((T)newEntity))
+                        {
+                            base.Add((T)newEntity);
+                        }
+                    }
+
+                    // Progress is reported for every row read, including rows the filter rejected, so
+                    // the count always reaches the table's row count.
+                    OnDataLoading(new DataLoadingEventArgs(nLoadedRows, dTable.Rows.Count, guidLoading));      //Cela est nécessaire pour s'assurer des événements ProcessCountChanged lors du premier événement DataLoading
+                }
+            }
+            finally
+            {
+                // Débloquer l'envoi des notifications
+                base.UnlockListChangedEvent(guidLock, true);
+            }
 
             if (dTable.Rows.Count > 0)
             {
