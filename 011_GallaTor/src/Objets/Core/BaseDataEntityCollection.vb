@@ -172,31 +172,34 @@ Namespace GallaTor.Objets.Core
             ' Clear, so listeners are not notified once per added item. The returned id must be
             ' passed back to UnlockListChangedEvent.
             Dim dListChangedEventLockId As Guid = Me.LockListChangedEvent()
-            If (bClearCollectionBefore) Then Call Me.Clear()
+            Try
+                If (bClearCollectionBefore) Then Call Me.Clear()
 
-            ' The progress event is raised for every row, including rows whose entity could not be
-            ' built or failed CheckElementLoading.
-            For Each drLine As DataRow In dTable.Rows
-                ' Counting starts before the entity is built, so the first row gets index 1 and
-                ' the last gets Rows.Count. The third of ten rows is reported as 3/10.
-                iIndex += 1 ' Pour le pourcentage indicatif d'avancement du remplissage
+                ' The progress event is raised for every row, including rows whose entity could not be
+                ' built or failed CheckElementLoading.
+                For Each drLine As DataRow In dTable.Rows
+                    ' Counting starts before the entity is built, so the first row gets index 1 and
+                    ' the last gets Rows.Count. The third of ten rows is reported as 3/10.
+                    iIndex += 1 ' Pour le pourcentage indicatif d'avancement du remplissage
 
-                ' Créer l'objet et le charger
-                oEntity = Common.Extensions.CreateInstance(Me.ItemType, BindingFlags.DeclaredOnly Or BindingFlags.NonPublic Or BindingFlags.Instance, New Object() {drLine, iIndex})
-                ' Si CreateInstance a retourné Nothing, c'est qu'il y a eu une erreur, l'objet est ignoré
-                If (oEntity IsNot Nothing) Then
-                    ' ProcessLoadingElement may return a different instance. That returned object
-                    ' is the one validated and added.
-                    oEntity = Me.ProcessLoadingElement(DirectCast(oEntity, T))
+                    ' Créer l'objet et le charger
+                    oEntity = Common.Extensions.CreateInstance(Me.ItemType, BindingFlags.DeclaredOnly Or BindingFlags.NonPublic Or BindingFlags.Instance, New Object() {drLine, iIndex})
+                    ' Si CreateInstance a retourné Nothing, c'est qu'il y a eu une erreur, l'objet est ignoré
+                    If (oEntity IsNot Nothing) Then
+                        ' ProcessLoadingElement may return a different instance. That returned object
+                        ' is the one validated and added.
+                        oEntity = Me.ProcessLoadingElement(DirectCast(oEntity, T))
 
-                    ' L'objet est chargé, on teste s'il est valide, auquel cas on l'ajoute
-                    If (Me.CheckElementLoading(DirectCast(oEntity, T))) Then Call MyBase.Add(DirectCast(oEntity, T))
-                End If
+                        ' L'objet est chargé, on teste s'il est valide, auquel cas on l'ajoute
+                        If (Me.CheckElementLoading(DirectCast(oEntity, T))) Then Call MyBase.Add(DirectCast(oEntity, T))
+                    End If
 
-                ' Envoyer un événement au sujet de l'objet chargé, pour le suivi du remplissage
-                Call Me.OnDataLoading(New DataLoadingEventArgs(iIndex, dTable.Rows.Count, dOperationId))
-            Next
-            Call Me.UnlockListChangedEvent(dListChangedEventLockId)
+                    ' Envoyer un événement au sujet de l'objet chargé, pour le suivi du remplissage
+                    Call Me.OnDataLoading(New DataLoadingEventArgs(iIndex, dTable.Rows.Count, dOperationId))
+                Next
+            Finally
+                Call Me.UnlockListChangedEvent(dListChangedEventLockId, True)
+            End Try
             ' The end event is raised after notifications are unlocked, so the list is complete
             ' when handlers run.
             If (dTable.Rows.Count > 0) Then Call Me.OnEndLoadData(New EndLoadDataEventArgs(dOperationId))

@@ -322,38 +322,41 @@ Namespace GallaTor.Objets.Core
             End If
 
             ' List change events are held for the whole load, including the Clear, and released
-            ' once after the loop.
+            ' once after the loop, even on an exception, with one Reset.
             Dim iIndexEvent As Guid = LockListChangedEvent()
-            If bClearCollectionBefore Then Clear()
-
-            ' The caller's AutoValidateOnAdding is swapped for the load setting, so
-            ' BeforeInsertItem validates or not per this call, and the previous value is restored
-            ' after the loop.
             Dim bTempAutoValidate As Boolean = AutoValidateOnAdding
-            AutoValidateOnAdding = bAutoValidateOnElementLoading
-            For Each drRow As DataRow In dTable.Rows
-                ' Positions start at 1: the counter is raised before the row is used, so the first
-                ' row is created with position 1 and reported as 1 of Rows.Count.
-                iDataLoadingPosition += 1
-                ' The flags ask for non-public instance members declared on ItemType itself, not
-                ' inherited ones.
-                oTempo = CreateInstance(ItemType, System.Reflection.BindingFlags.DeclaredOnly Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, drRow, iDataLoadingPosition)
-                ' A row for which no instance is created is skipped but still counted in the
-                ' progress.
-                If oTempo IsNot Nothing Then
-                    oTempo = ProcessLoadingElement(DirectCast(oTempo, T))
-                    ' CheckElementLoading can reject an element after ProcessLoadingElement has
-                    ' run; it is then never passed to Add.
-                    If CheckElementLoading(DirectCast(oTempo, T)) Then
-                        Add(DirectCast(oTempo, T))
+            Try
+                If bClearCollectionBefore Then Clear()
+
+                ' The caller's AutoValidateOnAdding is swapped for the load setting, so
+                ' BeforeInsertItem validates or not per this call, and the previous value is restored
+                ' after the loop.
+                AutoValidateOnAdding = bAutoValidateOnElementLoading
+                For Each drRow As DataRow In dTable.Rows
+                    ' Positions start at 1: the counter is raised before the row is used, so the first
+                    ' row is created with position 1 and reported as 1 of Rows.Count.
+                    iDataLoadingPosition += 1
+                    ' The flags ask for non-public instance members declared on ItemType itself, not
+                    ' inherited ones.
+                    oTempo = CreateInstance(ItemType, System.Reflection.BindingFlags.DeclaredOnly Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, drRow, iDataLoadingPosition)
+                    ' A row for which no instance is created is skipped but still counted in the
+                    ' progress.
+                    If oTempo IsNot Nothing Then
+                        oTempo = ProcessLoadingElement(DirectCast(oTempo, T))
+                        ' CheckElementLoading can reject an element after ProcessLoadingElement has
+                        ' run; it is then never passed to Add.
+                        If CheckElementLoading(DirectCast(oTempo, T)) Then
+                            Add(DirectCast(oTempo, T))
+                        End If
                     End If
-                End If
-                ' Progress is reported once per row, whether the row was added or not, so the last
-                ' event reads Rows.Count of Rows.Count.
-                OnDataLoading(New DataLoadingEventArgs(iDataLoadingPosition, dTable.Rows.Count, iLoadDataIndex))
-            Next
-            AutoValidateOnAdding = bTempAutoValidate
-            UnlockListChangedEvent(iIndexEvent)
+                    ' Progress is reported once per row, whether the row was added or not, so the last
+                    ' event reads Rows.Count of Rows.Count.
+                    OnDataLoading(New DataLoadingEventArgs(iDataLoadingPosition, dTable.Rows.Count, iLoadDataIndex))
+                Next
+            Finally
+                AutoValidateOnAdding = bTempAutoValidate
+                UnlockListChangedEvent(iIndexEvent, True)
+            End Try
             '***************************************************************************************************************************
             'Fin de chargement
             '***************************************************************************************************************************
@@ -385,22 +388,25 @@ Namespace GallaTor.Objets.Core
 
             Dim iIndexEvent As Guid = LockListChangedEvent()
             Dim bTempAutoValidate As Boolean = AutoValidateOnAdding
-            AutoValidateOnAdding = bAutoValidateOnElementLoading
-            For Each elt As T In elements
-                If elt IsNot Nothing Then
-                    elt = ProcessLoadingElement(elt)
-                    If CheckElementLoading(elt) Then
-                        Add(elt)
+            Try
+                AutoValidateOnAdding = bAutoValidateOnElementLoading
+                For Each elt As T In elements
+                    If elt IsNot Nothing Then
+                        elt = ProcessLoadingElement(elt)
+                        If CheckElementLoading(elt) Then
+                            Add(elt)
+                        End If
                     End If
-                End If
 
-                ' The position is raised after the element is handled, yet it still starts at 1.
-                ' Null elements are skipped but still counted.
-                iDataLoadingPosition += 1
-                OnDataLoading(New DataLoadingEventArgs(iDataLoadingPosition, elements.Count, iLoadDataIndex))
-            Next
-            AutoValidateOnAdding = bTempAutoValidate
-            UnlockListChangedEvent(iIndexEvent)
+                    ' The position is raised after the element is handled, yet it still starts at 1.
+                    ' Null elements are skipped but still counted.
+                    iDataLoadingPosition += 1
+                    OnDataLoading(New DataLoadingEventArgs(iDataLoadingPosition, elements.Count, iLoadDataIndex))
+                Next
+            Finally
+                AutoValidateOnAdding = bTempAutoValidate
+                UnlockListChangedEvent(iIndexEvent, True)
+            End Try
             '***************************************************************************************************************************
             'Fin de chargement
             '***************************************************************************************************************************
