@@ -117,7 +117,11 @@ public class EntityTests
     [Fact]
     public void CollectionFilledFromATableIsSortedSelectedAndNavigated()
     {
-        var clients = DataEntityCollection<Client>.NewInstance(Client.Table());
+        var clients = DataEntityCollection<Client>.NewInstance();
+        var changes = new List<ListChangedType>();
+        clients.ListChanged += (s, e) => changes.Add(e.ListChangedType);
+        clients.Fill(true, Client.Table());
+        Assert.Equal("Reset", string.Join(" ", changes));
         Assert.Equal(3, clients.Count);
         Assert.Equal(2, clients.FindObjectIndexByDatabasePrimaryKey(2L));
 
@@ -132,7 +136,9 @@ public class EntityTests
         Assert.Equal("Dubois", clients.SelectedItems.Single().Nom);
 
         Client dubois = clients[1];
+        changes.Clear();
         clients.MoveItem(dubois, CollectionItemMovingDirection.Previous);
+        Assert.Equal("ItemDeleted ItemAdded", string.Join(" ", changes));
         Assert.Equal(0, clients.FindObjectIndexByGuid(dubois.ObjectId));
         Client copie = clients.FindObjectByGuid(dubois.ObjectId, true);
         Assert.NotSame(dubois, copie);
