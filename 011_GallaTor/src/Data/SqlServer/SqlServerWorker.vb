@@ -51,10 +51,10 @@ Namespace GallaTor.Data.SqlServer
 
         ''' <summary>
         ''' Splits the string on ';' and then each segment on its first '=', matching the key text
-        ''' exactly as written. The base parse runs first and this class then fills its own fields. Unknown
-        ''' keys are ignored. A trailing ';' leaves an empty segment that matches no key. A field
-        ''' whose key is absent keeps the value it already had, so reparsing a shorter string does
-        ''' not clear it.
+        ''' exactly as written. The base parse runs first and this class then fills its own
+        ''' fields. Unknown keys are ignored. A trailing ';' leaves an empty segment that matches no
+        ''' key. A field whose key is absent keeps the value it already had, so reparsing a shorter
+        ''' string does not clear it.
         ''' </summary>
         Private Sub Local_ProcessConnectionString(ByVal sChaineConnexion As String)
             '

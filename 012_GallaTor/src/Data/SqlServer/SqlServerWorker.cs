@@ -44,8 +44,8 @@ namespace GallaTor.Data.SqlServer
         {
             base.ProcessConnectionString(sChaineConnexion);
             // The string is split on ';' and then each part on its first '=', so a value may
-            // itself contain '='. An empty segment, such as
-            // one left by a trailing ';', gives an empty key that matches no case and is skipped.
+            // itself contain '='. An empty segment, such as one left by a trailing ';', gives an
+            // empty key that matches no case and is skipped.
             string[] oChaineConnexionSplit = sChaineConnexion.Split(";".ToCharArray());
             string sUser = string.Empty;
 
