@@ -372,6 +372,8 @@ namespace GallaTor.Winforms.Krypton.Controls
             cmbGeneric.DataSource = null;
             cmbGeneric.ValueMember = string.Empty;
             cmbGeneric.DisplayMember = string.Empty;
+            // The emptied list has no value type left for SelectedValue to check.
+            _typeOfValueMember = null;
             MajCombo();
         }
 
@@ -431,7 +433,8 @@ namespace GallaTor.Winforms.Krypton.Controls
             cmbGeneric.ValueMember = firstItem.ValueMemberName;
             _typeOfValueMember = firstItem.ValueMemberType;
             cmbGeneric.DisplayMember = firstItem.DisplayMemberName;
-            cmbGeneric.DataSource = items;
+            // DataSource takes only a list, so any other sequence is copied into one.
+            cmbGeneric.DataSource = items as System.Collections.IList ?? items.ToList();
             // A null default means "select the first item"; a non-null default goes through the
             // type check of SelectedValue and can throw.
             if (defaultSelectedValue == null)
