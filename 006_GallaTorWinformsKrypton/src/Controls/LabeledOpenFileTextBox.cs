@@ -130,11 +130,19 @@ namespace GallaTor.Winforms.Krypton.Controls
         {
             get
             {
-                // An empty or null path gives null instead of a FileInfo, so callers must check
-                // for null before reading properties.
+                // An empty or null path, or text that is no valid path (such as one holding '|'),
+                // gives null instead of a FileInfo, so callers must check for null before reading
+                // properties.
                 if (!string.IsNullOrEmpty(NomFichier))
                 {
-                    return new FileInfo(NomFichier);
+                    try
+                    {
+                        return new FileInfo(NomFichier);
+                    }
+                    catch (Exception ex) when (ex is ArgumentException || ex is NotSupportedException)
+                    {
+                        return null;
+                    }
                 }
 
                 return null;
