@@ -177,12 +177,20 @@ namespace GallaTor.Winforms.Krypton.Controls
         ]
         public System.IO.DirectoryInfo Repertoire
         {
-            // Returns a new instance on every call, and null when the text is null or empty.
+            // Returns a new instance on every call, and null when the text is null, empty or no
+            // valid path (such as one holding '|').
             get
             {
                 if (!string.IsNullOrEmpty(NomRepertoire))
                 {
-                    return new System.IO.DirectoryInfo(NomRepertoire);
+                    try
+                    {
+                        return new System.IO.DirectoryInfo(NomRepertoire);
+                    }
+                    catch (Exception ex) when (ex is ArgumentException || ex is NotSupportedException)
+                    {
+                        return null;
+                    }
                 }
                 else
                 {
