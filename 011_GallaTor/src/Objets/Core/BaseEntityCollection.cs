@@ -22,7 +22,7 @@ namespace GallaTor.Objets.Core
     /// </summary>
     /// <typeparam name="T">Type de l'entité de la collection</typeparam>
     [Serializable]
-    public abstract class BaseEntityCollection<T> : BindingList<T>, IEntityCollection, IDataLoading, IDataProcessingBasicEvent, ISerializable, INotifyPropertyChanged, INotifyPropertyChanging, ICopyable<T>
+    public abstract class BaseEntityCollection<T> : BindingList<T>, IEntityCollection, IDataLoading, IDataProcessingBasicEvent, ISerializable, INotifyPropertyChanged, INotifyPropertyChanging
         where T: BaseEntity
     {
         #region Globales
@@ -276,9 +276,9 @@ namespace GallaTor.Objets.Core
         /// Crée une copie exacte de cet objet
         /// </summary>
         /// <returns>La copie</returns>
-        public T Copy()
+        public BaseEntityCollection<T> Copy()
         {
-            T returnVal;
+            BaseEntityCollection<T> returnVal;
             // Copies by running a full serialize and deserialize round trip marked as a Clone
             // context; every subclass therefore needs the (SerializationInfo, StreamingContext)
             // constructor.
@@ -286,7 +286,7 @@ namespace GallaTor.Objets.Core
             StreamingContext context = new StreamingContext(StreamingContextStates.Clone);
             GetObjectData(info, context);
             // NonPublic is included so the protected deserialization constructor can be found.
-            returnVal = (T)Activator.CreateInstance(GetType(), BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic, null, new object[] { info, context }, null);
+            returnVal = (BaseEntityCollection<T>)Activator.CreateInstance(GetType(), BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic, null, new object[] { info, context }, null);
             return returnVal;
         }
 

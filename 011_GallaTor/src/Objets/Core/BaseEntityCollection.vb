@@ -10,7 +10,6 @@ Namespace GallaTor.Objets.Core
     <Serializable()> Public MustInherit Class BaseEntityCollection(Of T As BaseEntity)
         Inherits BindingList(Of T)
         Implements IEntityCollection
-        Implements ICopyable(Of T)
 #Region "Constructors"
         ''' <summary>
         ''' Constructeur pour la classe de base <see>BaseEntityCollection</see>.
@@ -244,7 +243,7 @@ Namespace GallaTor.Objets.Core
 #End Region
 
 #Region "ICopyable(Of T)"
-        Public Function Copy() As T Implements ICopyable(Of T).Copy
+        Public Function Copy() As BaseEntityCollection(Of T)
 
             Using Stream As New System.IO.MemoryStream(1000)
 
@@ -256,7 +255,7 @@ Namespace GallaTor.Objets.Core
                 ' the current position, so the stream is rewound first.
                 Stream.Seek(0, System.IO.SeekOrigin.Begin)
 
-                Return DirectCast(Formatter.Deserialize(Stream), T)
+                Return DirectCast(Formatter.Deserialize(Stream), BaseEntityCollection(Of T))
 
             End Using
 
