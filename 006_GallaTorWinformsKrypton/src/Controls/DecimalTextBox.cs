@@ -873,12 +873,13 @@ namespace GallaTor.Winforms.Krypton.Controls
             // the other raises no ValueChanged.
             if (_valeur != nb)
             {
-                // Trailing zeros are trimmed before storing, so 1,50 is stored as 1,5. The flag is
-                // true when trimming changed the string, so the user's "1,50" is left in the box
-                // while typing.
+                // Trailing zeros are trimmed before storing, so 1,50 is stored as 1,5. While typing,
+                // the flag is true when trimming changed the string, so the user's "1,50" is left
+                // in the box. A value set by code always rewrites the box.
                 _valeur = nb.TrimUnnecessaryZeros();
-                wSuppressMAJtextBox = (_valeur.ToString(CultureInfo.CurrentCulture) ?? "") !=
-                                      (nb.ToString(CultureInfo.CurrentCulture) ?? "");
+                wSuppressMAJtextBox = !fromPropertySet &
+                                      ((_valeur.ToString(CultureInfo.CurrentCulture) ?? "") !=
+                                       (nb.ToString(CultureInfo.CurrentCulture) ?? ""));
                 shouldRaiseValueChange = true;
             }
             else
@@ -891,7 +892,10 @@ namespace GallaTor.Winforms.Krypton.Controls
             _isUpdatingText = true;
 
             // Test d'affichage des zero
-            if ((_valeur == default) | (_valeur == decimal.Zero))
+            // A typed zero that already holds the comma, such as "0," or "0,0", goes to the
+            // branch below, which leaves it alone so the decimals can still be typed.
+            if (((_valeur == default) | (_valeur == decimal.Zero)) &
+                (fromPropertySet | !innerTextBox.Text.Contains(",")))
             {
                 // With ShowZero, a zero whose text starts with '-' (for example a typed "-0") is
                 // shown as a lone "-" with the caret after it, so a negative number can still be

@@ -105,10 +105,9 @@ namespace GallaTor.Winforms.Krypton.Forms
                 throw new ArgumentNullException(nameof(e));
             }
 
-            base.OnPaint(e);
             // An MDI container's client area is covered by the MDI client control, so only other
             // windows get the palette fill. Only the clip rectangle is filled, which keeps
-            // repaints small.
+            // repaints small. The fill comes first, so what Paint handlers draw stays on top.
             if (!this.IsMdiContainer)
             {
                 using (var br1 = new SolidBrush(KryptonManager.CurrentGlobalPalette.GetBackColor1(PaletteBackStyle.PanelAlternate, PaletteState.Normal)))
@@ -116,6 +115,7 @@ namespace GallaTor.Winforms.Krypton.Forms
                     e.Graphics.FillRectangle(br1, e.ClipRectangle);
                 }
             }
+            base.OnPaint(e);
         }
 
         protected void CursorSetHourglass()
@@ -382,10 +382,10 @@ namespace GallaTor.Winforms.Krypton.Forms
                         }
 
                         // Coordinates are relative to the MDI parent's client area, not the
-                        // screen. The menu strip and status strip heights are taken off the height
-                        // before centring.
+                        // screen. The menu strip and status strip heights, where the parent has
+                        // them, are taken off the height before centring.
                         left = Convert.ToInt32((f.ClientRectangle.Width - this.Width) / 2);
-                        top = Convert.ToInt32((f.ClientRectangle.Height - f.MainMenuStrip.Height - statusStripHeight - this.Height) / 2.0D);
+                        top = Convert.ToInt32((f.ClientRectangle.Height - (f.MainMenuStrip?.Height ?? 0) - statusStripHeight - this.Height) / 2.0D);
                         break;
                     case InitialFormPosition.Center:
                         // Centres on the primary working area. Example: a 1920x1040 area and a
