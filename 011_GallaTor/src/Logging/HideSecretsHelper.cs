@@ -5,6 +5,7 @@ using System.Linq;
 using System.Reflection;
 using System.Text;
 using System.Text.Json;
+using System.Text.Json.Serialization;
 using GallaTor.Extensions;
 using Microsoft.Extensions.Logging;
 
@@ -56,7 +57,7 @@ internal sealed class HideSecretsHelper
             indented = options.WriteIndented;
         }
         IList<ReplaceData> replacements = CheckProperties(
-            new List<ReplaceData>(), logger, obj, dom.RootElement, string.Empty, indented);
+            new List<ReplaceData>(), logger, obj, dom.RootElement, string.Empty, indented, options?.PropertyNamingPolicy);
 
         //replace all hidden values in json string
         foreach (var rep in replacements)
@@ -82,18 +83,18 @@ internal sealed class HideSecretsHelper
                                                       object? obj,
                                                       JsonElement jsonElement,
                                                       string replace,
-                                                      bool indented)
+                                                      bool indented,
+                                                      JsonNamingPolicy? namingPolicy)
     {
         if (obj != null)
         {
             foreach (var property in obj.GetType().GetProperties())
             {
-                // The lookup uses the CLR property name as it stands, so a property renamed or
-                // ignored by the serializer options is not found and is only reported at debug
-                // level.
-                if (jsonElement.TryGetProperty(property.Name, out JsonElement propertyValue))
+                // The lookup uses the name the serializer wrote, so only a property that the
+                // serializer left out is not found, and it is only reported at debug level.
+                if (jsonElement.TryGetProperty(JsonName(property, namingPolicy), out JsonElement propertyValue))
                 {
-                    replacements = InnerCheckProperty(replacements, logger, obj, property, propertyValue, replace, indented);
+                    replacements = InnerCheckProperty(replacements, logger, obj, property, propertyValue, replace, indented, namingPolicy);
                 }
                 else
                 {
@@ -119,7 +120,8 @@ internal sealed class HideSecretsHelper
                                                          PropertyInfo property,
                                                          JsonElement jsonElement,
                                                          string replace,
-                                                         bool indented)
+                                                         bool indented,
+                                                         JsonNamingPolicy? namingPolicy)
     {
         JsonValueKind valueKind = jsonElement.ValueKind;
         Type propertyType = property.PropertyType;
@@ -133,11 +135,11 @@ internal sealed class HideSecretsHelper
                 var propertyInfo = InnerCheckPropertyForAttribute(property);
                 if (propertyInfo == null)
                 {
-                    replacements = CheckProperties(replacements, logger, newObj, jsonElement, string.Empty, indented);
+                    replacements = CheckProperties(replacements, logger, newObj, jsonElement, string.Empty, indented, namingPolicy);
                 }
                 else
                 {
-                    replacements = CheckProperties(replacements, logger, newObj, jsonElement, propertyInfo.Remplacement, indented);
+                    replacements = CheckProperties(replacements, logger, newObj, jsonElement, propertyInfo.Remplacement, indented, namingPolicy);
                 }
                 break;
 
@@ -153,10 +155,11 @@ internal sealed class HideSecretsHelper
                 if (isOwner && !string.IsNullOrEmpty(arrayReplace))
                 {
                     string arrayColon = indented ? ": " : ":";
+                    string arrayName = JsonName(property, namingPolicy);
                     replacements.Add(new ReplaceData
                     {
-                        Real = $"\"{property.Name}\"{arrayColon}{jsonElement.GetRawText()}",
-                        Log = $"\"{property.Name}\"{arrayColon}{MaskArrayText(jsonElement, arrayReplace)}",
+                        Real = $"\"{arrayName}\"{arrayColon}{jsonElement.GetRawText()}",
+                        Log = $"\"{arrayName}\"{arrayColon}{MaskArrayText(jsonElement, arrayReplace)}",
                     });
                 }
                 if (valueForArray != null)
@@ -167,11 +170,11 @@ internal sealed class HideSecretsHelper
 
                         if (arrayPropertyInfo == null)
                         {
-                            replacements = InnerCheckProperty(replacements, logger, o, property, jsonElement2, replace, indented);
+                            replacements = InnerCheckProperty(replacements, logger, o, property, jsonElement2, replace, indented, namingPolicy);
                         }
                         else
                         {
-                            replacements = InnerCheckProperty(replacements, logger, o, property, jsonElement2, arrayPropertyInfo.Remplacement, indented);
+                            replacements = InnerCheckProperty(replacements, logger, o, property, jsonElement2, arrayPropertyInfo.Remplacement, indented, namingPolicy);
                         }
 
                         i++;
@@ -183,23 +186,23 @@ internal sealed class HideSecretsHelper
                 // The surrounding quotes of the raw JSON text are cut off, and added back in
                 // CheckPropertyForAttribute, so the pattern keeps the escaped form the serializer
                 // wrote.
-                replacements = CheckPropertyForAttribute(replacements, property, jsonElement.GetRawText()[1..^1], true, replace, indented);
+                replacements = CheckPropertyForAttribute(replacements, property, jsonElement.GetRawText()[1..^1], true, replace, indented, namingPolicy);
                 break;
 
             case JsonValueKind.Number:
-                replacements = CheckPropertyForAttribute(replacements, property, jsonElement.ToString(), false, replace, indented);
+                replacements = CheckPropertyForAttribute(replacements, property, jsonElement.ToString(), false, replace, indented, namingPolicy);
                 break;
 
             case JsonValueKind.True:
-                replacements = CheckPropertyForAttribute(replacements, property, "true", false, replace, indented);
+                replacements = CheckPropertyForAttribute(replacements, property, "true", false, replace, indented, namingPolicy);
                 break;
 
             case JsonValueKind.False:
-                replacements = CheckPropertyForAttribute(replacements, property, "false", false, replace, indented);
+                replacements = CheckPropertyForAttribute(replacements, property, "false", false, replace, indented, namingPolicy);
                 break;
 
             case JsonValueKind.Null:
-                replacements = CheckPropertyForAttribute(replacements, property, "null", false, replace, indented);
+                replacements = CheckPropertyForAttribute(replacements, property, "null", false, replace, indented, namingPolicy);
                 break;
 
             default:
@@ -265,7 +268,8 @@ internal sealed class HideSecretsHelper
                                                                 string currentValue,
                                                                 bool addQuotes,
                                                                 string replace,
-                                                                bool indented)
+                                                                bool indented,
+                                                                JsonNamingPolicy? namingPolicy)
     {
         // An inherited replacement takes precedence over the attribute on the property itself.
         var replaceItem = replace;
@@ -285,24 +289,34 @@ internal sealed class HideSecretsHelper
         }
 
         var replacement = new ReplaceData();
+        string name = JsonName(property, namingPolicy);
         string colon = ":";
         if (indented) colon = ": ";
         if (addQuotes)
         {
             // Example: property Password with value abc, replacement *** and indentation gives
             // "Password": "abc" replaced by "Password": "***".
-            replacement.Real = $"\"{property.Name}\"{colon}\"{currentValue}\"";
-            replacement.Log = $"\"{property.Name}\"{colon}\"{replaceItem}\"";
+            replacement.Real = $"\"{name}\"{colon}\"{currentValue}\"";
+            replacement.Log = $"\"{name}\"{colon}\"{replaceItem}\"";
         }
         else
         {
-            replacement.Real = $"\"{property.Name}\"{colon}{currentValue}";
-            replacement.Log = $"\"{property.Name}\"{colon}{replaceItem}";
+            replacement.Real = $"\"{name}\"{colon}{currentValue}";
+            replacement.Log = $"\"{name}\"{colon}{replaceItem}";
         }
         replacements.Add(replacement);
 
         return replacements;
     }
+
+    /// <summary>
+    /// The name the serializer writes for the property: its [JsonPropertyName], else the name the
+    /// naming policy gives, else the CLR name.
+    /// </summary>
+    private static string JsonName(PropertyInfo property, JsonNamingPolicy? namingPolicy)
+        => property.GetCustomAttribute<JsonPropertyNameAttribute>()?.Name
+           ?? namingPolicy?.ConvertName(property.Name)
+           ?? property.Name;
 
     private sealed class ReplaceData
     {
