@@ -186,7 +186,7 @@ Namespace GallaTor.Common
 
                     ' The remainder is written back as text and the next digits are appended after
                     ' it, which is the same as remainder * 10^k + next digits.
-                    ss = result.ToNumberString()
+                    ss = result.ToNumberInvariantString()
 
                     buffer.Clear()
                     buffer.Append(ss)
@@ -1661,8 +1661,16 @@ Namespace GallaTor.Common
 
                     Next
 
-                    ' This path always returns False, so this call never deletes a directory that
-                    ' had subdirectories when it was checked.
+                    ' No subdirectory was removed in this pass. The directory may have become
+                    ' empty: it is deleted then.
+                    If Directory.GetDirectories(dir.FullName).Length = 0 AndAlso
+                        Directory.GetFiles(dir.FullName, "*.*", SearchOption.TopDirectoryOnly).Length = 0 Then
+
+                        Directory.Delete(dir.FullName)
+                        Return True
+
+                    End If
+
                     Return False
 
                 Loop
@@ -1688,8 +1696,9 @@ Namespace GallaTor.Common
             If img Is Nothing Then Return Nothing
             Dim nStream As New MemoryStream()
             ' Saves in the image's own format, then rewinds so the caller reads from the start.
+            ' An image made in memory has no encoder for its raw format, so it is saved as PNG.
             ' The caller owns the stream.
-            img.Save(nStream, img.RawFormat)
+            img.Save(nStream, If(img.RawFormat.Equals(Imaging.ImageFormat.MemoryBmp), Imaging.ImageFormat.Png, img.RawFormat))
             nStream.Position = 0
             Return nStream
         End Function
