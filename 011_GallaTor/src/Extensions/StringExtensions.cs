@@ -264,7 +264,7 @@ namespace GallaTor.Extensions
           {
             break;
           }
-          sValue = iResult.ToNumberString();
+          sValue = iResult.ToNumberInvariantString();
           builder.Clear();
           builder.Append(sValue);
         }
