@@ -1,4 +1,5 @@
 using System.Drawing;
+using System.Drawing.Imaging;
 using System.IO;
 
 namespace GallaTor.Extensions
@@ -14,7 +15,8 @@ namespace GallaTor.Extensions
 
       var ret = new MemoryStream();
 
-      img.Save(ret, img.RawFormat);
+      // An image made in memory has no encoder for its raw format, so it is saved as PNG.
+      img.Save(ret, img.RawFormat.Equals(ImageFormat.MemoryBmp) ? ImageFormat.Png : img.RawFormat);
 
       // Rewind so callers read the image from the first byte.
       ret.Position = 0;
