@@ -84,13 +84,14 @@ namespace GallaTor.Data.SqlServerAzure
 
                     case "Trusted_Connection":
                         {
-                            // Only these four words are accepted, in any case. "SSPI" or any
-                            // other value falls to the default branch and aborts parsing with an
-                            // exception.
+                            // Only the words the SQL client takes are accepted, in any case.
+                            // Any other value falls to the default branch and aborts parsing
+                            // with an exception.
                             switch (aData[1].ToUpperInvariant())
                             {
                                 case "TRUE":
                                 case "YES":
+                                case "SSPI":
                                     {
                                         TrustedConnection = true;
                                         break;
