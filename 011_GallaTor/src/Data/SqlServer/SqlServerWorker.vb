@@ -85,7 +85,7 @@ Namespace GallaTor.Data.SqlServer
 
                     Case "Trusted_Connection"
                         Select Case aKeyVal(1).ToUpperInvariant()
-                            Case "TRUE", "YES" : _TrustedCnx = True
+                            Case "TRUE", "YES", "SSPI" : _TrustedCnx = True
                             Case "FALSE", "NO" : _TrustedCnx = False
                             ' Any other value goes through CBool, so "1" and "0" are accepted as
                             ' well. Text that CBool cannot convert raises InvalidCastException and

@@ -66,7 +66,7 @@ Namespace GallaTor.Data.SqlServerAzure
                         ' Il peut y avoir plusieures possibilisé
                         Select Case subVal(1).ToUpperInvariant()
                             ' These spellings match here in any case.
-                            Case "TRUE", "YES"
+                            Case "TRUE", "YES", "SSPI"
                                 _TrustedCnx = True
                             Case "FALSE", "NO"
                                 _TrustedCnx = False
