@@ -312,8 +312,7 @@ namespace GallaTor.Objets.References
 
         /// <summary>
         /// The current month is built with the default calendar and working days. A month made with
-        /// a different calendar is never Present, because == also compares calendar and working
-        /// days. It falls through to Futur.
+        /// a different calendar is still placed by year and month alone.
         /// </summary>
         public SituationTemporelle Situation {
             get {
