@@ -1,4 +1,5 @@
 using GallaTor.Common;
+using GallaTor.Extensions;
 using Xunit;
 
 namespace GallaTor.Tests.Common;
@@ -11,6 +12,7 @@ public class FinanceHelperTests
         Assert.True(FinanceHelper.CheckRib("30004", "00550", "00012345678", "40"));
         Assert.False(FinanceHelper.CheckRib("30004", "00550", "00012345678", "41"));
         Assert.Equal("FR7630004005500001234567840", FinanceHelper.ConvertirRibVersIban("30004", "00550", "00012345678", "40"));
+        Assert.Equal(1234, StringExtensions.ToModulo("1234567891234", 10000));
     }
 
     [Fact]

@@ -78,6 +78,9 @@ public class LoggingTests
 
         Assert.DoesNotContain("p@ss-Secret", json);
         Assert.Contains("\"AdGenericPassword\": \"********\"", json);
+        json = LoggingHelper.ConvertToJsonForLog(null, new StartToken { AdGenericPassword = "p@ss-Secret" },
+            new System.Text.Json.JsonSerializerOptions { PropertyNamingPolicy = System.Text.Json.JsonNamingPolicy.CamelCase });
+        Assert.Contains("\"adGenericPassword\":\"********\"", json);
 
         json = LoggingHelper.ConvertToJsonForLog(null, new Acces());
         Assert.Equal("{\"Nom\":\"prod\",\"Codes\":[\"********\",\"********\"]}", json);

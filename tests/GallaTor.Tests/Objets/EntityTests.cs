@@ -144,6 +144,7 @@ public class EntityTests
         Assert.NotSame(dubois, copie);
         Assert.Equal("Dubois", copie.Nom);
 
+        Assert.Equal(clients.Select(c => c.Nom), ((DataEntityCollection<Client>)clients.Copy()).Select(c => c.Nom));
         clients.Remove(dubois);
         var relue = (DataEntityCollection<Client>)CalendrierTests.RoundTrip(clients);
         Assert.Equal(new[] { "Martin", "Bernard" }, relue.Select(c => c.Nom));

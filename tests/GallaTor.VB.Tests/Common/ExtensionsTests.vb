@@ -12,6 +12,7 @@ Public Class ExtensionsTests
         Assert.Equal("abc**", " abc ".ToLimitedString(5, "*"c))
         Assert.Equal("Jean Dupont", "JEAN DUPONT".ToTitleCase())
         Assert.Equal(3, "12345678901".ToModulo(7))
+        Assert.Equal(1234, "1234567891234".ToModulo(10000))
     End Sub
 
     <Fact>
@@ -59,6 +60,11 @@ Public Class ExtensionsTests
             Dim copie As New FileInfo(Path.Combine(dest.FullName, "sous", "a.txt"))
             Assert.Equal("900150983CD24FB0D6963F7D28E17F72", copie.ToMD5Hash())
             Assert.True(Directory.Exists(Path.Combine(dest.FullName, "sous", "vide")))
+
+            Directory.CreateDirectory(Path.Combine(racine.FullName, "src", "x", "y"))
+            Call New DirectoryInfo(Path.Combine(racine.FullName, "src")).RemoveEmptyDirectories()
+            Assert.Equal({Path.Combine(racine.FullName, "src", "sous")}, Directory.GetDirectories(Path.Combine(racine.FullName, "src")))
+            Assert.Empty(Directory.GetDirectories(Path.Combine(racine.FullName, "src", "sous")))
         Finally
             racine.Delete(True)
         End Try

@@ -69,6 +69,7 @@ public class SqlServerAzureTests
         Assert.Equal(("se=cret", false), (w.Pwd, w.TrustedConnection));
         w.ChaineConnexion = "Server=srv;Trusted_Connection=yes";
         Assert.True(w.TrustedConnection);
+        Assert.True(new ShopAzureWorker("Server=srv;Trusted_Connection=sspi").TrustedConnection);
         Assert.Throws<InvalidOperationException>(() => w.ChaineConnexion = "Server=srv;Trusted_Connection=peut-être");
     }
 

@@ -113,6 +113,12 @@ public class FormsTests
 
     private static T Controle<T>(Form f, string nom) where T : Control => (T)f.Controls.Find(nom, true).Single();
 
+    /// <summary>Fenêtre d'un programme que le test fait peindre.</summary>
+    private sealed class FenetrePeinte : SimpleBaseForm
+    {
+        public void Peindre(PaintEventArgs e) => OnPaint(e);
+    }
+
     private static Point Centre(Form f) => new Point(f.Left + f.Width / 2, f.Top + f.Height / 2);
 
     [Fact]
@@ -240,6 +246,16 @@ public class FormsTests
 
         Assert.Same(proprietaire, fenetre.Owner);
         Assert.Equal(Centre(proprietaire), Centre(fenetre));
+
+        using var principale = new SimpleBaseForm { IsMdiContainer = true, Width = 800, Height = 600 };
+        principale.Show(InitialFormPosition.Defaut);
+        using var enfant = new FenetrePeinte { Width = 200, Height = 100, MdiParent = principale };
+        enfant.Show(InitialFormPosition.CenterMdi);
+        Assert.Equal((principale.ClientRectangle.Width - 200) / 2, enfant.Left);
+        enfant.Paint += (s, e) => e.Graphics.FillRectangle(Brushes.Red, 0, 0, 2, 2);
+        using var image = new Bitmap(4, 4);
+        using (var g = Graphics.FromImage(image)) enfant.Peindre(new PaintEventArgs(g, new Rectangle(0, 0, 4, 4)));
+        Assert.Equal(Color.Red.ToArgb(), image.GetPixel(0, 0).ToArgb());
 
         fenetre.KryptonMode = KryptonConfigurationMode.Office2007Black;
         Assert.Equal(KryptonConfigurationMode.Office2007Black, KryptonConfigurationManager.Mode);

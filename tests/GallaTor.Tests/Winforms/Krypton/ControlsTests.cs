@@ -36,15 +36,22 @@ public class ControlsTests
         Thread.CurrentThread.CurrentCulture = new CultureInfo(culture);
         try
         {
-            var champ = new DecimalTextBox();
+            var champ = new DecimalTextBox { ShowZero = true };
             var form = Hote.Afficher(champ);
+            Saisir(champ, "0,");
+            var zero = Hote.Trouver<TextBox>(champ).Text;
             Saisir(champ, "1,5");
             var virgule = champ.Value;
             Saisir(champ, "2.25");
+            var saisie = champ.Value;
+            champ.Value = 2.50m;
+            var affiche = Hote.Trouver<TextBox>(champ).Text;
             form.Close();
 
+            Assert.Equal("0,", zero);
             Assert.Equal(1.5m, virgule);
-            Assert.Equal(2.25m, champ.Value);
+            Assert.Equal(2.25m, saisie);
+            Assert.Equal("2,5", affiche);
         }
         finally
         {
@@ -152,6 +159,10 @@ public class ControlsTests
         Assert.Equal("Suisse", champ.SelectedText);
         Assert.Equal("SUISSE", champ.GiveSelectedModel<string>());
         Assert.Throws<InvalidCastException>(() => champ.SelectedValue = "2");
+        champ.Initialize(new[] { new Pays(3, "Italie") }.Select(p => (IComboBindableItem)p));
+        Assert.Equal("Italie", champ.SelectedText);
+        champ.Clear();
+        champ.SelectedValue = null;
         form.Close();
     }
 
