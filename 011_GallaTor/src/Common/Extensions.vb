@@ -1661,15 +1661,9 @@ Namespace GallaTor.Common
 
                     Next
 
-                    ' No subdirectory was removed in this pass. The directory may have become
-                    ' empty: it is deleted then.
-                    If Directory.GetDirectories(dir.FullName).Length = 0 AndAlso
-                        Directory.GetFiles(dir.FullName, "*.*", SearchOption.TopDirectoryOnly).Length = 0 Then
-
-                        Directory.Delete(dir.FullName)
-                        Return True
-
-                    End If
+                    ' No subdirectory was removed in this pass. A directory that has none left goes
+                    ' through the first branch again, which deletes it when it holds no files.
+                    If Directory.GetDirectories(dir.FullName).Length = 0 Then Return TryRemoveEmptyDirectory(dir)
 
                     Return False
 
