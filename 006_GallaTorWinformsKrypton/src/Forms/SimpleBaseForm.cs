@@ -182,7 +182,14 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(InitialFormPosition.None, owner);
-            base.Show(owner);
+            if (this.MdiParent == null)
+            {
+                base.Show(owner);
+            }
+            else
+            {
+                base.Show();
+            }
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
@@ -217,7 +224,14 @@ namespace GallaTor.Winforms.Krypton.Forms
             }
 
             var pt = this.PlaceForm(eInitPos, owner);
-            base.Show(this.MdiParent == null ? owner : null);
+            if (this.MdiParent == null)
+            {
+                base.Show(owner);
+            }
+            else
+            {
+                base.Show();
+            }
             if (pt != Point.Empty)
             {
                 this.SetDesktopLocation(pt.X, pt.Y);
