@@ -256,6 +256,11 @@ public class FormsTests
         using var image = new Bitmap(4, 4);
         using (var g = Graphics.FromImage(image)) enfant.Peindre(new PaintEventArgs(g, new Rectangle(0, 0, 4, 4)));
         Assert.Equal(Color.Red.ToArgb(), image.GetPixel(0, 0).ToArgb());
+#pragma warning disable CS0618 // la surcharge obsolète reste offerte aux programmes
+        using var ancienne = new SimpleBaseForm { Width = 200, Height = 100 };
+        ancienne.Show(principale);
+#pragma warning restore CS0618
+        Assert.Same(principale, ancienne.MdiParent);
 
         fenetre.KryptonMode = KryptonConfigurationMode.Office2007Black;
         Assert.Equal(KryptonConfigurationMode.Office2007Black, KryptonConfigurationManager.Mode);
